@@ -1,0 +1,36 @@
+-- Stand-in for SQL Server: the ERP's sample databases.
+-- A "catalog: X" comment starts a database; the company comment starts the part run for each company ({DB}, {NAME}, {VKN}, {YEAR} filled in); {SERVER} is this stand-in's address.
+-- catalog: YNMASTER730
+CREATE TABLE LINKSQLCompanies (CompanyName nvarchar(100) NOT NULL, SQLDBName nvarchar(50) NOT NULL, Prod nvarchar(10) NOT NULL)
+CREATE TABLE LINKSQLParams (SQLDBName nvarchar(50) NOT NULL, SQLServerName nvarchar(100) NOT NULL)
+CREATE TABLE GROUPANDUSERS (GroupOrUser char(1) NOT NULL, GUName nvarchar(50) NOT NULL, GUFullName nvarchar(100) NULL, EDefterKullaniciSeviyesi int NULL)
+INSERT INTO GROUPANDUSERS VALUES ('G', 'MUHASEBE', NULL, NULL)
+INSERT INTO GROUPANDUSERS VALUES ('U', 'ADMIN', NULL, NULL)
+INSERT INTO GROUPANDUSERS VALUES ('U', 'MUHASEBE1', NULL, NULL)
+-- company
+-- catalog: YNMASTER730
+INSERT INTO LINKSQLCompanies VALUES ('{NAME}', '{DB}', 'MHS')
+INSERT INTO LINKSQLParams VALUES ('{DB}', '{SERVER}')
+-- catalog: {DB}
+CREATE TABLE GENMHS (GenRecNo int NOT NULL, GenRecSize int NOT NULL, GenValue nvarchar(512) NULL, CONSTRAINT PK_GENMHS PRIMARY KEY (GenRecNo, GenRecSize))
+CREATE TABLE GEN14MHS (GENId int NOT NULL, GENAltId nvarchar(20) NOT NULL, TableId int NOT NULL, FieldName nvarchar(100) NOT NULL, FieldValue nvarchar(255) NULL)
+INSERT INTO GEN14MHS VALUES (20020, '', 0, 'CurrentYil', '{YEAR}')
+INSERT INTO GEN14MHS VALUES (20020, '', 0, 'MaliYilBasAyi', '1')
+INSERT INTO GEN14MHS VALUES (20266, '', 0, 'MukellefVergiKimlikNo', '{VKN}')
+CREATE TABLE MHS002 (MHS002_AnaHesapKodu nvarchar(3) NOT NULL PRIMARY KEY, MHS002_AnaHesapAdi nvarchar(100) NULL)
+CREATE TABLE MHS003 (MHS003_AltHesapKodu nvarchar(30) NOT NULL PRIMARY KEY, MHS003_AltHesapAdi nvarchar(100) NULL)
+CREATE TABLE MHS004 (MHS004_Row_ID int IDENTITY(1,1) NOT NULL, MHS004_IslemTarihi int NOT NULL, MHS004_MaddeNo int NULL, MHS004_FisTipi int NOT NULL, MHS004_FisNo int NOT NULL, MHS004_SiraNo int NOT NULL, MHS004_BorcAlacak int NOT NULL, MHS004_AltHesapKodu nvarchar(30) NOT NULL, MHS004_Tutar decimal(18,2) NOT NULL, MHS004_Aciklama nvarchar(100) NULL, MHS004_EvrakTipi int NULL, MHS004_YevmiyeEvrakTip nvarchar(3) NULL, MHS004_EvrakTipAciklama nvarchar(50) NULL, MHS004_EvrakNo nvarchar(30) NULL, MHS004_EvrakTarihi int NULL, MHS004_OdemeTipi nvarchar(50) NULL, MHS004_GirenKodu nvarchar(20) NULL, MHS004_YevmiyeSiraNo int NULL)
+CREATE TABLE MHS006 (MHS006_ReferansTuru int NOT NULL, MHS006_ReferansKodu nvarchar(20) NOT NULL, MHS006_ReferansAciklamasi nvarchar(100) NULL)
+INSERT INTO MHS006 VALUES (98, 'ADMIN', 'Sistem Yöneticisi')
+INSERT INTO MHS006 VALUES (98, 'MUHASEBE1', 'Ayşe Muhasebeci')
+INSERT INTO MHS002 VALUES ('100', 'KASA')
+INSERT INTO MHS002 VALUES ('102', 'BANKALAR')
+INSERT INTO MHS002 VALUES ('120', 'ALICILAR')
+INSERT INTO MHS002 VALUES ('153', 'TİCARİ MALLAR')
+INSERT INTO MHS002 VALUES ('191', 'İNDİRİLECEK KDV')
+INSERT INTO MHS002 VALUES ('320', 'SATICILAR')
+INSERT INTO MHS002 VALUES ('391', 'HESAPLANAN KDV')
+INSERT INTO MHS002 VALUES ('500', 'SERMAYE')
+INSERT INTO MHS002 VALUES ('600', 'YURTİÇİ SATIŞLAR')
+INSERT INTO MHS002 VALUES ('770', 'GENEL YÖNETİM GİDERLERİ')
+INSERT INTO MHS003 SELECT MHS002_AnaHesapKodu + '.01', MHS002_AnaHesapAdi FROM MHS002
