@@ -335,7 +335,7 @@ Public Class YNSExtension : Inherits IExtension
     ''' YN 6.3 - 7.3 destekli XML'i oluşturur
     ''' </summary>
     Public Overrides Function GetProductIdDocument() As XmlDocument
-        Dim [eNum] As Array = [Enum].GetValues(GetType(YnsVersions))
+        Dim [eNum] As Array = System.Enum.GetValues(GetType(YnsVersions))
         Dim xNode As XmlNode
         Dim outXml As XmlDocument = Generics.LoadSafeXML("<Products></Products>", False)
         For Each ver As Integer In [eNum]

@@ -1,0 +1,312 @@
+Imports System.Xml
+Imports Link.Common.Data
+Imports Link.Genel.Signature
+
+' The base of the journal, the ledger and the trial balance: the company and document data, the
+' loaded entries (DataSource: "Header", "Detail" and relation "1"), the log and the book steps.
+Partial Public MustInherit Class Defter
+
+    Public Event EDefterOlusturuldu(ByVal sender As Object, ByVal e As EventArgs)
+    Public Event EDefterArsivlendi(ByVal sender As Object, ByVal e As EventArgs)
+    Public Event EDefterSilindi(ByVal sender As Object, ByVal e As EventArgs)
+
+    ' Set for a Reader profile: nothing may be changed.
+    Public Shared RunReadOnly As Boolean
+    ' Raw SQL list of the main accounts the tax detail (vergi detayı) is restricted to, e.g. '191','391'.
+    Public Shared VergiDetayi_AccountMainID_SQL As String = ""
+    Public Shared VergiDetayi_AccountMainIDs As New List(Of String)
+
+    Public Entity_Information As New EntityInformation
+    Public Document_Info As New DocumentInfo
+    Public DataSource As DataSet
+    Public FindRelatedPeriod As Boolean
+    Public LicenceManager As Lisans
+    Public SmartCardPinProc As SmartCardPinDelegate
+    Public XadesSigner As New XadesSigner
+    Public UseSignServer As Boolean
+    Public SignServerAddressesRows As DataRow()
+    Public SchemaError As String = ""
+    Public SchematronError As String = ""
+    Public BeratDir As String = ""
+    Public EDefter_CloudErrorMessages As String = ""
+    Protected _detailItemCount As Integer
+    Protected _status As DefterStatus
+    Protected _fileName As String = ""
+    Protected _beratName As String = ""
+
+    Private _dal As DAL
+    ' The company database of the book; by default the shared one of Generics. (Protected: the
+    ' forms import Defter's members, where a public Dal would clash with the type DAL.)
+    Protected Property Dal As DAL
+        Get
+            If _dal Is Nothing Then Return Generics.MuhasebeDal
+            Return _dal
+        End Get
+        Set(value As DAL)
+            _dal = value
+        End Set
+    End Property
+
+    Protected ReadOnly Property MasterDal As DAL
+        Get
+            Return Generics.MasterDal
+        End Get
+    End Property
+
+    Protected MustOverride ReadOnly Property BookType As DefterType
+
+    Public Overridable ReadOnly Property FileName As String
+        Get
+            Return _fileName
+        End Get
+    End Property
+
+    Public ReadOnly Property BeratName As String
+        Get
+            Return _beratName
+        End Get
+    End Property
+
+    Public ReadOnly Property Status As DefterStatus
+        Get
+            Return _status
+        End Get
+    End Property
+
+    Public ReadOnly Property StatusText As String
+        Get
+            Return _status.ToString
+        End Get
+    End Property
+
+    Public Sub SetStatus(ByVal status As DefterStatus)
+        _status = status
+    End Sub
+
+    ' How the period being worked on was made: the createdVia of its last documentInformation row.
+    Public ReadOnly Property Period_CreatedVia As DefterCreatedVia
+        Get
+            Dim h As New DALHelper(Dal)
+            h.Parameters("batchID") = Entity_Information.BatchID
+            h.Parameters("periodCoveredStart") = Document_Info.PeriodCoveredStart.ToJulian
+            h.Parameters("periodCoveredEnd") = Document_Info.PeriodCoveredEnd.ToJulian
+            h.Parameters("entriesType") = BookType.ToString
+            Dim v = h.ExecuteScalar("SELECT TOP 1 createdVia FROM documentInformation WHERE batchID=@batchID AND entriesType=@entriesType AND periodCoveredStart>=@periodCoveredStart AND periodCoveredEnd<=@periodCoveredEnd ORDER BY documentId DESC")
+            If v Is Nothing OrElse v Is DBNull.Value Then Return DefterCreatedVia.None
+            Return CInt(v)
+        End Get
+    End Property
+
+    Public Sub RaiseEventEBookCreated()
+        RaiseEvent EDefterOlusturuldu(Me, EventArgs.Empty)
+    End Sub
+
+    Public Sub RaiseEventEBookArchieved()
+        RaiseEvent EDefterArsivlendi(Me, EventArgs.Empty)
+    End Sub
+
+    Public Sub RaiseEventEBookDeleted()
+        RaiseEvent EDefterSilindi(Me, EventArgs.Empty)
+    End Sub
+
+    ' The first day after the last closed day x.
+    Public Shared Function DefterBasTarih(ByVal x As Long) As Long
+        Return x + 1
+    End Function
+
+    ' The last day of the month that holds the day after x.
+    Public Shared Function DefterBitTarih(ByVal x As Long) As Long
+        Dim d = Date.FromOADate(x + 1)
+        Return CLng(Int(New Date(d.Year, d.Month, 1).AddMonths(1).AddDays(-1).ToOADate))
+    End Function
+
+    ' Splits a GİB book file name: VKN-YYYYMM-Y|K|YB|KB-part.ext.
+    Public Shared Function GetEDefterFileStructure(ByVal fullFilePath As String) As eDefterFileStructure
+        Dim s As New eDefterFileStructure
+        Dim parts = IO.Path.GetFileNameWithoutExtension(fullFilePath).Split("-"c)
+        If parts.Length > 0 Then s.VKN = parts(0)
+        If parts.Length > 1 Then s.Period = parts(1)
+        If parts.Length > 2 Then
+            s.EntriesType = parts(2).Substring(0, 1).ToUpperInvariant
+            s.IsBerat = parts(2).Length > 1 AndAlso parts(2).ToUpperInvariant.EndsWith("B")
+        End If
+        If parts.Length > 3 Then s.PartNo = parts(3)
+        Return s
+    End Function
+
+    ' Writes one record of the book log into the company database's journalLog table.
+    Public Sub LogDocument(ByVal documentId As String, ByVal defterType As DefterType, ByVal defterStep As DefterSteps,
+                           ByVal messageType As MessageType, ByVal errorNumber As Integer, ByVal message As String)
+        Try
+            Dim h As New DALHelper(Dal)
+            h.Parameters("postingDate") = Now.ToOADate
+            h.Parameters("documentId") = documentId
+            h.Parameters("entriesType") = defterType.ToString
+            h.Parameters("defterStep") = CInt(defterStep)
+            h.Parameters("messageType") = CInt(messageType)
+            h.Parameters("errorNumber") = errorNumber
+            h.Parameters("message") = message
+            h.ExecuteNonQuery("INSERT INTO journalLog (postingDate,documentId,entriesType,defterStep,messageType,errorNumber,message) VALUES (@postingDate,@documentId,@entriesType,@defterStep,@messageType,@errorNumber,@message)")
+        Catch ex As Exception
+            Generics.WriteLog("LogDocument: " & ex.Message, Enums.LogType.Err)
+        End Try
+        Generics.WriteLog(defterType.ToString & " " & defterStep.ToString & " " & message, If(messageType = MessageType.Err, Enums.LogType.Err, Enums.LogType.Info))
+    End Sub
+
+#Region "Load"
+    ' The adapter fills DataSource ("Header", "Detail", relation "1") before calling this; the base
+    ' keeps it and records the entry-number range it holds.
+    Public Overridable Sub Load(Optional ByVal forceDetailLoad As Boolean = False)
+        If DataSource Is Nothing OrElse DataSource.Tables.Count < 2 Then Return
+        Dim header = DataSource.Tables(0)
+        If header.Columns.Contains("EntryNumberCounter") AndAlso header.Rows.Count > 0 Then
+            Document_Info.LineNumberCounterStart = CInt(header.Compute("MIN(EntryNumberCounter)", ""))
+            Document_Info.LineNumberCounterEnd = CInt(header.Compute("MAX(EntryNumberCounter)", ""))
+        End If
+        Dim detail = DataSource.Tables(1)
+        If detail.Columns.Contains("LineNumber") AndAlso detail.Rows.Count > 0 Then
+            Document_Info.LineNumberEnd = CDec(detail.Compute("MAX(LineNumber)", ""))
+        End If
+    End Sub
+
+    Public Overridable Sub LoadWithLineNumberCounter(ByVal first As Integer, ByVal last As Integer)
+        Load()
+    End Sub
+
+    Public MustOverride Function LoadVergiDetay() As DataTable
+
+    ' Fills the adapter's empty DataSource tables from an XBRL-GL book.
+    Public Overridable Sub DeSerialize(ByVal xbrlDocument As XmlDocument)
+        Throw New NotImplementedException()
+    End Sub
+#End Region
+
+#Region "Files, signature, berat (issues 11-14)"
+    Public Overridable Sub Serialize()
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Overridable Sub SerializeWithTimeStamp()
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Overridable Sub SerializeWithoutSignatureValue()
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Overridable Function SignEBook(ByVal dr As DataRow, ByVal checkSignature As Boolean, ByVal withTimeStamp As Boolean) As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function CertificateValidityPeriod(ByRef isValid As Boolean) As String
+        Throw New NotImplementedException()
+    End Function
+
+    ' The first sign server address of SignServerAddressesRows (column SValue), "" when none.
+    Public ReadOnly Property SignServerAddress As String
+        Get
+            If SignServerAddressesRows Is Nothing OrElse SignServerAddressesRows.Length = 0 Then Return ""
+            Return SignServerAddressesRows(0)("SValue").ToString
+        End Get
+    End Property
+
+    ' The file name of the book (its XBRL base URI).
+    Public ReadOnly Property BaseURI As String
+        Get
+            Return IO.Path.GetFileName(FileName)
+        End Get
+    End Property
+
+    ' The newest documentInformation row of the book's period, Nothing when none.
+    Public Function Get_LatestDocumentRow_ForPeriod() As DataRow
+        Dim h As New DALHelper(Dal)
+        h.Parameters("batchID") = Entity_Information.BatchID
+        h.Parameters("entriesType") = BookType.ToString
+        h.Parameters("periodCoveredStart") = Document_Info.PeriodCoveredStart.ToJulian
+        h.Parameters("periodCoveredEnd") = Document_Info.PeriodCoveredEnd.ToJulian
+        Dim dt = h.ExecuteDataTable("SELECT TOP 1 * FROM documentInformation WHERE ISNULL(batchID,'')=@batchID AND entriesType=@entriesType AND periodCoveredStart>=@periodCoveredStart AND periodCoveredEnd<=@periodCoveredEnd ORDER BY documentId DESC", "documentInformation")
+        Return If(dt.Rows.Count = 0, Nothing, dt.Rows(0))
+    End Function
+
+    Public Function MoveEBookFilesOnCloud(ByVal source As String, ByVal target As String, ByVal overwrite As Boolean) As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function MoveDefterRaporBeratiOnCloud(ByVal source As String, ByVal target As String, ByVal overwrite As Boolean) As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function DownloadEBookFilesFromCloud(ByVal beratFile As String) As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function LateSendEBookFilesToCloud(ByVal beratFile As String, ByVal withBerat As Boolean) As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function EDefterRaporBeratiGIBSorgulamasi() As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Overridable Sub SerializeBerat(ByVal useTimeStamp As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Overridable Sub SerializeDefterRaporBerat(ByVal useTimeStamp As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Function BeratiGonder() As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function BeratiIndir(ByVal saveToDb As Boolean) As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function EDefterRaporBeratiGonder() As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function BeratDurumSorgulaGIB(ByVal onlyQuery As Boolean, ByVal forceCalculation As Boolean) As BeratDurumGIB
+        Throw New NotImplementedException()
+    End Function
+
+    Public Function BeratDurumSorgulaGIBTEST(ByVal onlyQuery As Boolean, ByVal forceCalculation As Boolean) As BeratDurumGIB
+        Throw New NotImplementedException()
+    End Function
+
+    Public Sub DeleteBerat()
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Sub DeleteBerat_ForTrialBalance(ByVal year As Integer, ByVal month As Integer)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Overridable Sub Delete()
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Function CheckBookConsistency() As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Sub Archive(ByVal xmlDoc As XmlDocument, ByVal xsltDoc As XmlDocument, ByVal withTimeStamp As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+
+    Public Shared Function GetDocuments_InPeriod(ByVal batchID As String, ByVal year As Integer, ByVal month As Integer, ByVal steps As DefterSteps) As List(Of DefterDocument)
+        Throw New NotImplementedException()
+    End Function
+
+    Public Shared Function DeletionPeriodCheck(ByVal periodDate As Long, ByRef message As String, ByVal defterYuklemeSekli As Integer) As Boolean
+        Throw New NotImplementedException()
+    End Function
+
+    Public Shared Function GetDefterStepsEnumDescription(ByVal stp As DefterSteps) As String
+        Return stp.ToString
+    End Function
+#End Region
+
+End Class
