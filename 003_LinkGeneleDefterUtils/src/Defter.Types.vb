@@ -163,7 +163,7 @@ Partial Public MustInherit Class Defter
         ' How the books are uploaded (entityInformation.defterYuklemeTercihi).
         Public Enum DefterYuklemeTercihi
             Tamami = 0
-            GeciciVergiDonemleri = 1
+            GeciciVergiBazinda = 1
         End Enum
 
         Public DefterYuklemeSekli As DefterYuklemeTercihi
@@ -254,8 +254,8 @@ Partial Public MustInherit Class Defter
         Public EntriesType As String = ""
         Public EntriesComment As String = ""
         Public Creator As String = ""
-        Public PeriodCoveredStart As New glDate(0)
-        Public PeriodCoveredEnd As New glDate(0)
+        Public Property PeriodCoveredStart As New glDate(0)
+        Public Property PeriodCoveredEnd As New glDate(0)
         Public CreatedVia As DefterCreatedVia
         Public DivisionMethod As Enums.EBookDivisionMethod
         Public LineNumberCounterStart As Integer
@@ -349,6 +349,8 @@ Partial Public MustInherit Class Defter
         Public PaketKimligi As String = ""
         Public DurumKodu As Integer
         Public DurumAciklama As String = ""
+        ' The error code the answer stands for (DefterException.ErrorType), 0 when none.
+        Public DefterExceptions As Integer
     End Class
 
     Public Class DefterBilgi

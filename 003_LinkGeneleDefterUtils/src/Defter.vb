@@ -157,6 +157,7 @@ Partial Public MustInherit Class Defter
     ' The adapter fills DataSource ("Header", "Detail", relation "1") before calling this; the base
     ' keeps it and records the entry-number range it holds.
     Public Overridable Sub Load(Optional ByVal forceDetailLoad As Boolean = False)
+        LoadDocumentState()
         If DataSource Is Nothing OrElse DataSource.Tables.Count < 2 Then Return
         Dim header = DataSource.Tables(0)
         If header.Columns.Contains("EntryNumberCounter") AndAlso header.Rows.Count > 0 Then
@@ -167,6 +168,33 @@ Partial Public MustInherit Class Defter
         If detail.Columns.Contains("LineNumber") AndAlso detail.Rows.Count > 0 Then
             Document_Info.LineNumberEnd = CDec(detail.Compute("MAX(LineNumber)", ""))
         End If
+    End Sub
+
+    ' The stored state of the period's book (its newest documentInformation row): status, number,
+    ' how it was made, its files. With no row the book is Empty and keeps the caller's CreatedVia.
+    Protected Sub LoadDocumentState()
+        Dim row As DataRow = Nothing
+        Try
+            row = Get_LatestDocumentRow_ForPeriod()
+        Catch ex As Exception
+            Generics.WriteLog("documentInformation okunamadı: " & ex.Message, Enums.LogType.Err)
+        End Try
+        If row Is Nothing Then
+            _status = DefterStatus.Empty
+            Return
+        End If
+        Dim t = row.Table.Columns
+        If t.Contains("documentStatus") AndAlso IsNumeric(row("documentStatus")) Then _status = CInt(row("documentStatus"))
+        If t.Contains("documentId") AndAlso IsNumeric(row("documentId")) Then Document_Info.DocumentId = CInt(row("documentId"))
+        Dim u = If(t.Contains("uniqueID"), row("uniqueID").ToString, "")
+        If u.Length > 7 AndAlso IsNumeric(u.Substring(7)) Then Document_Info.UniqueID = CInt(u.Substring(7))
+        If t.Contains("createdVia") AndAlso IsNumeric(row("createdVia")) Then Document_Info.CreatedVia = CInt(row("createdVia"))
+        If t.Contains("divisionMethod") AndAlso IsNumeric(row("divisionMethod")) Then Document_Info.DivisionMethod = CInt(row("divisionMethod"))
+        If t.Contains("UUID") AndAlso row("UUID") IsNot DBNull.Value Then Guid.TryParse(row("UUID").ToString, Document_Info.ETTN)
+        If t.Contains("documentName") AndAlso row("documentName") IsNot DBNull.Value AndAlso row("documentName").ToString <> "" Then
+            _fileName = IO.Path.Combine(If(t.Contains("documentPath"), row("documentPath").ToString, ""), row("documentName").ToString)
+        End If
+        If t.Contains("beratName") AndAlso row("beratName") IsNot DBNull.Value Then _beratName = row("beratName").ToString
     End Sub
 
     Public Overridable Sub LoadWithLineNumberCounter(ByVal first As Integer, ByVal last As Integer)

@@ -73,6 +73,10 @@ Public Enum DefterExceptions
     E_FILE_NAME_INCONSISTENCY = DefterException.ErrorType.E_FILE_NAME_INCONSISTENCY
 End Enum
 
+Public Enum ExceptionType
+    InvalidEntityInformation = DefterException.ErrorType.EntityError
+End Enum
+
 Public Enum DefterErrorCode
     EntityError = DefterException.ErrorType.EntityError
 End Enum

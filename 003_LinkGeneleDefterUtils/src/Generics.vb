@@ -22,7 +22,7 @@ Public Module Generics
 
     Public ActiveDirectoryUserID As String = ""
     Public CryptedPassword As String = ""
-    Public ERPPadw_Crypted As String = ""
+    Public ERPPadw_Crypted As Security.SecureString
     Public MaxJournalRecordCountChecked As Boolean
     Public LogBatchID As String = ""
     Public Logger As log4net.ILog = log4net.LogManager.GetLogger("eDefter")
@@ -314,7 +314,7 @@ Public Module Generics
             h.Parameters("SSection") = "ERPUserMapping_Padw"
             h.Parameters("SEntry") = adUser
             h.ExecuteNonQuery("DELETE FROM SIN WHERE SSection=@SSection AND SEntry=@SEntry")
-            ERPPadw_Crypted = String.Empty
+            ERPPadw_Crypted = Nothing
             message = String.Empty
             Return True
         Catch ex As Exception
@@ -517,6 +517,10 @@ Public Module Generics
     ' True for periods from January 2019 on, which need the report berat (defter raporu).
     Public Function YevmiyeDonemi_201901_Ve_Sonrasi_Mi(ByVal year As Integer, ByVal month As Integer) As Boolean
         Return year > 2018
+    End Function
+
+    Public Function YevmiyeDonemi_201901_Ve_Sonrasi_Mi(ByVal periodStart As Defter.glDate) As Boolean
+        Return periodStart IsNot Nothing AndAlso YevmiyeDonemi_201901_Ve_Sonrasi_Mi(periodStart.Year, periodStart.Month)
     End Function
 
     Public Function GetMonthString(ByVal month As Integer) As String

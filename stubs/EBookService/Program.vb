@@ -32,6 +32,7 @@ Module Program
         Next
         Dim listener As New HttpListener()
         listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
+        listener.Prefixes.Add(String.Format("http://localhost:{0}/", port))
         listener.Start()
         Console.WriteLine("e-Defter service stand-in on http://127.0.0.1:{0}/, data in {1}", port, DataDir)
         While True

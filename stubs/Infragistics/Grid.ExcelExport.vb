@@ -117,11 +117,15 @@ Namespace Infragistics.Win.UltraWinGrid.ExcelExport
             If values.Count > 0 AndAlso r < maxRows Then
                 For Each sv In values
                     If sv.SummarySettings.Hidden Then Continue For
-                    Dim i = cols.IndexOf(sv.SummarySettings.SummaryPositionColumn)
+                    Dim ss = sv.SummarySettings
+                    Dim i = cols.IndexOf(If(ss.SummaryPosition = SummaryPosition.UseSummaryPositionColumn, ss.SummaryPositionColumn, ss.SourceColumn))
                     If i < 0 Then i = 0
                     Dim cell = worksheet.Rows(r).Cells(startColumn + i)
                     Dim v = sv.Value
-                    cell.Value = If(v IsNot Nothing AndAlso TypeOf v Is IConvertible AndAlso Not TypeOf v Is String, v, sv.SummaryText)
+                    ' A plain "{0}" or "{0:...}" format gives the number; any other format is written as its text.
+                    Dim df = If(ss.DisplayFormat, "{0}")
+                    Dim plain = df = "{0}" OrElse (df.StartsWith("{0:") AndAlso df.EndsWith("}") AndAlso df.IndexOf("}"c) = df.Length - 1)
+                    cell.Value = If(plain AndAlso v IsNot Nothing AndAlso TypeOf v Is IConvertible AndAlso Not TypeOf v Is String, v, sv.SummaryText)
                     cell.CellFormat.Font.Bold = ExcelDefaultableBoolean.True
                     Dim fmt = ExcelFormat(If(sv.SummarySettings.SourceColumn Is Nothing, Nothing, sv.SummarySettings.SourceColumn.Format))
                     If fmt IsNot Nothing AndAlso sv.SummarySettings.SummaryType <> SummaryType.Count Then cell.CellFormat.FormatString = fmt

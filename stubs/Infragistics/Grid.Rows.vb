@@ -592,6 +592,9 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Function Add(type As SummaryType, column As UltraGridColumn, position As SummaryPosition) As SummarySettings
             Return Add(Nothing, type, Nothing, column, position, column)
         End Function
+        Public Function Add(key As String, type As SummaryType, column As UltraGridColumn, position As SummaryPosition) As SummarySettings
+            Return Add(key, type, Nothing, column, position, column)
+        End Function
         Public Function Add(key As String, type As SummaryType, calculator As ICustomSummaryCalculator, column As UltraGridColumn, position As SummaryPosition, positionColumn As UltraGridColumn) As SummarySettings
             If key Is Nothing Then
                 key = If(column Is Nothing, "Summary", column.Key)

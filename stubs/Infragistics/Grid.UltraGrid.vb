@@ -14,6 +14,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Private WithEvents _view As New DataGridView()
         Private WithEvents _footer As New Panel()
         Private ReadOnly _filterRow As New Panel() With {.Dock = DockStyle.Top, .Height = 22, .Visible = False}
+        Private ReadOnly _caption As New Label() With {.Dock = DockStyle.Top, .Height = 20, .Visible = False, .TextAlign = ContentAlignment.MiddleCenter}
         Private ReadOnly _layout As UltraGridLayout
         Private _dataSource As Object
         Private _dataMember As String = ""
@@ -61,6 +62,7 @@ Namespace Infragistics.Win.UltraWinGrid
             Controls.Add(_view)
             Controls.Add(_footer)
             Controls.Add(_filterRow)
+            Controls.Add(_caption)
         End Sub
 
         ' --- public surface ---
@@ -325,7 +327,8 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Friend Sub SortBy(col As UltraGridColumn)
             If col.Band Is _rows.Band Then
-                ApplySort()
+                RebuildRows(False)
+                _summaryCache = Nothing
                 ScheduleSync()
             End If
         End Sub
@@ -397,6 +400,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 _view.Invalidate()
                 SyncFooter()
                 SyncFilterRow()
+                SyncCaption()
             Finally
                 _syncingColumns = False
             End Try
@@ -573,6 +577,25 @@ Namespace Infragistics.Win.UltraWinGrid
             If cell IsNot Nothing AndAlso cell.ToolTipText IsNot Nothing Then _view(e.ColumnIndex, e.RowIndex).ToolTipText = cell.ToolTipText
         End Sub
 
+        Private Sub View_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles _view.CellBeginEdit
+            Dim r = DisplayRow(e.RowIndex)
+            Dim c = ColumnOf(e.ColumnIndex)
+            If r IsNot Nothing AndAlso c IsNot Nothing AndAlso r.Cells(c).Activation <> Activation.AllowEdit Then e.Cancel = True
+        End Sub
+
+        ' The cell's (or its column's) cursor over the cell.
+        Private Sub View_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles _view.CellMouseEnter
+            Dim r = DisplayRow(e.RowIndex)
+            Dim c = ColumnOf(e.ColumnIndex)
+            Dim cur As Cursor = Nothing
+            If r IsNot Nothing AndAlso c IsNot Nothing Then
+                Dim cell = r.Cells.IfCreated(c)
+                If cell IsNot Nothing AndAlso cell.AppearanceIfSet IsNot Nothing Then cur = cell.AppearanceIfSet.Cursor
+                If cur Is Nothing Then cur = c.CellAppearance.Cursor
+            End If
+            _view.Cursor = If(cur, Cursors.Default)
+        End Sub
+
         ' A check box's click is a change of the cell at once.
         Private Sub View_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles _view.CurrentCellDirtyStateChanged
             If _view.IsCurrentCellDirty AndAlso TypeOf _view.CurrentCell Is DataGridViewCheckBoxCell Then _view.CommitEdit(DataGridViewDataErrorContexts.Commit)
@@ -630,6 +653,20 @@ Namespace Infragistics.Win.UltraWinGrid
         End Sub
 
         ' --- filter row: a text box over each shown column; rows whose text doesn't match are filtered out ---
+
+        ' The caption above the grid: the control's Text, shown when CaptionVisible asks for it.
+        Private Sub SyncCaption()
+            Dim cv = _layout.CaptionVisible
+            _caption.Visible = cv = DefaultableBoolean.True OrElse (cv = DefaultableBoolean.Default AndAlso Not String.IsNullOrEmpty(Text))
+            _caption.Text = Text
+            _caption.TextAlign = _layout.CaptionAppearance.GetContentAlignment(ContentAlignment.MiddleCenter)
+            _layout.CaptionAppearance.ApplyTo(_caption)
+        End Sub
+
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            MyBase.OnTextChanged(e)
+            SyncCaption()
+        End Sub
 
         Private Sub SyncFilterRow()
             Dim show = FilterRowOn()
@@ -818,7 +855,7 @@ Namespace Infragistics.Win.UltraWinGrid
             For Each kv In SummaryTexts()
                 Dim s = kv.Key
                 Dim rect As Rectangle
-                Dim col = If(s.SummaryPosition = SummaryPosition.UseSummaryPositionColumn, s.SummaryPositionColumn, Nothing)
+                Dim col = If(s.SummaryPosition = SummaryPosition.UseSummaryPositionColumn, s.SummaryPositionColumn, s.SourceColumn)
                 If col IsNot Nothing Then
                     Dim dc = _view.Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(x) x.Tag Is col)
                     If dc Is Nothing Then Continue For
@@ -831,6 +868,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 Dim flags = TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis
                 Dim h = s.Appearance.TextHAlign
                 If h = HAlign.Default AndAlso s.SummaryPosition = SummaryPosition.Right Then h = HAlign.Right
+                If h = HAlign.Default AndAlso s.SummaryPosition = SummaryPosition.Center Then h = HAlign.Center
                 If h = HAlign.Right Then flags = flags Or TextFormatFlags.Right
                 If h = HAlign.Center Then flags = flags Or TextFormatFlags.HorizontalCenter
                 Dim f = s.Appearance.FontData.Apply(Font)

@@ -168,7 +168,8 @@ Namespace Infragistics.Win.UltraWinGrid
             If lastPage AndAlso Grid.Rows.Band IsNot Nothing AndAlso Grid.Rows.Band.Summaries.Count > 0 AndAlso y + rowH <= b.Bottom - footerH Then
                 Dim texts = _cols.Select(Function(c) "").ToList()
                 For Each sv In Grid.Rows.SummaryValues
-                    Dim i = _cols.IndexOf(sv.SummarySettings.SummaryPositionColumn)
+                    Dim ss = sv.SummarySettings
+                    Dim i = _cols.IndexOf(If(ss.SummaryPosition = SummaryPosition.UseSummaryPositionColumn, ss.SummaryPositionColumn, ss.SourceColumn))
                     If i >= 0 Then texts(i) = sv.SummaryText
                 Next
                 drawRow(texts, bold)

@@ -659,7 +659,7 @@ Namespace Infragistics.Win.UltraWinToolbars
 
         ' Grows to the toolbars it holds.
         Friend Sub FitToStrips()
-            Dim strips = Controls.OfType(Of ToolStrip)().Where(Function(s) s.Visible).ToList()
+            Dim strips = Controls.OfType(Of ToolStrip)().Where(Function(s) Equals(s.Tag, True)).ToList()
             If Dock = DockStyle.Left OrElse Dock = DockStyle.Right Then
                 Width = strips.Sum(Function(s) s.Width)
             Else
@@ -794,7 +794,9 @@ Namespace Infragistics.Win.UltraWinToolbars
                     i.Dispose()
                 Next
                 FillItems(strip.Items, tb.Tools, wantMenu, 0)
-                strip.Visible = tb.Visible AndAlso strip.Items.Cast(Of ToolStripItem)().Any(Function(i) i.Available)
+                ' Tag keeps whether the strip shows, as Visible reads False until the form shows.
+                strip.Tag = tb.Visible AndAlso strip.Items.Cast(Of ToolStripItem)().Any(Function(i) i.Available)
+                strip.Visible = CBool(strip.Tag)
                 strip.ResumeLayout()
                 If strip.Parent IsNot area Then area.Controls.Add(strip)
                 strip.BringToFront()

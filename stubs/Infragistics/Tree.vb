@@ -335,14 +335,6 @@ Namespace Infragistics.Win.UltraWinTree
         End Function
     End Class
 
-    Public Class NodeEventArgs
-        Inherits EventArgs
-        Public Sub New(node As UltraTreeNode)
-            Me.Node = node
-        End Sub
-        Public ReadOnly Property Node As UltraTreeNode
-    End Class
-
     Public Class SelectEventArgs
         Inherits EventArgs
         Public Sub New(newSelections As List(Of UltraTreeNode))
@@ -351,7 +343,6 @@ Namespace Infragistics.Win.UltraWinTree
         Public ReadOnly Property NewSelections As List(Of UltraTreeNode)
     End Class
 
-    Public Delegate Sub NodeEventHandler(sender As Object, e As NodeEventArgs)
     Public Delegate Sub AfterNodeSelectEventHandler(sender As Object, e As SelectEventArgs)
 
     Public Class UltraTree
@@ -362,7 +353,8 @@ Namespace Infragistics.Win.UltraWinTree
         Private ReadOnly _imageKeys As New Dictionary(Of Image, String)
         Private _images As ImageList
 
-        Public Event NodeDoubleClick As NodeEventHandler
+        ' Raised with the node double-clicked.
+        Public Event NodeDoubleClick(sender As Object, ActiveNode As UltraTreeNode)
         Public Shadows Event AfterSelect As AfterNodeSelectEventHandler
 
         Public Sub New()
@@ -475,7 +467,7 @@ Namespace Infragistics.Win.UltraWinTree
         Protected Overrides Sub OnNodeMouseDoubleClick(e As TreeNodeMouseClickEventArgs)
             MyBase.OnNodeMouseDoubleClick(e)
             Dim n = TryCast(e.Node, UltraTreeNode)
-            If n IsNot Nothing Then RaiseEvent NodeDoubleClick(Me, New NodeEventArgs(n))
+            If n IsNot Nothing Then RaiseEvent NodeDoubleClick(Me, n)
         End Sub
 
         Protected Overrides Sub OnAfterSelect(e As TreeViewEventArgs)

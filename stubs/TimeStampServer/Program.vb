@@ -57,6 +57,7 @@ Module Program
 
         Dim listener As New HttpListener()
         listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
+        listener.Prefixes.Add(String.Format("http://localhost:{0}/", port))
         listener.Start()
         Console.WriteLine("time-stamp server stand-in on http://127.0.0.1:{0}/, certificate {1}", port, Path.Combine(DataDir, "tsa-cert.pem"))
         While True

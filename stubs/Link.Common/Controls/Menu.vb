@@ -125,7 +125,6 @@ Namespace Link.Common.Controls
             All = 1
         End Enum
 
-        Public Shadows Event NodeDoubleClick(ByVal sender As Object, ByVal ActiveNode As UltraTreeNode)
 
         Public Property MenuName As String
         Public Property LoadMode As MenuLoadMode
@@ -134,10 +133,6 @@ Namespace Link.Common.Controls
         Public Property HierarchicalCheck As Boolean
         Public Property LoadReleations As Boolean
         Public Property MultiCheck As Boolean
-
-        Public Sub New()
-            AddHandler MyBase.NodeDoubleClick, Sub(s, e) RaiseEvent NodeDoubleClick(Me, e.Node)
-        End Sub
 
         Public Sub RePopulate(ByVal manager As UltraToolbarsManager)
             Nodes.Clear()

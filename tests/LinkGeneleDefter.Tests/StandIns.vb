@@ -1,0 +1,55 @@
+Imports System.IO
+Imports System.Net.Sockets
+Imports Xunit
+
+' Starts the stand-ins the program's code talks to, once for all tests: the SQL Server stand-in
+' with a freshly seeded data folder on the port of the program's App.config, and the test card
+' (a PKCS#12 file whose VKN is the first seeded company's).
+Public Class StandIns
+    Implements IDisposable
+
+    Public Const Port As Integer = 14330
+    Public Const Vkn As String = "1234567890"
+    Public Const Pin As String = "1234"
+    Public ReadOnly Root As String
+    Public ReadOnly Work As String
+    Private ReadOnly _sql As Process
+
+    Public Sub New()
+        Root = AppDomain.CurrentDomain.BaseDirectory
+        While Not File.Exists(Path.Combine(Root, "LinkGeneleDefter.slnx"))
+            Root = Path.GetDirectoryName(Root.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Work = Path.Combine(Path.GetTempPath(), "edefter-tests-" & Process.GetCurrentProcess().Id)
+        Directory.CreateDirectory(Work)
+        Dim exe = Path.Combine(Root, "stubs", "SqlServer", "bin", "Debug", "SqlServer.exe")
+        _sql = Process.Start(New ProcessStartInfo("mono", $"""{exe}"" --port {Port} --data ""{Path.Combine(Work, "sql")}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim until = Now.AddSeconds(60)
+        Do
+            Try
+                Using c As New TcpClient("127.0.0.1", Port)
+                End Using
+                Exit Do
+            Catch ex As SocketException
+                If Now > until OrElse _sql.HasExited Then Throw New InvalidOperationException("SQL Server stand-in did not start", ex)
+                Threading.Thread.Sleep(300)
+            End Try
+        Loop
+        Dim card = Path.Combine(Work, "SmartCard.pfx")
+        Link.Genel.Signature.SignatureHelper.MakeTestCard(card, Vkn, Pin)
+        Environment.SetEnvironmentVariable("EDEFTER_CARD_PFX", card)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not _sql.HasExited Then _sql.Kill()
+        Try
+            Directory.Delete(Work, True)
+        Catch
+        End Try
+    End Sub
+End Class
+
+<CollectionDefinition("StandIns")>
+Public Class StandInsCollection
+    Implements ICollectionFixture(Of StandIns)
+End Class
