@@ -211,7 +211,7 @@ Partial Public Class frmDefterWorkFlow
         Generics.JournalObject.Entity_Information.Load(entityInfoRow)
         Generics.LedgerObject.Entity_Information.Load(entityInfoRow)
 
-        dtb = GetDocumentInfoData(Generics.JournalObject.Entity_Information.BatchID, Defter.DefterType.Yevmiye.ToString(), Defter.DefterStatus.CRProcessing, Defter.DefterStatus.ConversionCompleted)
+        dtb = GetDocumentInfoData(Generics.JournalObject.Entity_Information.BatchID, Defter.DefterType.Yevmiye.ToString(), {Defter.DefterStatus.CRProcessing, Defter.DefterStatus.ConversionCompleted})
 
 
         For Each row In dtb.Rows
@@ -233,7 +233,7 @@ Partial Public Class frmDefterWorkFlow
             End If
         Next
 
-        dtb = GetDocumentInfoData(Generics.LedgerObject.Entity_Information.BatchID, Defter.DefterType.Kebir.ToString(), Defter.DefterStatus.CRProcessing, Defter.DefterStatus.ConversionCompleted)
+        dtb = GetDocumentInfoData(Generics.LedgerObject.Entity_Information.BatchID, Defter.DefterType.Kebir.ToString(), {Defter.DefterStatus.CRProcessing, Defter.DefterStatus.ConversionCompleted})
 
         For Each row In dtb.Rows
             Generics.LedgerObject.Document_Info.PeriodCoveredStart = New Defter.glDate(CType(row("periodCoveredStart"), Long))

@@ -6,7 +6,7 @@ Partial Public Class frmDefterWorkFlow
 
 #Region "Fields and Properties"
 
-    Private _signController As New Signature.SignController
+    Private _signController As New SignController
 
     Private Property _RunSilent As Boolean
 

@@ -309,7 +309,7 @@ Partial Public Class frmDefterWorkFlow
         fillResult = True
 
         'Asıl Yevmiye Defteri beratlarının oluşturulduğu bölüm başlar
-        documentsTable = GetDocumentInfoData(JournalObject.Entity_Information.BatchID, Defter.DefterType.Journal.ToString, Defter.DefterStatus.Signed)
+        documentsTable = GetDocumentInfoData(JournalObject.Entity_Information.BatchID, Defter.DefterType.Journal.ToString, {Defter.DefterStatus.Signed})
         ' This counts documents in Signed status for the batch. The count is later used to decide
         ' whether the envelope-count check below applies.
         iUnsignedJournal = documentsTable.Rows.Count
@@ -354,7 +354,7 @@ Partial Public Class frmDefterWorkFlow
 
         'Asıl Kebir Defteri beratlarının oluşturulduğu bölüm başlar
 
-        documentsTable = GetDocumentInfoData(JournalObject.Entity_Information.BatchID, Defter.DefterType.Ledger.ToString, Defter.DefterStatus.Signed)
+        documentsTable = GetDocumentInfoData(JournalObject.Entity_Information.BatchID, Defter.DefterType.Ledger.ToString, {Defter.DefterStatus.Signed})
         ' The ledger rows are read with the journal's BatchID, so both books are taken from the
         ' same batch.
         iUnsignedLedger = documentsTable.Rows.Count
@@ -394,9 +394,9 @@ Partial Public Class frmDefterWorkFlow
             ' this run. In that case envelopes must already exist, and in equal numbers for both
             ' books. For example, 12 journal and 11 ledger envelopes stop the run before the
             ' report envelope is created.
-            documentsTable = GetDocumentInfoData(JournalObject.Entity_Information.BatchID, Defter.DefterType.Journal.ToString, Defter.DefterStatus.BeratCreated)
+            documentsTable = GetDocumentInfoData(JournalObject.Entity_Information.BatchID, Defter.DefterType.Journal.ToString, {Defter.DefterStatus.BeratCreated})
             iCreationFinishedJournal = documentsTable.Rows.Count
-            documentsTable = GetDocumentInfoData(JournalObject.Entity_Information.BatchID, Defter.DefterType.Ledger.ToString, Defter.DefterStatus.BeratCreated)
+            documentsTable = GetDocumentInfoData(JournalObject.Entity_Information.BatchID, Defter.DefterType.Ledger.ToString, {Defter.DefterStatus.BeratCreated})
             iCreationFinishedLedger = documentsTable.Rows.Count
 
             If iCreationFinishedJournal = 0 AndAlso iCreationFinishedLedger = 0 Then

@@ -82,6 +82,8 @@ Partial Public Class frmDefterWorkFlow
 
     Private _lastActivityStep As DefterSteps
 
+#If False Then ' second copy, out of the build: the member is built once from the other part of the class
     Private _RunSilent As Boolean
 
+#End If
 End Class

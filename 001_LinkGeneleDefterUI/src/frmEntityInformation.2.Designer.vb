@@ -1,6 +1,7 @@
 Partial Class frmEntityInformation
     Inherits System.Windows.Forms.Form
 
+    Private components As System.ComponentModel.IContainer
     Friend WithEvents UltraGroupBox1 As Link.Common.Controls.WinContainers.WinGroupBox
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents toolStripMain As System.Windows.Forms.ToolStrip

@@ -126,12 +126,12 @@ Partial Public Class frmMain
     Private Sub LoadOperations()
         LinkInitialize()
         AppImages.SetResource("Link.Genel.eDefter.UI.Resources", GetType(frmMain).Assembly)
-        Link.Common.Controls.Dialogs.Generics.WorkMode = myWorkMode
-        SysPath("AppPath") = ActivePath
+        Link.Common.Controls.Dialogs.Generics.WorkMode = CommonDefinitions.myWorkMode
+        SysPath("AppPath") = CommonDefinitions.ActivePath
         DbProvider = "System.Data.SqlClient"
         Link.Common.Security.Generics.RuleProvider = Microsoft.Practices.EnterpriseLibrary.Security.AuthorizationFactory.GetAuthorizationProvider("DBRuleProvider")
         VirtualMode = True
-        SysPath("Menu") = MenuPath
+        SysPath("Menu") = CommonDefinitions.MenuPath
         Link.Common.Controls.UI.LoadXML(SysPath("Menu"))
         Link.Common.Res.UI.SetControlsLang()
         ' This file is deleted on every load, so it never carries over between runs.

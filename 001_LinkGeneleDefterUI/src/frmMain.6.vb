@@ -10,6 +10,7 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
 #Region "Code for Defter Arsiv Change"
+#If False Then ' second copy, out of the build: the member is built once from the other part of the class
 
 
     ''' <summary>
@@ -25,6 +26,7 @@ Partial Public Class frmMain
         Public Property NewFoldersToBeClearedIfFailure As List(Of String)
 
     End Class
+#End If
 
     Public Function ChangeExistingDefterArsiv(activeDAL As DAL) As ChangeExistingDefterArsivResult
 

@@ -963,6 +963,7 @@ Public Class YnsJournal
                         " "
 
         End If
+        Dim whereQry As String = qry
 
         ' One header row per (date, MaddeNo, FisTipi, FisNo), with debit and credit summed
         ' separately. EnteredBy uses the type 98 name for GirenKodu and falls back to the code
@@ -976,7 +977,7 @@ Public Class YnsJournal
         ' The detail rows use the same filter and leading sort as the header. The main account is
         ' joined on the first 3 chars of the sub-account code, and EvrakTarihi 0 becomes a NULL
         ' DocumentDate.
-        qry = "SELECT ISNULL(MHS004_YevmiyeSiraNo,0) AS LineNumber,ISNULL(MHS004_MaddeNo,0) AS LineNumberCounter,MHS002_AnaHesapKodu AS AccountMainID,MHS003_AltHesapKodu AS AccountSubID,MHS002_AnaHesapAdi AS AccountMainDescription,MHS003_AltHesapAdi AS AccountSubDescription,MHS004_Tutar AS amount,(CASE WHEN MHS004_BorcAlacak=0 THEN 'D' ELSE 'C' END) AS DebitCreditCode,MHS004_IslemTarihi AS Tarih,CONVERT(DATETIME,MHS004_IslemTarihi-2) AS PostingDate,MHS004_EvrakTipi AS EvrakTip,ISNULL(CONVERT(INT,MHS004_YevmiyeEvrakTip),-1) AS DocumentType,ISNULL(MHS004_EvrakTipAciklama,'') AS DocumentTypeDescription, ISNULL(MHS004_EvrakNo,'') AS DocumentNumber,MHS004_FisTipi AS FisTip,ISNULL(MHS004_EvrakTarihi,0) AS EvrakTarih,(CASE MHS004_EvrakTarihi WHEN 0 THEN NULL ELSE CONVERT(DATETIME,MHS004_EvrakTarihi-2) END) AS DocumentDate,MHS004_FisNo AS DocumentReference,MHS004_Aciklama AS DetailComment,ISNULL(MHS004_OdemeTipi,'') AS PaymentMethod FROM MHS004 LEFT JOIN MHS003 ON MHS004_AltHesapKodu=MHS003_AltHesapKodu LEFT JOIN MHS002 ON LEFT(MHS004_AltHesapKodu,3)=MHS002_AnaHesapKodu WHERE " + qry + " ORDER BY MHS004_IslemTarihi,MHS004_MaddeNo,MHS004_FisTipi,MHS004_FisNo,MHS004_BorcAlacak,MHS004_SiraNo,MHS004_YevmiyeSiraNo"
+        qry = "SELECT ISNULL(MHS004_YevmiyeSiraNo,0) AS LineNumber,ISNULL(MHS004_MaddeNo,0) AS LineNumberCounter,MHS002_AnaHesapKodu AS AccountMainID,MHS003_AltHesapKodu AS AccountSubID,MHS002_AnaHesapAdi AS AccountMainDescription,MHS003_AltHesapAdi AS AccountSubDescription,MHS004_Tutar AS amount,(CASE WHEN MHS004_BorcAlacak=0 THEN 'D' ELSE 'C' END) AS DebitCreditCode,MHS004_IslemTarihi AS Tarih,CONVERT(DATETIME,MHS004_IslemTarihi-2) AS PostingDate,MHS004_EvrakTipi AS EvrakTip,ISNULL(CONVERT(INT,MHS004_YevmiyeEvrakTip),-1) AS DocumentType,ISNULL(MHS004_EvrakTipAciklama,'') AS DocumentTypeDescription, ISNULL(MHS004_EvrakNo,'') AS DocumentNumber,MHS004_FisTipi AS FisTip,ISNULL(MHS004_EvrakTarihi,0) AS EvrakTarih,(CASE MHS004_EvrakTarihi WHEN 0 THEN NULL ELSE CONVERT(DATETIME,MHS004_EvrakTarihi-2) END) AS DocumentDate,MHS004_FisNo AS DocumentReference,MHS004_Aciklama AS DetailComment,ISNULL(MHS004_OdemeTipi,'') AS PaymentMethod FROM MHS004 LEFT JOIN MHS003 ON MHS004_AltHesapKodu=MHS003_AltHesapKodu LEFT JOIN MHS002 ON LEFT(MHS004_AltHesapKodu,3)=MHS002_AnaHesapKodu WHERE " + whereQry + " ORDER BY MHS004_IslemTarihi,MHS004_MaddeNo,MHS004_FisTipi,MHS004_FisNo,MHS004_BorcAlacak,MHS004_SiraNo,MHS004_YevmiyeSiraNo"
 
         tempDetailTable = Me.Dal.GetDataTable(qry, "Detail", OpenTableOptions.AllData)
 

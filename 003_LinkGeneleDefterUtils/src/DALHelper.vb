@@ -25,11 +25,6 @@ Public Class DALHelper
             _items.Clear()
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _items.Count
-            End Get
-        End Property
 
         Friend ReadOnly Property Items As Dictionary(Of String, Object)
             Get

@@ -297,31 +297,6 @@ Partial Public MustInherit Class Defter
             If String.IsNullOrEmpty(batchDescription) Then Return organizationDescription
             Return organizationDescription & " - " & batchDescription
         End Function
-
-        Public Sub Load(ByVal dr As DataRow)
-            If dr Is Nothing Then Return
-            Dim t = dr.Table.Columns
-            If t.Contains("documentId") AndAlso IsNumeric(dr("documentId")) Then DocumentId = CInt(dr("documentId"))
-            If t.Contains("uniqueID") AndAlso dr("uniqueID") IsNot DBNull.Value Then
-                Dim u = dr("uniqueID").ToString
-                If u.Length > 7 AndAlso IsNumeric(u.Substring(7)) Then
-                    Prefix = u.Substring(0, 3)
-                    UniqueID = CInt(u.Substring(7))
-                ElseIf IsNumeric(u) Then
-                    UniqueID = CInt(u)
-                End If
-            End If
-            If t.Contains("entriesType") Then EntriesType = dr("entriesType").ToString
-            If t.Contains("entriesComment") Then EntriesComment = dr("entriesComment").ToString
-            If t.Contains("creator") Then Creator = dr("creator").ToString
-            If t.Contains("periodCoveredStart") AndAlso IsNumeric(dr("periodCoveredStart")) Then PeriodCoveredStart = New glDate(CLng(dr("periodCoveredStart")))
-            If t.Contains("periodCoveredEnd") AndAlso IsNumeric(dr("periodCoveredEnd")) Then PeriodCoveredEnd = New glDate(CLng(dr("periodCoveredEnd")))
-            If t.Contains("createdVia") AndAlso IsNumeric(dr("createdVia")) Then CreatedVia = CInt(dr("createdVia"))
-            If t.Contains("divisionMethod") AndAlso IsNumeric(dr("divisionMethod")) Then DivisionMethod = CInt(dr("divisionMethod"))
-            If t.Contains("lastJournalLineNumber") AndAlso IsNumeric(dr("lastJournalLineNumber")) Then LineNumberEnd = CDec(dr("lastJournalLineNumber"))
-            If t.Contains("lastJournalLineNumberCounter") AndAlso IsNumeric(dr("lastJournalLineNumberCounter")) Then LineNumberCounterEnd = CInt(dr("lastJournalLineNumberCounter"))
-            If t.Contains("UUID") AndAlso dr("UUID") IsNot DBNull.Value Then Guid.TryParse(dr("UUID").ToString, ETTN)
-        End Sub
     End Class
 
     ' Parts of a book file name (e.g. 1234567890-202401-Y-000001.zip): VKN, period, type (Y/K), part.
@@ -353,12 +328,8 @@ Partial Public MustInherit Class Defter
         Public DefterExceptions As Integer
     End Class
 
+    ' A book of a period (named by the workflow's imports).
     Public Class DefterBilgi
-        Public Yil As Integer
-        Public Ay As Integer
-        Public EntriesType As String = ""
-        Public UniqueID As String = ""
-        Public Status As DefterStatus
     End Class
 
     Public Delegate Function SmartCardPinDelegate() As String

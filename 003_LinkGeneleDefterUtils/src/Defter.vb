@@ -12,9 +12,10 @@ Partial Public MustInherit Class Defter
 
     ' Set for a Reader profile: nothing may be changed.
     Public Shared RunReadOnly As Boolean
-    ' Raw SQL list of the main accounts the tax detail (vergi detayı) is restricted to, e.g. '191','391'.
-    Public Shared VergiDetayi_AccountMainID_SQL As String = ""
-    Public Shared VergiDetayi_AccountMainIDs As New List(Of String)
+    ' The main accounts of the tax detail (vergi detayı): the VAT accounts of the uniform chart,
+    ' and the same as a raw SQL list for the adapter's IN (...).
+    Public Shared VergiDetayi_AccountMainIDs As New List(Of String) From {"190", "191", "360", "391"}
+    Public Shared VergiDetayi_AccountMainID_SQL As String = "'" & String.Join("','", VergiDetayi_AccountMainIDs) & "'"
 
     Public Entity_Information As New EntityInformation
     Public Document_Info As New DocumentInfo
@@ -75,7 +76,27 @@ Partial Public MustInherit Class Defter
 
     Public ReadOnly Property StatusText As String
         Get
-            Return _status.ToString
+            Select Case CInt(_status)
+                Case 0 : Return "Boş"
+                Case 1 : Return "Oluşturuluyor"
+                Case 2 : Return "Onaylandı"
+                Case 3 : Return "Kısmen onaylandı"
+                Case 4 : Return "İmzalandı"
+                Case 5 : Return "Berat oluşturuldu"
+                Case 6 : Return "GİB'e gönderildi"
+                Case 7 : Return "Berat dosyası yüklenmemiş"
+                Case 8 : Return "GİB onayladı"
+                Case 9 : Return "Arşivlendi"
+                Case 10 : Return "Kapandı"
+                Case 11 : Return "Silindi"
+                Case 12 : Return "İptal edildi"
+                Case 13 : Return "Reddedildi"
+                Case 14 : Return "Hatalı"
+                Case 15 : Return "Süre doldu"
+                Case 17 : Return "Gönderime hazır"
+                Case 18 : Return "Berat indirildi"
+                Case Else : Return _status.ToString
+            End Select
         End Get
     End Property
 
@@ -332,8 +353,19 @@ Partial Public MustInherit Class Defter
         Throw New NotImplementedException()
     End Function
 
+    ' The caption of a workflow panel stage; "" for the other steps.
     Public Shared Function GetDefterStepsEnumDescription(ByVal stp As DefterSteps) As String
-        Return stp.ToString
+        Select Case stp
+            Case DefterSteps.Defter_Hazirligi : Return "Defter Hazırlığı"
+            Case DefterSteps.Bildirim_Alindi : Return "Bildirim Alındı"
+            Case DefterSteps.Defter_Olustur : Return "Defter Oluştur"
+            Case DefterSteps.Defter_Onay_Bekliyor : Return "Defter Onay Bekliyor"
+            Case DefterSteps.Defter_Onaylandi : Return "Defter Onaylandı"
+            Case DefterSteps.Defter_Imzalandi : Return "Defter İmzalandı"
+            Case DefterSteps.Istirak_Etmedi : Return "İştirak Etmedi"
+            Case DefterSteps.Defter_Iletildi : Return "Defter İletildi"
+            Case Else : Return ""
+        End Select
     End Function
 #End Region
 

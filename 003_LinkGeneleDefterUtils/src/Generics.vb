@@ -4,7 +4,9 @@ Imports Ionic.Zip
 Imports Link.Common.Data
 
 ' The program's shared state: the book objects the factory made, the database connections and
-' their helpers, the log, the settings kept in the master database's SIN table (section General).
+' their helpers, the log, the settings kept in the SIN tables (section General): the company
+' database's (carried to the next year with GeneralDefinitionDataFromPreviousPeriod), and the master's
+' for those read before a company is chosen.
 Public Module Generics
 
     Public JournalObject As Journal
@@ -18,7 +20,6 @@ Public Module Generics
     Public DefterCreatedWithTimeStamp As Boolean
     Public BeratCreatedWithTimeStamp As Boolean
     Public CheckValidateSignature As Boolean = True
-    Public UserNameVersusPrincipalDictionary As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
     Public ActiveDirectoryUserID As String = ""
     Public CryptedPassword As String = ""
@@ -82,7 +83,7 @@ Public Module Generics
     ' Sets up the log (log4net from the exe's config, else a rolling file beside it).
     Public Sub InitializeApplication()
         If Not log4net.LogManager.GetRepository.Configured Then
-            log4net.Config.XmlConfigurator.Configure()
+            If Configuration.ConfigurationManager.GetSection("log4net") IsNot Nothing Then log4net.Config.XmlConfigurator.Configure()
             If Not log4net.LogManager.GetRepository.Configured Then
                 Dim appender As New log4net.Appender.RollingFileAppender With {
                     .File = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Logs", "eDefter.log"),
@@ -103,10 +104,10 @@ Public Module Generics
         End Select
     End Sub
 
-#Region "Settings (master SIN, section General)"
-    Private Function GetSetting(ByVal entry As String, ByVal defaultValue As String) As String
+#Region "Settings (SIN, section General)"
+    Private Function GetSetting(ByVal entry As String, ByVal defaultValue As String, Optional ByVal inMaster As Boolean = False) As String
         Try
-            Dim h As New DALHelper(MasterDal)
+            Dim h As New DALHelper(If(inMaster, MasterDal, MuhasebeDal))
             h.Parameters("SSection") = "General"
             h.Parameters("SEntry") = entry
             Dim v = h.ExecuteScalar("SELECT SValue FROM SIN WHERE SSection=@SSection AND SEntry=@SEntry")
@@ -118,8 +119,8 @@ Public Module Generics
         End Try
     End Function
 
-    Private Sub SetSetting(ByVal entry As String, ByVal value As String)
-        Dim h As New DALHelper(MasterDal)
+    Private Sub SetSetting(ByVal entry As String, ByVal value As String, Optional ByVal inMaster As Boolean = False)
+        Dim h As New DALHelper(If(inMaster, MasterDal, MuhasebeDal))
         h.Parameters("SSection") = "General"
         h.Parameters("SEntry") = entry
         h.Parameters("SValue") = value
@@ -128,13 +129,13 @@ Public Module Generics
         End If
     End Sub
 
-    Private Function GetFlag(ByVal entry As String) As Boolean
-        Dim v = GetSetting(entry, "0")
+    Private Function GetFlag(ByVal entry As String, Optional ByVal inMaster As Boolean = False) As Boolean
+        Dim v = GetSetting(entry, "0", inMaster)
         Return v = "1" OrElse String.Compare(v, "True", True) = 0
     End Function
 
-    Private Sub SetFlag(ByVal entry As String, ByVal value As Boolean)
-        SetSetting(entry, If(value, "1", "0"))
+    Private Sub SetFlag(ByVal entry As String, ByVal value As Boolean, Optional ByVal inMaster As Boolean = False)
+        SetSetting(entry, If(value, "1", "0"), inMaster)
     End Sub
 
     ' Largest number of lines a journal part may hold.
@@ -205,10 +206,10 @@ Public Module Generics
 
     Public Property UseActiveDirectoryAuthentication As Boolean
         Get
-            Return GetFlag("UseActiveDirectoryAuthentication")
+            Return GetFlag("UseActiveDirectoryAuthentication", True)
         End Get
         Set(value As Boolean)
-            SetFlag("UseActiveDirectoryAuthentication", value)
+            SetFlag("UseActiveDirectoryAuthentication", value, True)
         End Set
     End Property
 
@@ -233,10 +234,10 @@ Public Module Generics
 
     Public Property SCardReinitializeOnBoot As Boolean
         Get
-            Return GetFlag("SCardReinitializeOnBoot")
+            Return GetFlag("SCardReinitializeOnBoot", True)
         End Get
         Set(value As Boolean)
-            SetFlag("SCardReinitializeOnBoot", value)
+            SetFlag("SCardReinitializeOnBoot", value, True)
         End Set
     End Property
 
@@ -368,6 +369,33 @@ Public Module Generics
         Get
             Return Link.Common.Utils.Generics.DetailDbName
         End Get
+    End Property
+
+    Public Enum ConnectionStringSectionType
+        DbName = Link.Common.Utils.Generics.ConnectionStringSectionType.DbName
+        Password = Link.Common.Utils.Generics.ConnectionStringSectionType.Password
+    End Enum
+
+    Public Sub ChangeConnectionStringSetting(ByVal name As String, ByVal section As ConnectionStringSectionType, ByVal value As String, ByVal saveToFile As Boolean)
+        Link.Common.Utils.Generics.ChangeConnectionStringSetting(name, CType(section, Link.Common.Utils.Generics.ConnectionStringSectionType), value, saveToFile)
+    End Sub
+
+    Public Property DbProvider As String
+        Get
+            Return Link.Common.Utils.Generics.DbProvider
+        End Get
+        Set(value As String)
+            Link.Common.Utils.Generics.DbProvider = value
+        End Set
+    End Property
+
+    Public Property VirtualMode As Boolean
+        Get
+            Return Link.Common.Utils.Generics.VirtualMode
+        End Get
+        Set(value As Boolean)
+            Link.Common.Utils.Generics.VirtualMode = value
+        End Set
     End Property
 
     Public ReadOnly Property SysPath As Dictionary(Of String, String)

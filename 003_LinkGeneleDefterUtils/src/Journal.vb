@@ -56,7 +56,25 @@ Public MustInherit Class Journal
             _trialBalance = value
         End Set
     End Property
-    Public MuhasebeDataBaseForArchiveChange As New Dictionary(Of Integer, DAL)
+    Private _archiveChangeDals As Dictionary(Of Integer, DAL)
+
+    ' The company databases of this taxpayer whose archive folders move together, keyed 1..n in
+    ' the adapter's list order; Nothing where a database cannot be used. Made on first use.
+    Public ReadOnly Property MuhasebeDataBaseForArchiveChange As Dictionary(Of Integer, DAL)
+        Get
+            If _archiveChangeDals Is Nothing Then
+                Dim d As New Dictionary(Of Integer, DAL)
+                Dim list = GetMuhasebeDataBaseListForArchiveChange()
+                If list IsNot Nothing Then
+                    For i = 0 To list.Rows.Count - 1
+                        d(i + 1) = Check_MuhasebeDataBaseForArchiveChange(list.Rows(i))
+                    Next
+                End If
+                _archiveChangeDals = d
+            End If
+            Return _archiveChangeDals
+        End Get
+    End Property
 
     Public Sub New()
         Document_Info.Prefix = "YEV"
@@ -145,6 +163,14 @@ Public MustInherit Class Journal
         MarkDetail(detail, GetVoucherBalanceControlData(), JournalValidation.BakiyeTutarsiz)
         MarkDetail(detail, GetPaymentMethodControlData(), JournalValidation.DigerValidayonHatasi)
         MarkDetail(detail, GetMultipleDocumentTypeControlData(), JournalValidation.DigerValidayonHatasi)
+        ' Every line needs its accounts, amount and side.
+        For Each r As DataRow In detail.Rows
+            Dim flags As JournalValidation = JournalValidation.None
+            If Blank(r, "AccountMainID") Then flags = flags Or JournalValidation.NoMainAccountForSubAccount
+            If Blank(r, "AccountSubID") Then flags = flags Or JournalValidation.AccountWithoutSubAccount
+            If Blank(r, "amount") OrElse Blank(r, "DebitCreditCode") Then flags = flags Or JournalValidation.RequiredFieldsMissing
+            If flags <> JournalValidation.None Then r("validation") = CInt(r("validation")) Or flags
+        Next
         ' Given line numbers run on without a gap.
         Dim prev As Decimal = 0
         For Each r As DataRow In detail.Rows
@@ -154,6 +180,10 @@ Public MustInherit Class Journal
             prev = ln
         Next
         Return header.Select("validation>0").Length = 0 AndAlso detail.Select("validation>0").Length = 0
+    End Function
+
+    Private Shared Function Blank(ByVal r As DataRow, ByVal col As String) As Boolean
+        Return r.Table.Columns.Contains(col) AndAlso (r(col) Is DBNull.Value OrElse r(col).ToString.Trim = "")
     End Function
 
     Private Shared Function Dec(ByVal r As DataRow, ByVal col As String) As Decimal
@@ -176,8 +206,12 @@ Public MustInherit Class Journal
     End Sub
 
     ' Sets the period to work on: the month after the last approved one (the first of the fiscal
-    ' year before any). Throws when the fiscal year has no period left (34) or it has not begun (33).
+    ' year before any). Throws when the company data is missing (7), the fiscal year has no period
+    ' left (34) or the period has not begun (33).
     Public Sub ValidateJournalPeriod()
+        If Entity_Information.FiscalYearStart.ToJulian = 0 Then
+            Throw New DefterException(DefterException.ErrorType.EntityError, "İşletme bilgileri (mali yıl başlangıcı) tanımlanmamış, yevmiye dönemi belirlenemiyor!")
+        End If
         Dim lastEnd = Entity_Information.LastJournalPeriodEnd.ToJulian
         If lastEnd = 0 Then lastEnd = Entity_Information.FiscalYearStart.ToJulian - 1
         If Entity_Information.FiscalYearEnd.ToJulian > 0 AndAlso lastEnd >= Entity_Information.FiscalYearEnd.ToJulian Then
@@ -214,6 +248,9 @@ Public MustInherit Class Journal
             Case JournalValidation.BakiyeTutarsiz : Return "Belge bazında borç ve alacak tutmuyor."
             Case JournalValidation.SatirNumarasiUyusmuyor : Return "Yevmiye sıra numarası kesintili."
             Case JournalValidation.DigerValidayonHatasi : Return "Fişte birden çok ödeme şekli ya da belge bilgisi var."
+            Case JournalValidation.NoMainAccountForSubAccount : Return "Satırın ana hesabı bulunamadı."
+            Case JournalValidation.AccountWithoutSubAccount : Return "Satırın alt hesabı tanımlı değil."
+            Case JournalValidation.RequiredFieldsMissing : Return "Satırda tutar ya da borç/alacak bilgisi eksik."
             Case Else : Return v.ToString
         End Select
     End Function
@@ -355,12 +392,16 @@ Public MustInherit Class Journal
         Throw New NotImplementedException()
     End Sub
 
+    ' True when the tax-detail accounts moved in the month of the period.
     Public Function VergiDetayHareketiVarMi() As Boolean
-        Throw New NotImplementedException()
+        Dim dt = GetVergiDetayOnly()
+        Return dt IsNot Nothing AndAlso dt.Rows.Count > 0
     End Function
 
+    ' The month's debit and credit sums of the tax-detail accounts (AccountMainID,
+    ' AccountMainDescription, amount, DebitCreditCode), as the adapter reads them.
     Public Function GetVergiDetayOnly() As DataTable
-        Throw New NotImplementedException()
+        Return LoadVergiDetay()
     End Function
 
     Public Function CrossCheck_VergiDetayHareketi_IfExist_ForPreviousPeriod(ByVal periodStart As Long, ByVal periodEnd As Long, Optional ByVal p1 As Boolean = False, Optional ByVal p2 As Boolean = False, Optional ByVal p3 As Boolean = False, Optional ByVal p4 As String = "") As DataSet
@@ -391,8 +432,16 @@ Public MustInherit Class Journal
         Throw New NotImplementedException()
     End Sub
 
+    ' Sets the status of the given documentInformation rows (keeping the one before).
     Public Sub UpdateDocumentInfo_With_Status(ByVal documents As DataTable, ByVal status As DefterStatus)
-        Throw New NotImplementedException()
+        If documents Is Nothing Then Return
+        Dim h As New DALHelper(Dal)
+        For Each r As DataRow In documents.Rows
+            h.Parameters("documentStatus") = CInt(status)
+            h.Parameters("uniqueID") = r("uniqueID").ToString
+            h.Parameters("batchID") = If(documents.Columns.Contains("batchID"), r("batchID").ToString, Entity_Information.BatchID)
+            h.ExecuteNonQuery("UPDATE documentInformation SET previousDocumentStatus=documentStatus,documentStatus=@documentStatus WHERE uniqueID=@uniqueID AND ISNULL(batchID,'')=@batchID")
+        Next
     End Sub
 
     Public Function BalanceFileExportedBefore(ByVal fileName As String) As Boolean

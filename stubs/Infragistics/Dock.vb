@@ -57,7 +57,7 @@ Namespace Infragistics.Win.UltraWinDock
                 Dim win = If(TypeOf _control.Parent Is DockableWindow, _control.Parent, _control)
                 win.Visible = Not value
                 Dim area = TryCast(win.Parent, WindowDockingArea)
-                If area IsNot Nothing Then area.Visible = area.Controls.Cast(Of Control)().Any(Function(c) c Is win AndAlso Not value OrElse c IsNot win AndAlso c.Visible)
+                If area IsNot Nothing Then area.Visible = Not value OrElse area.Controls.Cast(Of Control)().Any(Function(c) c IsNot win AndAlso c.Visible)
             End Set
         End Property
     End Class

@@ -157,9 +157,6 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
 
         Public Property DisplayStyle As EmbeddableElementDisplayStyle
-        Public Property Nullable As Boolean = True
-        Public Property NullText As String
-        Public Property UseOsThemes As DefaultableBoolean
 
         Public Property Appearance As Appearance
             Get
@@ -255,7 +252,6 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
 
         Public Property DisplayStyle As EmbeddableElementDisplayStyle
-        Public Property Nullable As Boolean = True
 
         Public Property Appearance As Appearance
             Get
@@ -395,7 +391,7 @@ Namespace Infragistics.Win.UltraWinEditors
         End Property
 
         ' The selected item's data value; with no item matching, the typed text (DropDown) or Nothing.
-        Public Property Value As Object
+        Public Overridable Property Value As Object
             Get
                 Dim item = SelectedItem
                 If item IsNot Nothing Then Return item.DataValue
@@ -477,7 +473,6 @@ Namespace Infragistics.Win.UltraWinEditors
         Public Event ValueChanged As EventHandler
 
         Public Property ItemSpacingHorizontal As Integer
-        Public Property ItemSpacingVertical As Integer
 
         Public Shadows Property BorderStyle As UIElementBorderStyle
             Get
@@ -502,7 +497,6 @@ Namespace Infragistics.Win.UltraWinEditors
             Set(value As Integer)
                 If value = _checked Then Return
                 _checked = value
-                Dim i = 0
                 For Each rb In Controls.OfType(Of RadioButton)()
                     rb.Checked = (CInt(rb.Tag) = value)
                 Next
@@ -510,28 +504,10 @@ Namespace Infragistics.Win.UltraWinEditors
             End Set
         End Property
 
-        Public Property CheckedItem As ValueListItem
-            Get
-                Return If(_checked >= 0 AndAlso _checked < _items.Count, _items(_checked), Nothing)
-            End Get
-            Set(value As ValueListItem)
-                CheckedIndex = _items.IndexOf(value)
-            End Set
-        End Property
-
-        Public Property Value As Object
-            Get
-                Return CheckedItem?.DataValue
-            End Get
-            Set(value As Object)
-                CheckedItem = _items.ValueListItemFromValue(value)
-            End Set
-        End Property
-
         Private Sub ItemsChanged(sender As Object, e As EventArgs) Handles _items.Changed
             Controls.Clear()
             For i = 0 To _items.Count - 1
-                Dim rb As New RadioButton() With {.Text = _items(i).DisplayText, .Tag = i, .AutoSize = True, .Checked = (i = _checked)}
+                Dim rb As New RadioButton() With {.Text = _items(i).DisplayText, .Tag = i, .Checked = (i = _checked)}
                 AddHandler rb.CheckedChanged, Sub(s, ev)
                                                   Dim r = DirectCast(s, RadioButton)
                                                   If r.Checked Then CheckedIndex = CInt(r.Tag)
@@ -546,8 +522,8 @@ Namespace Infragistics.Win.UltraWinEditors
             MyBase.OnLayout(e)
             Dim x = 2
             For Each rb In Controls.OfType(Of RadioButton)()
-                rb.Location = New Point(x, 2)
-                x += Math.Max(rb.Width, rb.PreferredSize.Width) + Math.Max(ItemSpacingHorizontal, 4)
+                rb.Bounds = New Rectangle(x, 0, TextRenderer.MeasureText(rb.Text, Font).Width + 22, Math.Max(ClientSize.Height, 15))
+                x += rb.Width + Math.Max(ItemSpacingHorizontal, 4)
             Next
         End Sub
 
@@ -566,8 +542,6 @@ Namespace Infragistics.Win.UltraWinEditors
         Private _readOnly As Boolean
 
         Public Property DisplayStyle As EmbeddableElementDisplayStyle
-        Public Property MaskInput As String
-        Public Property Nullable As Boolean = True
 
         Public Sub New()
             Format = DateTimePickerFormat.Short

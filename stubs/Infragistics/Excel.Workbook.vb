@@ -32,15 +32,6 @@ Namespace Infragistics.Documents.Excel
         Distributed
     End Enum
 
-    Public Enum VerticalCellAlignment
-        [Default] = 0
-        Top
-        Center
-        Bottom
-        Justify
-        Distributed
-    End Enum
-
     Public Enum WorksheetColumnWidthUnit
         Character256 = 0
         Character
@@ -53,7 +44,6 @@ Namespace Infragistics.Documents.Excel
     Public Class WorkbookFont
         Public Property Bold As ExcelDefaultableBoolean
         Public Property Italic As ExcelDefaultableBoolean
-        Public Property UnderlineStyle As Integer
         Public Property Name As String
         ' Twips (a twentieth of a point), as the format has it.
         Public Property Height As Integer
@@ -62,8 +52,6 @@ Namespace Infragistics.Documents.Excel
     Public Interface IWorksheetCellFormat
         Property FormatString As String
         Property Alignment As HorizontalCellAlignment
-        Property VerticalAlignment As VerticalCellAlignment
-        Property WrapText As ExcelDefaultableBoolean
         ReadOnly Property Font As WorkbookFont
     End Interface
 
@@ -71,8 +59,6 @@ Namespace Infragistics.Documents.Excel
         Implements IWorksheetCellFormat
         Public Property FormatString As String Implements IWorksheetCellFormat.FormatString
         Public Property Alignment As HorizontalCellAlignment Implements IWorksheetCellFormat.Alignment
-        Public Property VerticalAlignment As VerticalCellAlignment Implements IWorksheetCellFormat.VerticalAlignment
-        Public Property WrapText As ExcelDefaultableBoolean Implements IWorksheetCellFormat.WrapText
         Public ReadOnly Property Font As New WorkbookFont() Implements IWorksheetCellFormat.Font
 
         ' This format over a fallback: what this one leaves unset comes from the fallback.
@@ -82,8 +68,6 @@ Namespace Infragistics.Documents.Excel
                 If f Is Nothing Then Continue For
                 If Not String.IsNullOrEmpty(f.FormatString) Then m.FormatString = f.FormatString
                 If f.Alignment <> HorizontalCellAlignment.Default Then m.Alignment = f.Alignment
-                If f.VerticalAlignment <> VerticalCellAlignment.Default Then m.VerticalAlignment = f.VerticalAlignment
-                If f.WrapText <> ExcelDefaultableBoolean.Default Then m.WrapText = f.WrapText
                 If f.Font.Bold <> ExcelDefaultableBoolean.Default Then m.Font.Bold = f.Font.Bold
                 If f.Font.Italic <> ExcelDefaultableBoolean.Default Then m.Font.Italic = f.Font.Italic
                 If Not String.IsNullOrEmpty(f.Font.Name) Then m.Font.Name = f.Font.Name
@@ -94,7 +78,7 @@ Namespace Infragistics.Documents.Excel
 
         Friend ReadOnly Property Signature As String
             Get
-                Return String.Join("|", FormatString, Alignment, VerticalAlignment, WrapText, Font.Bold, Font.Italic, Font.Name, Font.Height)
+                Return String.Join("|", FormatString, Alignment, Font.Bold, Font.Italic, Font.Name, Font.Height)
             End Get
         End Property
     End Class
@@ -177,13 +161,6 @@ Namespace Infragistics.Documents.Excel
         ' Twips; 0 leaves the default height.
         Public Property Height As Integer
         Public Property Hidden As Boolean
-        Public Function GetCellValue(columnIndex As Integer) As Object
-            Dim c As WorksheetCell = Nothing
-            Return If(Cells.Items.TryGetValue(columnIndex, c), c.Value, Nothing)
-        End Function
-        Public Sub SetCellValue(columnIndex As Integer, value As Object)
-            Cells(columnIndex).Value = value
-        End Sub
     End Class
 
     Public Class WorksheetRowCollection
@@ -273,9 +250,6 @@ Namespace Infragistics.Documents.Excel
                 Return Workbook.Worksheets.IndexOf(Me)
             End Get
         End Property
-        Public Function GetCell(row As Integer, column As Integer) As WorksheetCell
-            Return Rows(row).Cells(column)
-        End Function
     End Class
 
     Public Class WorksheetCollection
@@ -351,9 +325,6 @@ Namespace Infragistics.Documents.Excel
 
         Public Shared Function GetMaxRowCount(format As WorkbookFormat) As Integer
             Return If(format = WorkbookFormat.Excel97To2003 OrElse format = WorkbookFormat.Excel97To2003Template, 65536, 1048576)
-        End Function
-        Public Shared Function GetMaxColumnCount(format As WorkbookFormat) As Integer
-            Return If(format = WorkbookFormat.Excel97To2003 OrElse format = WorkbookFormat.Excel97To2003Template, 256, 16384)
         End Function
 
         Public Sub Save(fileName As String)
@@ -447,12 +418,6 @@ Namespace Infragistics.Documents.Excel
                 Case HorizontalCellAlignment.CenterAcrossSelection : st.Alignment = HorizontalAlignment.CenterSelection
                 Case HorizontalCellAlignment.Distributed : st.Alignment = HorizontalAlignment.Distributed
             End Select
-            Select Case f.VerticalAlignment
-                Case VerticalCellAlignment.Top : st.VerticalAlignment = VerticalAlignment.Top
-                Case VerticalCellAlignment.Center : st.VerticalAlignment = VerticalAlignment.Center
-                Case VerticalCellAlignment.Bottom : st.VerticalAlignment = VerticalAlignment.Bottom
-            End Select
-            If f.WrapText = ExcelDefaultableBoolean.True Then st.WrapText = True
             If f.Font.Bold = ExcelDefaultableBoolean.True OrElse f.Font.Italic = ExcelDefaultableBoolean.True OrElse Not String.IsNullOrEmpty(f.Font.Name) OrElse f.Font.Height > 0 Then
                 Dim font = wb.CreateFont()
                 font.IsBold = f.Font.Bold = ExcelDefaultableBoolean.True

@@ -192,13 +192,6 @@ Namespace Infragistics.Win.UltraWinGrid
             _band.Layout.Changed()
             Return c
         End Function
-        Public Sub ClearUnbound()
-            _list.RemoveAll(Function(c) c.DataColumn Is Nothing)
-            For i = 0 To _list.Count - 1
-                _list(i).Index = i
-            Next
-            _band.Layout.Changed()
-        End Sub
         Public Function GetEnumerator() As IEnumerator(Of UltraGridColumn) Implements IEnumerable(Of UltraGridColumn).GetEnumerator
             Return _list.GetEnumerator()
         End Function
@@ -211,9 +204,24 @@ Namespace Infragistics.Win.UltraWinGrid
         Private ReadOnly _column As UltraGridColumn
         Private _caption As String
         Private _pos As Integer
+        Private _appearance As New Appearance()
         Friend Sub New(column As UltraGridColumn)
             _column = column
+            AddHandler _appearance.Changed, AddressOf AppearanceChanged
         End Sub
+        Private Sub AppearanceChanged(sender As Object, e As EventArgs)
+            If _column IsNot Nothing Then _column.Changed()
+        End Sub
+        Public Property Appearance As Appearance
+            Get
+                Return _appearance
+            End Get
+            Set(value As Appearance)
+                _appearance = If(value, New Appearance())
+                AddHandler _appearance.Changed, AddressOf AppearanceChanged
+                AppearanceChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
         Public ReadOnly Property Column As UltraGridColumn
             Get
                 Return _column
@@ -237,7 +245,6 @@ Namespace Infragistics.Win.UltraWinGrid
                 If _column IsNot Nothing Then _column.Changed()
             End Set
         End Property
-        Public Property Appearance As New Appearance()
         Public Property Fixed As Boolean
         Public Property ToolTipText As String
         Public Property Enabled As Boolean = True
@@ -381,44 +388,27 @@ Namespace Infragistics.Win.UltraWinGrid
                 Changed()
             End Set
         End Property
-        Public ReadOnly Property IsReadOnly As Boolean
-            Get
-                Return _activation <> Activation.AllowEdit
-            End Get
-        End Property
 
         ' Stored only.
         Public Property [ReadOnly] As Boolean
         Public Property CellButtonAppearance As New Appearance()
         Public Property ButtonDisplayStyle As ButtonDisplayStyle
-        Public Property MaskInput As String
         Public Property MaskDisplayMode As UltraWinMaskedEdit.MaskMode
-        Public Property MaskDataMode As UltraWinMaskedEdit.MaskMode
         Public Property EditorComponent As Object
         Public Property AutoIncrement As Boolean
         Public Property CellClickAction As CellClickAction
-        Public Property CellMultiLine As DefaultableBoolean
-        Public Property Nullable As Integer
-        Public Property MinWidth As Integer
-        Public Property MaxWidth As Integer
         Public Property Tag As Object
         Public Property AllowRowFiltering As DefaultableBoolean
         Public Property AllowGroupBy As DefaultableBoolean
-        Public Property NullText As String
         Public Property TabStop As Boolean = True
         ' The filter row's text for this column.
         Friend Property FilterText As String
-
-        ' Fits the column to its content.
-        Public Sub PerformAutoResize()
-            If Band.Grid IsNot Nothing Then Band.Grid.AutoResizeColumn(Me)
-        End Sub
 
         ' The text a value is shown with: the value list's display text, else the value in the column's format.
         Friend Function FormatValue(value As Object) As String
             Dim vl = ValueListObject
             If vl IsNot Nothing Then Return vl.GetText(value)
-            If value Is Nothing OrElse TypeOf value Is DBNull Then Return If(NullText, "")
+            If value Is Nothing OrElse TypeOf value Is DBNull Then Return ""
             If Not String.IsNullOrEmpty(_format) AndAlso TypeOf value Is IFormattable Then
                 Try
                     Return DirectCast(value, IFormattable).ToString(_format, Nothing)

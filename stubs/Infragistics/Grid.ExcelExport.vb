@@ -13,29 +13,16 @@ Namespace Infragistics.Win.UltraWinGrid.ExcelExport
 
     Public Class ExportStartedEventArgs
         Inherits CancelEventArgs
-        Public Sub New(layout As UltraGridLayout, rows As RowsCollection, workbook As Workbook, worksheet As Worksheet)
+        Public Sub New(layout As UltraGridLayout, rows As RowsCollection, workbook As Workbook)
             Me.Layout = layout
             Me.Rows = rows
             Me.Workbook = workbook
-            CurrentWorksheet = worksheet
         End Sub
         Public ReadOnly Property Layout As UltraGridLayout
         Public ReadOnly Property Rows As RowsCollection
         Public ReadOnly Property Workbook As Workbook
-        Public ReadOnly Property CurrentWorksheet As Worksheet
     End Class
     Public Delegate Sub ExportStartedEventHandler(sender As Object, e As ExportStartedEventArgs)
-
-    Public Class ExportEndedEventArgs
-        Inherits EventArgs
-        Public Sub New(workbook As Workbook, canceled As Boolean)
-            Me.Workbook = workbook
-            Me.Canceled = canceled
-        End Sub
-        Public ReadOnly Property Workbook As Workbook
-        Public ReadOnly Property Canceled As Boolean
-    End Class
-    Public Delegate Sub ExportEndedEventHandler(sender As Object, e As ExportEndedEventArgs)
 
     Public Class UltraGridExcelExporter
         Inherits Component
@@ -49,7 +36,6 @@ Namespace Infragistics.Win.UltraWinGrid.ExcelExport
 
         Public Property FileLimitBehaviour As FileLimitBehaviour
         Public Event ExportStarted As ExportStartedEventHandler
-        Public Event ExportEnded As ExportEndedEventHandler
 
         Public Function Export(grid As UltraGrid) As Workbook
             Dim wb As New Workbook()
@@ -75,10 +61,9 @@ Namespace Infragistics.Win.UltraWinGrid.ExcelExport
         Public Function Export(grid As UltraGrid, worksheet As Worksheet, startRow As Integer, startColumn As Integer) As Workbook
             Dim book = worksheet.Workbook
             ' The event gets a layout of its own: appearances set there don't change the grid.
-            Dim args As New ExportStartedEventArgs(New UltraGridLayout(), grid.Rows, book, worksheet)
+            Dim args As New ExportStartedEventArgs(New UltraGridLayout(), grid.Rows, book)
             RaiseEvent ExportStarted(Me, args)
             If args.Cancel Then
-                RaiseEvent ExportEnded(Me, New ExportEndedEventArgs(book, True))
                 Return book
             End If
             Dim maxRows = Workbook.GetMaxRowCount(book.CurrentFormat)
@@ -131,7 +116,6 @@ Namespace Infragistics.Win.UltraWinGrid.ExcelExport
                     If fmt IsNot Nothing AndAlso sv.SummarySettings.SummaryType <> SummaryType.Count Then cell.CellFormat.FormatString = fmt
                 Next
             End If
-            RaiseEvent ExportEnded(Me, New ExportEndedEventArgs(book, False))
             Return book
         End Function
 

@@ -133,14 +133,6 @@ Namespace Infragistics.Win.UltraWinGrid
         ScrollToLastItem
         ScrollToFill
     End Enum
-    Public Enum Scrollbars
-        [Default] = 0
-        None
-        Horizontal
-        Vertical
-        Both
-        Automatic
-    End Enum
     <Flags>
     Public Enum SummaryDisplayAreas
         None = 0
@@ -279,14 +271,6 @@ Namespace Infragistics.Win.UltraWinGrid
                 SetApp("TemplateAddRow", value)
             End Set
         End Property
-        Public Property SelectedRowAppearance As Appearance
-            Get
-                Return App("SelectedRow")
-            End Get
-            Set(value As Appearance)
-                SetApp("SelectedRow", value)
-            End Set
-        End Property
 
         Private _cellClick As CellClickAction
         Private _allowUpdate, _rowSelectors, _wrapHeader As DefaultableBoolean
@@ -363,26 +347,18 @@ Namespace Infragistics.Win.UltraWinGrid
 
         ' Stored only.
         Public Property AllowDelete As DefaultableBoolean
-        Public Property AllowAddNew As Integer
         Public Property AllowGroupBy As DefaultableBoolean
         Public Property AllowColMoving As AllowColMoving
         Public Property AllowColSwapping As AllowColSwapping
-        Public Property AllowColSizing As Integer
         Public Property BorderStyleCell As UIElementBorderStyle
         Public Property BorderStyleRow As UIElementBorderStyle
-        Public Property BorderStyleHeader As UIElementBorderStyle
         Public Property CellPadding As Integer
-        Public Property CellSpacing As Integer
         Public Property FixedHeaderIndicator As FixedHeaderIndicator
         Public Property FilterOperatorDefaultValue As FilterOperatorDefaultValue
         Public Property FilterEvaluationTrigger As FilterEvaluationTrigger
         Public Property FilterClearButtonLocation As FilterClearButtonLocation
         Public Property HeaderStyle As HeaderStyle
-        Public Property SelectTypeCell As SelectType
-        Public Property SelectTypeCol As SelectType
         Public Property SummaryFooterCaptionVisible As DefaultableBoolean
-        Public Property RowSizing As Integer
-        Public Property DefaultRowHeight As Integer
     End Class
 
     Public Class GroupByBox
@@ -391,7 +367,6 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Property PromptAppearance As New Appearance()
         Public Property BorderStyle As UIElementBorderStyle
         Public Property Hidden As Boolean = True
-        Public Property Prompt As String
     End Class
 
     Public Class UltraGridLayout
@@ -456,10 +431,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Property MaxRowScrollRegions As Integer
         Public Property ScrollStyle As ScrollStyle
         Public Property ScrollBounds As ScrollBounds
-        Public Property Scrollbars As Scrollbars
         Public Property BorderStyle As UIElementBorderStyle
-        Public Property InterBandSpacing As Integer
-        Public Property TabNavigation As Integer
 
         Public Property ActiveRow As UltraGridRow
             Get

@@ -24,28 +24,12 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return List(index)
             End Get
         End Property
-        Public ReadOnly Property FilteredInRowCount As Integer
-            Get
-                Return List.Where(Function(r) Not r.IsFilteredOut).Count()
-            End Get
-        End Property
-        Public ReadOnly Property VisibleRowCount As Integer
-            Get
-                Return List.Where(Function(r) Not r.HiddenResolved).Count()
-            End Get
-        End Property
         Public ReadOnly Property FixedRows As New FixedRowsCollection()
         Public ReadOnly Property SummaryValues As SummaryValuesCollection
             Get
                 Return New SummaryValuesCollection(Me)
             End Get
         End Property
-        Public Function GetFilteredInNonGroupByRows() As UltraGridRow()
-            Return List.Where(Function(r) Not r.IsFilteredOut).ToArray()
-        End Function
-        Public Function GetAllNonGroupByRows() As UltraGridRow()
-            Return List.ToArray()
-        End Function
         Public Sub Refresh(Optional action As Object = Nothing)
             If Band IsNot Nothing AndAlso Band.Grid IsNot Nothing Then Band.Grid.Invalidate(True)
         End Sub
@@ -115,12 +99,6 @@ Namespace Infragistics.Win.UltraWinGrid
         End Property
     End Class
 
-    Public Enum RowType
-        DataRow = 0
-        GroupByRow
-        SummaryRow
-    End Enum
-
     Public Class UltraGridRow
         Friend ReadOnly DataRow As DataRow
         Private _hidden As Boolean
@@ -145,29 +123,9 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return Expanded
             End Get
         End Property
-        Public ReadOnly Property IsGroupByRow As Boolean
-            Get
-                Return False
-            End Get
-        End Property
-        Public ReadOnly Property IsDataRow As Boolean
-            Get
-                Return True
-            End Get
-        End Property
-        Public ReadOnly Property IsAddRow As Boolean
-            Get
-                Return False
-            End Get
-        End Property
         Public ReadOnly Property IsFilteredOut As Boolean
             Get
                 Return Grid IsNot Nothing AndAlso Grid.IsFilteredOut(Me)
-            End Get
-        End Property
-        Public ReadOnly Property RowType As RowType
-            Get
-                Return RowType.DataRow
             End Get
         End Property
 
@@ -189,11 +147,6 @@ Namespace Infragistics.Win.UltraWinGrid
                     If i >= 0 Then Return i
                 Next
                 Return -1
-            End Get
-        End Property
-        Public ReadOnly Property VisibleIndex As Integer
-            Get
-                Return If(Grid Is Nothing, -1, Grid.DisplayIndexOf(Me))
             End Get
         End Property
 
@@ -259,9 +212,6 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return _childBands
             End Get
         End Property
-        Public Function HasChild(Optional includeHidden As Boolean = False) As Boolean
-            Return ChildBands IsNot Nothing AndAlso ChildBands.Cast(Of UltraGridChildBand).Any(Function(c) c.Rows.Count > 0)
-        End Function
 
         Public Property Selected As Boolean
             Get
@@ -271,24 +221,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 If Grid IsNot Nothing Then Grid.SelectRow(Me, value)
             End Set
         End Property
-        Public Property Activated As Boolean
-            Get
-                Return Grid IsNot Nothing AndAlso Grid.ActiveRow Is Me
-            End Get
-            Set(value As Boolean)
-                If value AndAlso Grid IsNot Nothing Then Grid.ActiveRow = Me
-            End Set
-        End Property
-        Public Sub Activate()
-            Activated = True
-        End Sub
 
-        Public Function GetCellValue(column As UltraGridColumn) As Object
-            Return Cells(column.Index).Value
-        End Function
-        Public Function GetCellText(column As UltraGridColumn) As String
-            Return Cells(column.Index).Text
-        End Function
 
         ' Deletes the data row behind this row.
         Public Function Delete(Optional displayPrompt As Boolean = False) As Boolean
@@ -303,12 +236,6 @@ Namespace Infragistics.Win.UltraWinGrid
             Repaint(Me, EventArgs.Empty)
         End Sub
         Public Sub PerformAutoSize()
-        End Sub
-        Public Sub ExpandAll()
-            Expanded = True
-        End Sub
-        Public Sub CollapseAll()
-            Expanded = False
         End Sub
     End Class
 
@@ -378,7 +305,6 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Property Tag As Object
         Public Property ToolTipText As String
         Public Property ButtonAppearance As New Appearance()
-        Public Property SelectedText As String
 
         ' The data row's value for a bound column; an unbound cell keeps its own.
         Public Property Value As Object
@@ -397,14 +323,6 @@ Namespace Infragistics.Win.UltraWinGrid
                 End If
                 Row.Repaint(Me, EventArgs.Empty)
             End Set
-        End Property
-        Public ReadOnly Property OriginalValue As Object
-            Get
-                If Column.DataColumn IsNot Nothing AndAlso Row.DataRow IsNot Nothing AndAlso Row.DataRow.HasVersion(DataRowVersion.Original) Then
-                    Return Row.DataRow(Column.DataColumn, DataRowVersion.Original)
-                End If
-                Return Value
-            End Get
         End Property
         Public ReadOnly Property Text As String
             Get

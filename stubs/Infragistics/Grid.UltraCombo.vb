@@ -15,7 +15,6 @@ Namespace Infragistics.Win.UltraWinGrid
         Private _filling As Boolean
 
         Public Event ValueChanged As EventHandler
-        Public Event RowSelected As EventHandler
 
         Public Sub New()
             Controls.Add(_combo)
@@ -108,7 +107,6 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Private Sub Combo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles _combo.SelectedIndexChanged
             If _filling Then Return
-            RaiseEvent RowSelected(Me, EventArgs.Empty)
             RaiseEvent ValueChanged(Me, EventArgs.Empty)
         End Sub
 

@@ -134,16 +134,9 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
-        Public Property UpdateMode As Integer
-        Public Property UseAppStyling As Boolean
-        Public Property UseOsThemes As DefaultableBoolean
 
         Public Sub UpdateData()
             If _view.IsCurrentCellInEditMode Then _view.EndEdit()
-        End Sub
-
-        Public Sub PerformLayout(Optional dummy As Boolean = False)
-            SyncNow()
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -394,8 +387,18 @@ Namespace Infragistics.Win.UltraWinGrid
                 If _columnsDirty Then SyncColumns()
                 _display = _rows.List.Where(Function(r) Not r.HiddenResolved).ToList()
                 If _view.RowCount <> _display.Count Then
+                    Dim keep = _active
                     _view.RowCount = 0
                     _view.RowCount = _display.Count
+                    ' The active row stays active when it is still shown.
+                    Dim i = If(keep Is Nothing, -1, _display.IndexOf(keep))
+                    Dim col = _view.Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(c) c.Visible)
+                    If i >= 0 AndAlso col IsNot Nothing Then
+                        _view.CurrentCell = _view(col.Index, i)
+                        _view.ClearSelection()
+                        _view.Rows(i).Selected = True
+                    End If
+                    If i < 0 Then _active = If(_view.CurrentCell Is Nothing, Nothing, DisplayRow(_view.CurrentCell.RowIndex))
                 End If
                 _view.Invalidate()
                 SyncFooter()
@@ -426,6 +429,9 @@ Namespace Infragistics.Win.UltraWinGrid
             _view.MultiSelect = selType <> SelectType.Single AndAlso selType <> SelectType.None AndAlso selType <> SelectType.SingleAutoDrag
             _view.ReadOnly = allowUpdate = DefaultableBoolean.False OrElse click = CellClickAction.RowSelect
             _view.EnableHeadersVisualStyles = False
+            Dim act = _layout.Override.HasApp("ActiveRow")
+            If act IsNot Nothing AndAlso Not act.BackColor.IsEmpty Then _view.DefaultCellStyle.SelectionBackColor = act.BackColor
+            If act IsNot Nothing AndAlso Not act.ForeColor.IsEmpty Then _view.DefaultCellStyle.SelectionForeColor = act.ForeColor
             Dim hs = New DataGridViewCellStyle(_view.ColumnHeadersDefaultCellStyle)
             hs.WrapMode = If(wrap = DefaultableBoolean.True, DataGridViewTriState.True, DataGridViewTriState.False)
             _layout.Override.HeaderAppearance.ApplyTo(hs, Font)
@@ -502,10 +508,6 @@ Namespace Infragistics.Win.UltraWinGrid
         Private Function DisplayRow(index As Integer) As UltraGridRow
             If index < 0 OrElse index >= _display.Count Then Return Nothing
             Return _display(index)
-        End Function
-
-        Friend Function DisplayIndexOf(row As UltraGridRow) As Integer
-            Return _display.IndexOf(row)
         End Function
 
         Friend Sub InvalidateRow(row As UltraGridRow)
@@ -808,19 +810,13 @@ Namespace Infragistics.Win.UltraWinGrid
         End Sub
 
         Friend Sub ActivateCell(cell As UltraGridCell)
+            _active = cell.Row
+            If Not IsHandleCreated Then Return
+            SyncNow()
             Dim i = _display.IndexOf(cell.Row)
             If i < 0 OrElse i >= _view.RowCount Then Return
             For Each dc As DataGridViewColumn In _view.Columns
                 If dc.Tag Is cell.Column Then _view.CurrentCell = _view(dc.Index, i) : Return
-            Next
-        End Sub
-
-        Friend Sub AutoResizeColumn(col As UltraGridColumn)
-            For Each dc As DataGridViewColumn In _view.Columns
-                If dc.Tag Is col AndAlso dc.AutoSizeMode <> DataGridViewAutoSizeColumnMode.Fill Then
-                    _view.AutoResizeColumn(dc.Index, DataGridViewAutoSizeColumnMode.AllCells)
-                    col.WidthRaw = dc.Width
-                End If
             Next
         End Sub
 

@@ -61,7 +61,6 @@ Namespace Infragistics.Win.Misc
             _link = New AppearanceLink(AddressOf ApplyAppearance)
         End Sub
 
-        <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
         Public Property Appearance As Appearance
             Get
                 Return _link.Appearance

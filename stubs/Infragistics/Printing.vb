@@ -10,32 +10,17 @@ Namespace Infragistics.Win.Printing
 
     Public Class PageSection
         Public Property TextLeft As String
-        Public Property TextCenter As String
-        Public Property TextRight As String
         Public Property Height As Integer
         Public Property Appearance As New Appearance()
         Public Property BorderStyle As UIElementBorderStyle
 
-        Friend ReadOnly Property HasText As Boolean
-            Get
-                Return Not (String.IsNullOrEmpty(TextLeft) AndAlso String.IsNullOrEmpty(TextCenter) AndAlso String.IsNullOrEmpty(TextRight))
-            End Get
-        End Property
-
-        ' Draws the three texts in the band and returns its height.
+        ' Draws the text in the band and returns its height.
         Friend Function Draw(g As Graphics, font As Font, left As Single, top As Single, width As Single, page As Integer) As Single
-            If Not HasText Then Return Height
-            Dim h As Single = Height
-            For Each part In {Tuple.Create(TextLeft, StringAlignment.Near), Tuple.Create(TextCenter, StringAlignment.Center), Tuple.Create(TextRight, StringAlignment.Far)}
-                If String.IsNullOrEmpty(part.Item1) Then Continue For
-                Dim text = part.Item1.Replace("<#>", page.ToString())
-                Dim size = g.MeasureString(text, font, CInt(width))
-                Using sf As New StringFormat() With {.Alignment = part.Item2}
-                    g.DrawString(text, font, Brushes.Black, New RectangleF(left, top, width, size.Height), sf)
-                End Using
-                h = Math.Max(h, size.Height)
-            Next
-            Return h + 4
+            If String.IsNullOrEmpty(TextLeft) Then Return Height
+            Dim text = TextLeft.Replace("<#>", page.ToString())
+            Dim size = g.MeasureString(text, font, CInt(width))
+            g.DrawString(text, font, Brushes.Black, New RectangleF(left, top, width, size.Height))
+            Return Math.Max(Height, size.Height) + 4
         End Function
     End Class
 
@@ -78,15 +63,11 @@ Namespace Infragistics.Win.UltraWinGrid
 
     Public Class LogicalPageLayoutInfo
         Public Property FitWidthToPages As Integer
-        Public Property PageHeader As String
         Public Property PageHeaderHeight As Integer
         Public Property PageFooter As String
         Public Property PageFooterHeight As Integer
-        Public Property PageHeaderAppearance As New Appearance()
         Public Property PageFooterAppearance As New Appearance()
-        Public Property PageHeaderBorderStyle As UIElementBorderStyle
         Public Property PageFooterBorderStyle As UIElementBorderStyle
-        Public Property Landscape As Boolean
     End Class
 
     Public Class CancelablePrintEventArgs

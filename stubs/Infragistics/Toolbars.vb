@@ -34,15 +34,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         System
     End Enum
 
-    Public Enum ToolDisplayStyle
-        [Default] = 0
-        DefaultForToolType
-        ImageOnlyOnToolbars
-        ImageAndText
-        TextOnlyAlways
-        TextOnlyInMenus
-    End Enum
-
     Public Class AppearancesHolder
         Private WithEvents _appearance As Appearance
         Friend Event Changed As EventHandler
@@ -117,10 +108,6 @@ Namespace Infragistics.Win.UltraWinToolbars
                 _shortcut = value : _tool.Changed()
             End Set
         End Property
-        Public Property DisplayStyle As ToolDisplayStyle
-        Public Property Category As String
-        Public Property CustomizerCaption As String
-        Public Property StatusText As String
 
         Public ReadOnly Property AppearancesSmall As AppearancesHolder
             Get
@@ -223,8 +210,6 @@ Namespace Infragistics.Win.UltraWinToolbars
             MyBase.New(key)
         End Sub
 
-        Public Property MenuDisplayStyle As StateButtonMenuDisplayStyle
-
         Public Property Checked As Boolean
             Get
                 Return _checked
@@ -250,11 +235,6 @@ Namespace Infragistics.Win.UltraWinToolbars
             MyBase.OnClick()
         End Sub
     End Class
-
-    Public Enum StateButtonMenuDisplayStyle
-        DisplayCheckmark = 0
-        DisplayToolImage
-    End Enum
 
     Public Class PopupMenuTool
         Inherits ToolBase
@@ -510,9 +490,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         Public ReadOnly Property Key As String
         Public ReadOnly Property Tools As ToolsCollection
         Public Property DockedRow As Integer
-        Public Property DockedColumn As Integer
-        Public Property ShowInToolbarList As Boolean = True
-        Public Property Tag As Object
 
         Public Property Text As String
             Get
@@ -696,11 +673,8 @@ Namespace Infragistics.Win.UltraWinToolbars
         Public Property DockWithinContainerBaseType As Type
         Public Property MenuAnimationStyle As MenuAnimationStyle
         Public Property ShowQuickCustomizeButton As Boolean = True
-        Public Property ShowFullMenusDelay As Integer
         Public Property Style As ToolbarStyle
         Public Property SettingsKey As String
-        Public Property ImageListSmall As ImageList
-        Public Property ImageListLarge As ImageList
 
         Public Property DockWithinContainer As Control
             Get
@@ -738,7 +712,7 @@ Namespace Infragistics.Win.UltraWinToolbars
         ' Changes are shown once the form has a window, gathered into one rebuild.
         Friend Sub Invalidate()
             If _init > 0 OrElse _container Is Nothing OrElse _pending Then Return
-            If _container.IsHandleCreated Then
+            If _container.IsHandleCreated AndAlso Not _container.IsDisposed AndAlso Not _container.Disposing Then
                 _pending = True
                 _container.BeginInvoke(New MethodInvoker(AddressOf Rebuild))
             End If
@@ -776,9 +750,12 @@ Namespace Infragistics.Win.UltraWinToolbars
                 Dim wantMenu = tb.IsMainMenuBar
                 If tb.Strip IsNot Nothing AndAlso (TypeOf tb.Strip Is MenuStrip) <> wantMenu Then DropStrip(tb)
                 If tb.Strip Is Nothing Then
-                    tb.Strip = If(wantMenu, New MenuStrip(), New ToolStrip() With {.GripStyle = ToolStripGripStyle.Hidden})
+                    ' The main menu bar wraps its items onto more rows; the area follows the strips' sizes.
+                    tb.Strip = If(wantMenu, New MenuStrip() With {.LayoutStyle = ToolStripLayoutStyle.Flow}, New ToolStrip() With {.GripStyle = ToolStripGripStyle.Hidden})
                     tb.Strip.Name = tb.Key
                     tb.Strip.Dock = DockStyle.Top
+                    Dim created = tb.Strip
+                    AddHandler created.SizeChanged, Sub(s, e) TryCast(created.Parent, UltraToolbarsDockArea)?.FitToStrips()
                 End If
                 Dim strip = tb.Strip
                 strip.Text = tb.Text

@@ -370,8 +370,6 @@ Namespace Infragistics.Win.UltraWinTree
             End Get
         End Property
 
-        Public Property DisplayStyle As Integer
-
         Public Property Override As Override
             Get
                 Return _override

@@ -151,7 +151,7 @@ Namespace Infragistics.Win
 
     Public Class FontData
         Public Event Changed As EventHandler
-        Private _bold, _italic, _underline, _strikeout As DefaultableBoolean
+        Private _bold, _italic, _underline As DefaultableBoolean
         Private _name As String
         Private _size As Single
 
@@ -177,14 +177,6 @@ Namespace Infragistics.Win
             End Get
             Set(value As DefaultableBoolean)
                 _underline = value : RaiseEvent Changed(Me, EventArgs.Empty)
-            End Set
-        End Property
-        Public Property Strikeout As DefaultableBoolean
-            Get
-                Return _strikeout
-            End Get
-            Set(value As DefaultableBoolean)
-                _strikeout = value : RaiseEvent Changed(Me, EventArgs.Empty)
             End Set
         End Property
         Public Property Name As String
@@ -216,7 +208,7 @@ Namespace Infragistics.Win
         Public ReadOnly Property HasValues As Boolean
             Get
                 Return _bold <> DefaultableBoolean.Default OrElse _italic <> DefaultableBoolean.Default OrElse
-                    _underline <> DefaultableBoolean.Default OrElse _strikeout <> DefaultableBoolean.Default OrElse
+                    _underline <> DefaultableBoolean.Default OrElse
                     Not String.IsNullOrEmpty(_name) OrElse _size > 0
             End Get
         End Property
@@ -228,7 +220,6 @@ Namespace Infragistics.Win
             style = Flag(style, FontStyle.Bold, _bold)
             style = Flag(style, FontStyle.Italic, _italic)
             style = Flag(style, FontStyle.Underline, _underline)
-            style = Flag(style, FontStyle.Strikeout, _strikeout)
             Dim family = If(String.IsNullOrEmpty(_name), baseFont.FontFamily.Name, _name)
             Dim size = If(_size > 0, _size, baseFont.SizeInPoints)
             Try
@@ -340,22 +331,13 @@ Namespace Infragistics.Win
 
         ' Stored only (drawing details Windows Forms controls don't have).
         Public Property BackColor2 As Color
-        Public Property BackColorDisabled As Color
-        Public Property BackColorDisabled2 As Color
-        Public Property BackColorAlpha As Alpha
         Public Property BackGradientStyle As GradientStyle
         Public Property BackGradientAlignment As GradientAlignment
-        Public Property BackHatchStyle As Integer
-        Public Property ForeColorDisabled As Color
         Public Property BorderColor As Color
-        Public Property BorderColor2 As Color
         Public Property BorderColor3DBase As Color
         Public Property BorderAlpha As Alpha
         Public Property ForegroundAlpha As Alpha
-        Public Property ImageAlpha As Alpha
         Public Property ThemedElementAlpha As Alpha
-        Public Property AlphaLevel As Short
-        Public Property ImageBackground As Image
         Public Property ImageHAlign As HAlign
         Public Property ImageVAlign As VAlign
         Public Property TextTrimming As TextTrimming

@@ -63,9 +63,27 @@ Namespace Infragistics.Win
         End Function
         Public Function ValueListItemFromValue(value As Object) As ValueListItem
             For Each i In Me
-                If Object.Equals(i.DataValue, value) OrElse (i.DataValue IsNot Nothing AndAlso value IsNot Nothing AndAlso
-                        Not TypeOf value Is DBNull AndAlso i.DataValue.ToString() = value.ToString()) Then Return i
+                If SameValue(i.DataValue, value) Then Return i
             Next
+            Return Nothing
+        End Function
+
+        ' Equal values, an enum member and its number, or numbers of different types are the same value.
+        Private Shared Function SameValue(a As Object, b As Object) As Boolean
+            If Object.Equals(a, b) Then Return True
+            If a Is Nothing OrElse b Is Nothing OrElse TypeOf a Is DBNull OrElse TypeOf b Is DBNull Then Return False
+            Dim x = Number(a), y = Number(b)
+            If x.HasValue AndAlso y.HasValue Then Return x.Value = y.Value
+            Return a.ToString() = b.ToString()
+        End Function
+
+        Private Shared Function Number(v As Object) As Decimal?
+            If TypeOf v Is [Enum] Then Return Convert.ToDecimal(Convert.ChangeType(v, [Enum].GetUnderlyingType(v.GetType())))
+            Select Case Type.GetTypeCode(v.GetType())
+                Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32, TypeCode.UInt32,
+                     TypeCode.Int64, TypeCode.UInt64, TypeCode.Single, TypeCode.Double, TypeCode.Decimal
+                    Return Convert.ToDecimal(v)
+            End Select
             Return Nothing
         End Function
         Protected Overrides Sub InsertItem(index As Integer, item As ValueListItem)
@@ -132,7 +150,6 @@ Namespace Infragistics.Win
         End Sub
         Public Property Key As String
         Public Property DisplayStyle As ValueListDisplayStyle
-        Public Property SortStyle As Integer
         Public Property Tag As Object
         Public ReadOnly Property ValueListItems As New ValueListItemsCollection()
 

@@ -3,26 +3,25 @@ Imports System.Net.Sockets
 Imports Xunit
 
 ' Starts the stand-ins the program's code talks to, once for all tests: the SQL Server stand-in
-' with a freshly seeded data folder on the port of the program's App.config, and the test card
-' (a PKCS#12 file whose VKN is the first seeded company's).
+' with a freshly seeded data folder on a free port, which the program's connection strings are
+' pointed at, and the test card (a PKCS#12 file whose VKN is the first seeded company's).
 Public Class StandIns
     Implements IDisposable
 
-    Public Const Port As Integer = 14330
+    Public ReadOnly Port As Integer
     Public Const Vkn As String = "1234567890"
     Public Const Pin As String = "1234"
-    Public ReadOnly Root As String
     Public ReadOnly Work As String
     Private ReadOnly _sql As Process
 
     Public Sub New()
-        Root = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(Root, "LinkGeneleDefter.slnx"))
-            Root = Path.GetDirectoryName(Root.TrimEnd(Path.DirectorySeparatorChar))
-        End While
         Work = Path.Combine(Path.GetTempPath(), "edefter-tests-" & Process.GetCurrentProcess().Id)
         Directory.CreateDirectory(Work)
-        Dim exe = Path.Combine(Root, "stubs", "SqlServer", "bin", "Debug", "SqlServer.exe")
+        Dim free As New TcpListener(Net.IPAddress.Loopback, 0)
+        free.Start()
+        Port = CType(free.LocalEndpoint, Net.IPEndPoint).Port
+        free.Stop()
+        Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServer.exe")
         _sql = Process.Start(New ProcessStartInfo("mono", $"""{exe}"" --port {Port} --data ""{Path.Combine(Work, "sql")}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim until = Now.AddSeconds(60)
         Do
@@ -35,6 +34,9 @@ Public Class StandIns
                 Threading.Thread.Sleep(300)
             End Try
         Loop
+        For Each name In {"masterconn", "userconn", "weakconn"}
+            Link.Common.Utils.Generics.ChangeConnectionStringSetting(name, Link.Common.Utils.Generics.ConnectionStringSectionType.ServerName, "127.0.0.1," & Port, False)
+        Next
         Dim card = Path.Combine(Work, "SmartCard.pfx")
         Link.Genel.Signature.SignatureHelper.MakeTestCard(card, Vkn, Pin)
         Environment.SetEnvironmentVariable("EDEFTER_CARD_PFX", card)

@@ -88,11 +88,21 @@ Namespace Link.Common.Utils.Generics
 
         Public ReadOnly Property ApplicationName As String
             Get
-                Dim setting As KeyValueConfigurationElement = Config.AppSettings.Settings("ApplicationName")
-                If setting Is Nothing Then Return ConfigurationManager.AppSettings("ApplicationName")
-                Return setting.Value
+                Return AppSetting("ApplicationName")
             End Get
         End Property
+
+        Public ReadOnly Property ApplicationDescription As String
+            Get
+                Return AppSetting("ApplicationDescription")
+            End Get
+        End Property
+
+        Private Function AppSetting(ByVal key As String) As String
+            Dim setting As KeyValueConfigurationElement = Config.AppSettings.Settings(key)
+            If setting Is Nothing Then Return ConfigurationManager.AppSettings(key)
+            Return setting.Value
+        End Function
 
         Public Property MasterDbName As String
             Get

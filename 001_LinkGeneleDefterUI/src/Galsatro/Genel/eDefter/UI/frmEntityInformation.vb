@@ -1,18 +1,22 @@
 Imports Link.Genel.eDefter.UI
-Imports Galsatro.Common.Controls
-Imports Galsatro.Common.Data
-Imports Galsatro.Common.Data.SQL
-Imports Galsatro.Common.Utils
-Imports Galsatro.Genel.eDefter.Utils
-Imports Galsatro.Genel.eDefter.Utils.Generics
-Imports Galsatro.Genel.Signature
+Imports Link.Common.Controls
+Imports Link.Common.Data
+Imports Link.Common.Data.SQL
+Imports Link.Common.Utils
+Imports Link.Genel.eDefter.Utils
+Imports Link.Genel.eDefter.Utils.Generics
+Imports Link.Genel.eDefter.Utils.Defter
+Imports Link.Genel.Signature
 
-Namespace Global.Galsatro.Genel.eDefter.UI
+Namespace Global.Link.Genel.eDefter.UI
 Partial Public Class frmEntityInformation
     Inherits System.Windows.Forms.Form
 
+#If False Then ' second copy, out of the build: the member is built once from the other part of the class
     Private _entityInfo As DataTable
+#End If
     Private _nonNumberEntered As Boolean
+#If False Then ' second copy, out of the build: the member is built once from the other part of the class
     Private _loadingData As Boolean
     Private _LastJournalStartDate As Long
     Private _LastJournalEndDate As Long
@@ -31,6 +35,7 @@ Partial Public Class frmEntityInformation
     Friend WithEvents dteTasfiyeTarihi As Infragistics.Win.UltraWinEditors.UltraDateTimeEditor
     Friend WithEvents lblTasfiyeTarihi As Infragistics.Win.Misc.UltraLabel
     Friend WithEvents chkKDVyeTabi As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+#End If
 
 #Region "Entity Information Data"
 
@@ -43,7 +48,7 @@ Partial Public Class frmEntityInformation
         _entityInfo = Me.Dal_Helper.ExecuteDataTable("SELECT * FROM entityInformation", "entityInformation")
         Dim result As DialogResult
         If _entityInfo.Rows.Count = 0 Then
-            result = GalsatroMessageBox.Show(
+            result = LinkMessageBox.Show(
                 "İşletme bilgileri kaydedilmedi. Şimdi kaydetmek istiyor musunuz?",
                 Me.Text,
                 MessageBoxButtons.YesNoCancel,
@@ -90,7 +95,7 @@ Partial Public Class frmEntityInformation
 
             ' Both bounds must be missing to skip the check; one stored bound is enough to go on.
             If Me._LastJournalStartDate <= 0 AndAlso Me._LastJournalEndDate <= 0 Then
-                GalsatroMessageBox.Show(
+                LinkMessageBox.Show(
                     "Son hazırlamış olduğunuz defter dosyalarına ait yevmiye dönemi İşletme Bilgileri'nde yer almadığı için Vergi Detayı'na konu olacak yevmiye hareketlerine bakılamadı.",
                     Me.Text,
                     MessageBoxButtons.OK,
@@ -145,7 +150,7 @@ Partial Public Class frmEntityInformation
             Return False
 
         Catch ex As Exception
-            GalsatroMessageBox.Show(
+            LinkMessageBox.Show(
                 "Bu mali yıl içerisinde son hazırlamış olduğunuz defterlerinizde vergi detayına konu olacak yevmiye hareketlerinin bulunması nedeniyle işletmenizin KDV'ye tabi olma durumunda değişiklik yapamazsınız!" & vbNewLine & vbNewLine & "İşlem Detayı: " & ex.Message,
                 Me.Text,
                 MessageBoxButtons.OK,
@@ -315,7 +320,7 @@ Partial Public Class frmEntityInformation
             ' A read-only fiscal start marks an entity whose ledger has already been produced. The
             ' choice is reverted to optTasfiyeOncesi.
             If dteFiscalYearStart.ReadOnly Then
-                GalsatroMessageBox.Show(
+                LinkMessageBox.Show(
                     "Tasfiye dönemi, yeni açılmış bir dönem olmalıdır. Bu işletmede daha önceden e-Defter oluşturulmuş, bu nedenle tasfiye dönemi olarak seçilemez!",
                     Me.Text,
                     MessageBoxButtons.OK,
@@ -339,7 +344,7 @@ Partial Public Class frmEntityInformation
 
     Private Sub chkKDVyeTabi_CheckedChanged(sender As Object, e As EventArgs) Handles chkKDVyeTabi.CheckedChanged
         If Not chkKDVyeTabi.Checked Then
-            If GalsatroMessageBox.Show(
+            If LinkMessageBox.Show(
                     """KDV'ye Tabi"" seçeneğinin değiştirilebilmesi için, bu mali yıl içerisinde son hazırlamış olduğunuz defter dosyalarınızda vergi detayına konu olacak yevmiye hareketleri kontrol edilecektir. Bu işlem defter dosyalarınızın boyut ve sayısına oranla uzun sürebilir. Devam etmek istiyor musunuz?",
                     Me.Text,
                     MessageBoxButtons.YesNo,

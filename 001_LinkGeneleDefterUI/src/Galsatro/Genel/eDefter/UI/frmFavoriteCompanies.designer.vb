@@ -1,5 +1,5 @@
 Imports Link.Genel.eDefter.UI
-Namespace Global.Galsatro.Genel.eDefter.UI
+Namespace Global.Link.Genel.eDefter.UI
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmFavoriteCompanies
     Inherits System.Windows.Forms.Form

@@ -1,10 +1,10 @@
 Imports Link.Genel.eDefter.UI
-Imports Galsatro.Common.Data.SQL
-Imports Galsatro.Genel.eDefter.Utils.Generics
-Imports Galsatro.Genel.eDefter.Utils
-Imports Galsatro.Genel.Signature
+Imports Link.Common.Data.SQL
+Imports Link.Genel.eDefter.Utils.Generics
+Imports Link.Genel.eDefter.Utils
+Imports Link.Genel.Signature
 
-Namespace Global.Galsatro.Genel.eDefter.UI
+Namespace Global.Link.Genel.eDefter.UI
 Public Class frmFavoriteCompanies
 
     Private Sub frmFavoriteCompanies_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -82,12 +82,12 @@ Public Class frmFavoriteCompanies
             ' One second, so each unreachable server delays the list only briefly.
             sb.ConnectTimeout = 1
 
-            Dim sDal As New Galsatro.Common.Data.DAL(sb.ConnectionString, False)
+            Dim sDal As New Link.Common.Data.DAL(sb.ConnectionString, False)
             Dim sHelper As New DALHelper(sDal)
 
             Dim res = sHelper.ExecuteScalar("SELECT entityIdentifier FROM entityInformation")
 
-            If res Is Nothing OrElse Galsatro.Genel.eDefter.Utils.Defter.RunReadOnly Then
+            If res Is Nothing OrElse Link.Genel.eDefter.Utils.Defter.RunReadOnly Then
                 Return True
             End If
 

@@ -1,7 +1,7 @@
 Imports Link.Genel.eDefter.UI
 Imports Infragistics.Win.UltraWinGrid
 
-Namespace Global.Galsatro.Genel.eDefter.UI
+Namespace Global.Link.Genel.eDefter.UI
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmJournal
     Inherits System.Windows.Forms.Form
@@ -40,9 +40,9 @@ Partial Class frmJournal
         Appearance17 = New Infragistics.Win.Appearance()
         Appearance98 = New Infragistics.Win.Appearance()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmJournal))
-        Me.UltraGroupBox1 = New Galsatro.Common.Controls.WinContainers.WinGroupBox()
+        Me.UltraGroupBox1 = New Link.Common.Controls.WinContainers.WinGroupBox()
         Me.Panel1 = New System.Windows.Forms.Panel()
-        Me.grdListe = New Galsatro.Common.Controls.GalsatroGrid()
+        Me.grdListe = New Link.Common.Controls.LinkGrid()
         Me.toolStripMain = New System.Windows.Forms.ToolStrip()
         Me.toolDropDownDefter = New System.Windows.Forms.ToolStripDropDownButton()
         Me.mnuToolDefterOnayla = New System.Windows.Forms.ToolStripMenuItem()
@@ -385,9 +385,9 @@ Partial Class frmJournal
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents UltraGroupBox1 As Galsatro.Common.Controls.WinContainers.WinGroupBox
+    Friend WithEvents UltraGroupBox1 As Link.Common.Controls.WinContainers.WinGroupBox
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents grdListe As Galsatro.Common.Controls.GalsatroGrid
+    Friend WithEvents grdListe As Link.Common.Controls.LinkGrid
     Friend WithEvents toolStripMain As System.Windows.Forms.ToolStrip
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel

@@ -1,5 +1,5 @@
 Imports Link.Genel.eDefter.UI
-Imports Galsatro.Common.Admin
+Imports Link.Common.Admin
 Imports System.Security
 Imports System.Security.Permissions
 Imports Infragistics.Win
@@ -9,11 +9,11 @@ Imports System.IO
 Imports System.Data.SqlClient
 Imports Infragistics.Documents.Excel
 Imports System.Xml
-Imports Galsatro.Common.Data
-Imports Galsatro.Common.Controls
-Imports Galsatro.Genel.eDefter.Utils
+Imports Link.Common.Data
+Imports Link.Common.Controls
+Imports Link.Genel.eDefter.Utils
 
-Namespace Global.Galsatro.Genel.eDefter.UI
+Namespace Global.Link.Genel.eDefter.UI
 ''' <summary>
 ''' Lists a period's journal entries with their lines, colours failing validation flags, and runs
 ''' the ledger and berat actions on JournalObject. In archive mode it only shows a given Defter.
@@ -105,7 +105,7 @@ Public Class frmJournal
             Me.mnuToolBeratSil.Enabled = False
             Me.mnuToolBeratGonder.Enabled = False
             Me.mnuToolBeratIndir.Enabled = False
-            GalsatroMessageBox.Show("Mevcut defter dönemini oluşturmaya ""e-Defter Oluşturma Paneli"" üzerinden başladığınız için bu ekrandan e-Defter işlemlerini yapamazsınız.", "Uyarı", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            LinkMessageBox.Show("Mevcut defter dönemini oluşturmaya ""e-Defter Oluşturma Paneli"" üzerinden başladığınız için bu ekrandan e-Defter işlemlerini yapamazsınız.", "Uyarı", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
 
     End Sub
@@ -226,11 +226,11 @@ Public Class frmJournal
 					rowIndex = _hdrObj.Rows.IndexOf(dRow)
 					' The header checks all use red, so only the tooltip differs; the call order
 					' sets the order of the messages.
-					ValidateRow(CInt(dRow("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.NotBalancedBooks, grdListe.Rows(rowIndex), Color.Red)
-					ValidateRow(CInt(dRow("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.InvalidEntryDate, grdListe.Rows(rowIndex), Color.Red)
-					ValidateRow(CInt(dRow("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.RequiredFieldsMissing, grdListe.Rows(rowIndex), Color.Red)
-					ValidateRow(CInt(dRow("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.NoMainAccountForSubAccount, grdListe.Rows(rowIndex), Color.Red)
-					ValidateRow(CInt(dRow("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.AccountWithoutSubAccount, grdListe.Rows(rowIndex), Color.Red)
+					ValidateRow(CInt(dRow("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.NotBalancedBooks, grdListe.Rows(rowIndex), Color.Red)
+					ValidateRow(CInt(dRow("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.InvalidEntryDate, grdListe.Rows(rowIndex), Color.Red)
+					ValidateRow(CInt(dRow("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.RequiredFieldsMissing, grdListe.Rows(rowIndex), Color.Red)
+					ValidateRow(CInt(dRow("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.NoMainAccountForSubAccount, grdListe.Rows(rowIndex), Color.Red)
+					ValidateRow(CInt(dRow("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.AccountWithoutSubAccount, grdListe.Rows(rowIndex), Color.Red)
 					' Unhides the row even when the invalid-only filter hid every row above.
 					grdListe.Rows(rowIndex).Hidden = False
 				Next
@@ -264,19 +264,19 @@ Public Class frmJournal
 								If cRowIndex = _detObj.Rows.IndexOf(CType(lRow.ListObject, DataRowView).Row) Then
 									' Each detail check has its own colour. When several flags are
 									' set, the last matching call in this list decides the colour.
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.AccountWithoutSubAccount, lRow, Color.PowderBlue)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.BadCompany, lRow, Color.Gold)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.BranchInvalid, lRow, Color.LightGreen)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.PeriodContainsDates, lRow, Color.SandyBrown)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.BadLedgerAccount, lRow, Color.IndianRed)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.NoMainAccountForSubAccount, lRow, Color.Plum)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.RequiredFieldsMissing, lRow, Color.DarkSeaGreen)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.AccountWithoutSubAccount, lRow, Color.PowderBlue)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.BadCompany, lRow, Color.Gold)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.BranchInvalid, lRow, Color.LightGreen)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.PeriodContainsDates, lRow, Color.SandyBrown)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.BadLedgerAccount, lRow, Color.IndianRed)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.NoMainAccountForSubAccount, lRow, Color.Plum)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.RequiredFieldsMissing, lRow, Color.DarkSeaGreen)
 
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.ToolargeAmount, lRow, Color.PaleVioletRed)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.DuplicateJournal, lRow, Color.DarkTurquoise)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.InvalidSubItems, lRow, Color.DarkKhaki)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.InvalidJournalnumber, lRow, Color.DarkKhaki)
-									ValidateRow(CInt(dDr("validation")), Galsatro.Genel.eDefter.Utils.Journal.JournalValidation.PaymentMethodNotExists, lRow, Color.HotPink)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.ToolargeAmount, lRow, Color.PaleVioletRed)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.DuplicateJournal, lRow, Color.DarkTurquoise)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.InvalidSubItems, lRow, Color.DarkKhaki)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.InvalidJournalnumber, lRow, Color.DarkKhaki)
+									ValidateRow(CInt(dDr("validation")), Link.Genel.eDefter.Utils.Journal.JournalValidation.PaymentMethodNotExists, lRow, Color.HotPink)
 									Exit For
 								End If
 							Next
@@ -350,20 +350,20 @@ Public Class frmJournal
 
 		If Not dteBasTar.IsDateValid Then
 			dteBasTar.Focus()
-			GalsatroMessageBox.Show("Başlangıç tarihi giriniz!")
+			LinkMessageBox.Show("Başlangıç tarihi giriniz!")
 			Exit Sub
 		End If
 
 		If Not dteBitTar.IsDateValid Then
 			dteBitTar.Focus()
-			GalsatroMessageBox.Show("Bitiş tarihi giriniz!")
+			LinkMessageBox.Show("Bitiş tarihi giriniz!")
 			Exit Sub
 		End If
 
 		' An end date before the start date is rejected; equal dates are allowed.
 		If dteBitTar.DateTime < dteBasTar.DateTime Then
 			dteBasTar.Focus()
-			GalsatroMessageBox.Show("Başlangıç tarihi bitiş tarihinden büyük olamaz giriniz!")
+			LinkMessageBox.Show("Başlangıç tarihi bitiş tarihinden büyük olamaz giriniz!")
 			Exit Sub
 		End If
 
@@ -391,26 +391,26 @@ Public Class frmJournal
 			' from frmDefinitions lets the save go on.
 			If String.IsNullOrWhiteSpace(Path.GetDirectoryName(JournalObject.FileName)) Then
 				Dim result = DialogResult.Cancel
-                If GalsatroMessageBox.Show("Dosya Dizin Tanımlamaları yapılmamış!" & vbCrLf & "Şimdi tanımlamak istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                If LinkMessageBox.Show("Dosya Dizin Tanımlamaları yapılmamış!" & vbCrLf & "Şimdi tanımlamak istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 					Dim frm As New frmDefinitions With {.StartPosition = FormStartPosition.CenterScreen, .ShowInTaskbar = False}
 					result = frm.ShowDialog()
 				End If
 
 				If result <> DialogResult.OK Then
-                    GalsatroMessageBox.Show("Dosya Dizin Tanımlamaları yapılmadan e-Defter kaydedilemez!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    LinkMessageBox.Show("Dosya Dizin Tanımlamaları yapılmadan e-Defter kaydedilemez!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 					Exit Sub
 				End If
 			End If
 
             ' Once a berat file exists, the ledger file can no longer be saved again.
             If File.Exists(JournalObject.BeratName) Then
-                GalsatroMessageBox.Show("Yevmiye Defterine ait berat dosyası oluşturulmuş!" & vbCrLf & "Berat dosyası oluşturulan elektronik defter tekrar kaydedilemez!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                LinkMessageBox.Show("Yevmiye Defterine ait berat dosyası oluşturulmuş!" & vbCrLf & "Berat dosyası oluşturulan elektronik defter tekrar kaydedilemez!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
 
             If File.Exists(JournalObject.FileName) Then
                 Dim result As DialogResult
-                result = GalsatroMessageBox.Show(JournalObject.Document_Info.EntriesComment & " oluşturulmuş!" & vbCrLf & "Tekrar oluşturmak istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                result = LinkMessageBox.Show(JournalObject.Document_Info.EntriesComment & " oluşturulmuş!" & vbCrLf & "Tekrar oluşturmak istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                 If result = DialogResult.No Then
                     Exit Sub
                 End If
@@ -425,10 +425,10 @@ Public Class frmJournal
             JournalObject.Serialize()
 
             SetWindowCaption()
-			GalsatroMessageBox.Show("""" & Path.GetFileName(JournalObject.FileName) & """ Yevmiye Defteri kaydedildi!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+			LinkMessageBox.Show("""" & Path.GetFileName(JournalObject.FileName) & """ Yevmiye Defteri kaydedildi!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
             JournalObject.RaiseEventEBookCreated()
         Catch ex As Exception
-            GalsatroMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
         ' Every early Exit Sub above happens before the wait cursor is set, so skipping this reset
         ' on those paths leaves no wait cursor behind.
@@ -447,11 +447,11 @@ Public Class frmJournal
             Dim warningMsg As String
             If ExtensionObject.ValidateCurrencyCode(ExtensionObject.EBookCurrencyCode) = False Then
                 warningMsg = "Defterin tutulacağı döviz cinsi olarak girilen '{0}' değeri ISO 4217 uluslararası para standartlarına uygun değildir." & vbCrLf & "Lütfen sisteminizde defterin tutulacağı döviz cinsi olarak {0} döviz cinsinin ISO 4217 karşılığını tanımlayın!"
-                GalsatroMessageBox.Show(String.Format(warningMsg, ExtensionObject.EBookCurrencyCode), WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                LinkMessageBox.Show(String.Format(warningMsg, ExtensionObject.EBookCurrencyCode), WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             Else
                 warningMsg = "Defterin tutulacağı döviz cinsi olarak Türk Lirası dışında bir döviz cinsi seçtiniz. Oluşturacağınz defterin döviz cinsi '{0}' olarak verilecektir." & vbCrLf & "Devam etmek istiyor musunuz?"
-                If GalsatroMessageBox.Show(String.Format(warningMsg, ExtensionObject.EBookCurrencyCode), WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
+                If LinkMessageBox.Show(String.Format(warningMsg, ExtensionObject.EBookCurrencyCode), WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                     Exit Sub
                 End If
             End If
@@ -483,9 +483,9 @@ Public Class frmJournal
             ' Selecting it reloads the grid through SelectionChanged.
             cboDefterDonem.SelectedItem = cboDefterDonem.Items(cboDefterDonem.Items.Count - 1)
 
-            GalsatroMessageBox.Show("Yevmiye onaylandı!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            LinkMessageBox.Show("Yevmiye onaylandı!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
-            GalsatroMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
         Me.ParentForm.Cursor = Cursors.Default
     End Sub
@@ -496,7 +496,7 @@ Public Class frmJournal
 
         Dim result As DialogResult
 
-        If GalsatroMessageBox.Show("Yevmiye Defterini silmek istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
+        If LinkMessageBox.Show("Yevmiye Defterini silmek istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
             Exit Sub
         End If
 
@@ -532,7 +532,7 @@ Public Class frmJournal
             ' answers No.
             JournalObject.RaiseEventEBookDeleted()
 
-            result = GalsatroMessageBox.Show(deleteOnay, WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            result = LinkMessageBox.Show(deleteOnay, WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
 
             If result = DialogResult.Yes Then
                 JournalObject.DeleteOnay() ' yevmiye defter silinmeye onay verilir
@@ -543,10 +543,10 @@ Public Class frmJournal
                 LedgerObject.Entity_Information.LastJournalLineNumberCounter = JournalObject.Entity_Information.LastJournalLineNumberCounter
 
                 SetWindowCaption()
-				GalsatroMessageBox.Show("Yevmiye periyodu onayı geri alındı", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+				LinkMessageBox.Show("Yevmiye periyodu onayı geri alındı", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
-            GalsatroMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         Me.ParentForm.Cursor = Cursors.Default
@@ -561,7 +561,7 @@ Public Class frmJournal
 
         Try
             If File.Exists(JournalObject.BeratName) Then
-                result = GalsatroMessageBox.Show(JournalObject.Document_Info.EntriesComment & " beratı oluşturulmuş!" & vbCrLf & "Tekrar oluşturmak istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                result = LinkMessageBox.Show(JournalObject.Document_Info.EntriesComment & " beratı oluşturulmuş!" & vbCrLf & "Tekrar oluşturmak istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                 If result = DialogResult.No Then
                     Exit Sub
                 End If
@@ -577,16 +577,16 @@ Public Class frmJournal
             ' Name. Renaming mnuToolBeratKaydet would send it down the time-stamp path.
             If CType(sender, ToolStripMenuItem).Name = "mnuToolBeratKaydet" Then
                 JournalObject.SerializeBerat(False)
-                GalsatroMessageBox.Show("""" & Path.GetFileName(JournalObject.BeratName) & """ Yevmiye Defteri Berat dosyası oluşturuldu!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                LinkMessageBox.Show("""" & Path.GetFileName(JournalObject.BeratName) & """ Yevmiye Defteri Berat dosyası oluşturuldu!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 JournalObject.SerializeBerat(True)
-                GalsatroMessageBox.Show("""" & Path.GetFileName(JournalObject.BeratName) & """ Yevmiye Defteri Berat dosyası zaman damgasıyla oluşturuldu!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                LinkMessageBox.Show("""" & Path.GetFileName(JournalObject.BeratName) & """ Yevmiye Defteri Berat dosyası zaman damgasıyla oluşturuldu!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
             SetWindowCaption()
             JournalObject.RaiseEventEBookCreated()
         Catch ex As Exception
-            GalsatroMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 		End Try
 
         Me.ParentForm.Cursor = Cursors.Default
@@ -603,7 +603,7 @@ Public Class frmJournal
             End If
 
             If Not File.Exists(JournalObject.BeratName) Then
-                GalsatroMessageBox.Show(JournalObject.Document_Info.EntriesComment & " '" & Path.GetFileName(JournalObject.BeratName) & "' oluşturulmamış!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                LinkMessageBox.Show(JournalObject.Document_Info.EntriesComment & " '" & Path.GetFileName(JournalObject.BeratName) & "' oluşturulmamış!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
 
@@ -616,7 +616,7 @@ Public Class frmJournal
                     Exit Sub
                 End If
             Catch ex As Exception
-                GalsatroMessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                LinkMessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End Try
 
@@ -624,10 +624,10 @@ Public Class frmJournal
 
             JournalObject.BeratiGonder()
 
-            GalsatroMessageBox.Show("Yevmiye Defter Beratı başarıyla GİB'e gönderildi!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            LinkMessageBox.Show("Yevmiye Defter Beratı başarıyla GİB'e gönderildi!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
             SetWindowCaption()
         Catch ex As Exception
-            GalsatroMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         Me.ParentForm.Cursor = Cursors.Default
@@ -640,7 +640,7 @@ Public Class frmJournal
     Private Sub mnuToolBeratIndir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolBeratIndir.Click
         ' Download is allowed only after the berat was sent or once it is approved or rejected.
         If JournalObject.Status <> Defter.DefterStatus.eBeratGonderildi AndAlso JournalObject.Status <> Defter.DefterStatus.eBeratOnaylandiRed Then
-            GalsatroMessageBox.Show("Yevmiye beratı gönderilmemiş!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show("Yevmiye beratı gönderilmemiş!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
 
@@ -652,11 +652,11 @@ Public Class frmJournal
 
         Try
             JournalObject.BeratiIndir(True)
-			GalsatroMessageBox.Show("GİB onaylı Yevmiye Defter Beratı indirildi, arşivleme yapabilirsiniz.", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+			LinkMessageBox.Show("GİB onaylı Yevmiye Defter Beratı indirildi, arşivleme yapabilirsiniz.", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
             SetWindowCaption()
             JournalObject.RaiseEventEBookCreated()
         Catch ex As Exception
-            GalsatroMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         Me.ParentForm.Cursor = Cursors.Default
@@ -667,7 +667,7 @@ Public Class frmJournal
 #Region "Berat Gönderimini Geri Al"
 
     Private Sub mnuToolBeratSil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolBeratSil.Click
-        If GalsatroMessageBox.Show("Yevmiye Defteri beratını silmek istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
+        If LinkMessageBox.Show("Yevmiye Defteri beratını silmek istiyor musunuz?", WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
             Exit Sub
         End If
 
@@ -685,15 +685,15 @@ Public Class frmJournal
 					, Defter.DefterStatus.eBeratImzalandi _
 					, Defter.DefterStatus.eBeratSozlesmesiOnaylandi
 
-                    If GalsatroMessageBox.Show(Me, "Mevcut defterin GİB'e gönderilen/indirilen beratları olabilir." & vbCrLf & _
+                    If LinkMessageBox.Show(Me, "Mevcut defterin GİB'e gönderilen/indirilen beratları olabilir." & vbCrLf & _
 																	"Silme işlemine devam etmek istiyor musunuz?", "DİKKAT!", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = DialogResult.No Then
                         Exit Sub
                     End If
-                    If GalsatroMessageBox.Show(Me, "GİB'e gönderilen beratlar silinmeden önce GİB portal üzerinden berat silme işlemi yapılmalıdır." & vbCrLf & _
+                    If LinkMessageBox.Show(Me, "GİB'e gönderilen beratlar silinmeden önce GİB portal üzerinden berat silme işlemi yapılmalıdır." & vbCrLf & _
                                                     "Bu aşamayı geçtiğinize ve silme işlemine devam etmek istediğinize emin misiniz?", "UYARI!", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = DialogResult.No Then
                         Exit Sub
                     End If
-                    If GalsatroMessageBox.Show(Me, "Silme işlemi sonrası bu işlemi geri alamayacaksınız. Emin değilseniz lütfen devam etmeyiniz." & vbCrLf & _
+                    If LinkMessageBox.Show(Me, "Silme işlemi sonrası bu işlemi geri alamayacaksınız. Emin değilseniz lütfen devam etmeyiniz." & vbCrLf & _
                                                     "Berat silme işlemini onaylıyor musunuz?", "GİB BERAT'ı SİLİNECEK!", MessageBoxButtons.YesNo, MessageBoxIcon.Error, MessageBoxDefaultButton.Button2) = DialogResult.No Then
                         Exit Sub
                     End If
@@ -705,10 +705,10 @@ Public Class frmJournal
             JournalObject.DeleteBerat()
 
             SetWindowCaption()
-            GalsatroMessageBox.Show("Yevmiye Defteri beratı silindi!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            LinkMessageBox.Show("Yevmiye Defteri beratı silindi!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Information)
             JournalObject.RaiseEventEBookDeleted()
         Catch ex As Exception
-            GalsatroMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         Me.ParentForm.Cursor = Cursors.Default
@@ -744,7 +744,7 @@ Public Class frmJournal
         Dim uniqueName As String
         Dim defterId As Integer
 
-        Dim galsatroDAL = New DAL(Galsatro.Common.Data.ConnectionTypes.MainDB, False, False, False)
+        Dim galsatroDAL = New DAL(Link.Common.Data.ConnectionTypes.MainDB, False, False, False)
         ' Lists the non-empty journal periods of this batch, oldest first. Quotes in BatchID are
         ' doubled. entriesType is compared to the enum name through ToString, while documentStatus
         ' gets eEmpty's numeric value, since concatenating a VB enum yields its number.
@@ -790,7 +790,7 @@ Public Class frmJournal
             grdListe.DataSource = CType(JournalObject.DataSource, DataSet)
             FormatGrid()
         Catch ex As Exception
-            GalsatroMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         Me.ParentForm.Cursor = Cursors.Default
@@ -807,7 +807,7 @@ Public Class frmJournal
             grdListe.DataSource = CType(_elektronikDefter.DataSource, DataSet)
             FormatGrid()
         Catch ex As Exception
-            GalsatroMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            LinkMessageBox.Show(ex.Message, WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         Me.ParentForm.Cursor = Cursors.Default
@@ -827,7 +827,7 @@ Public Class frmJournal
 
 #Region "Validation"
 
-    Private Sub ValidateRow(ByVal id As Integer, ByVal check As Galsatro.Genel.eDefter.Utils.Journal.JournalValidation, ByVal rowObject As UltraGridRow, ByVal rowColor As Color)
+    Private Sub ValidateRow(ByVal id As Integer, ByVal check As Link.Genel.eDefter.Utils.Journal.JournalValidation, ByVal rowObject As UltraGridRow, ByVal rowColor As Color)
         ' Validation codes are bit flags, so one id can carry several checks. Each set flag
         ' overwrites the back colour and appends its message on a new tooltip line. With two flags
         ' set, the row shows the colour of the later call and both messages.
@@ -1014,19 +1014,19 @@ Public Class frmJournal
         If JournalObject.DataSource.Tables("Header").Rows.Count = 0 Then
 			p = "Seçmiş olduğunuz döneme ait yevmiye kaydı bulunamadı, e-defter boş olarak oluşturulacak! Devam etmek istiyor musunuz?"
 
-			If GalsatroMessageBox.Show(p, Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then
+			If LinkMessageBox.Show(p, Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then
 				Return False
 			End If
 
 			p = JournalObject.Document_Info.PeriodCoveredStart.ToDate.ToString("MMMM yyyy") & " dönemine ait defterleriniz boş olarak hazırlanacaktır. Boş defter hazırlanması, ancak dönem içerisinde hiç bir işletme faaliyeti olmadıysa mümkündür. Bundan emin değilseniz lütfen mali müşavirinize başvurunuz!" & vbCrLf & _
 "Dönem içerisinde hiç bir işletme faaliyeti olmadığını ve defterin boş hazırlanacağını onaylıyor musunuz?"
 
-			If GalsatroMessageBox.Show(p, Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then
+			If LinkMessageBox.Show(p, Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then
 				Return False
 			End If
 		Else
             p = "Yevmiye Defterini onaylamak istiyor musunuz?"
-            If GalsatroMessageBox.Show(p, WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
+            If LinkMessageBox.Show(p, WINDOW_TEXT, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                 Return False
 			End If
 		End If
@@ -1037,7 +1037,7 @@ Public Class frmJournal
         Dim p = "{0} dönemine ait '" & JournalObject.FileName & "' isimli yevmiye defteriniz boş olarak hazırlanmıştır. Boş deftere ait berat dosyasının GİB'e gönderilmesini onaylıyor musunuz?"
         ' The question is asked only for an empty book, and it defaults to No.
         If IsBookEmpty(JournalObject.FileName) Then
-            If GalsatroMessageBox.Show(String.Format(p, JournalObject.Document_Info.PeriodCoveredStart.ToDate.ToString("MMMM yyyy")), Me.Text, _
+            If LinkMessageBox.Show(String.Format(p, JournalObject.Document_Info.PeriodCoveredStart.ToDate.ToString("MMMM yyyy")), Me.Text, _
                                    MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
                 Return False
             End If

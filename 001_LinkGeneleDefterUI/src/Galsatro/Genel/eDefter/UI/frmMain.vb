@@ -6,16 +6,17 @@ Imports System.ServiceProcess
 Imports System.Text
 Imports Infragistics.Win.UltraWinStatusBar
 Imports Infragistics.Win.UltraWinToolbars
-Imports Galsatro.Common.Admin
-Imports Galsatro.Common.Controls
-Imports Galsatro.Common.Data
-Imports Galsatro.Genel.eDefter.Utils
+Imports Link.Common.Admin
+Imports Link.Common.Controls
+Imports Link.Common.Data
+Imports Link.Genel.eDefter.Utils
 Imports System.Data.SqlClient
 Imports System.Collections.Generic
 
-Namespace Global.Galsatro.Genel.eDefter.UI
+Namespace Global.Link.Genel.eDefter.UI
 Partial Public Class frmMain
   Inherits System.Windows.Forms.Form
+#If False Then ' second copy, out of the build: the member is built once from the other part of the class
 
   ''' <summary>
   ''' Set right after every Application.Exit during startup, because Exit returns to the caller and
@@ -28,6 +29,7 @@ Partial Public Class frmMain
   Friend WithEvents tbmMain As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager
   Friend WithEvents menuTreeAdmin As Galsatro.Common.Controls.MenuTree
   Friend WithEvents statusBarAdmin As Infragistics.Win.UltraWinStatusBar.UltraStatusBar
+#End If
 
   ''' <summary>
   ''' Points the userconn, masterconn and weakconn connection strings of the given exe config at the
@@ -40,7 +42,7 @@ Partial Public Class frmMain
       Exit Sub
     End If
 
-    Dim appConfig As Configuration.Configuration
+    Dim appConfig As System.Configuration.Configuration
     appConfig = Nothing
 
     Dim solar7InıPath As String = Path.GetPathRoot(Environment.SystemDirectory) & "WINDOWS\SOLAR7.INI"
@@ -51,7 +53,7 @@ Partial Public Class frmMain
 
     Try
 
-      appConfig = Configuration.ConfigurationManager.OpenExeConfiguration(_ConfigPath)
+      appConfig = System.Configuration.ConfigurationManager.OpenExeConfiguration(_ConfigPath)
 
       For i = 0 To appConfig.ConnectionStrings.ConnectionStrings.Count - 1
         Dim connName As String = appConfig.ConnectionStrings.ConnectionStrings(i).Name.ToLower
@@ -75,14 +77,14 @@ Partial Public Class frmMain
       appConfig.Save()
 
     Catch ex As Exception
-      GalsatroMessageBox.Show(Path.GetFileName(_ConfigPath) & Galsatro.Common.Res.UI.GetString("Galsatro_Common_Admin_frmServerSec_SetConfigFile.Exception") & vbCrLf & ex.Message, Galsatro.Common.Res.UI.GetString("Galsatro_Common_Admin_frmServerSec.Caption"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+      LinkMessageBox.Show(Path.GetFileName(_ConfigPath) & Link.Common.Res.UI.GetString("Link_Common_Admin_frmServerSec_SetConfigFile.Exception") & vbCrLf & ex.Message, Link.Common.Res.UI.GetString("Link_Common_Admin_frmServerSec.Caption"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Try
 
   End Sub
 
   Public Sub SunucuSecim(Optional exitApp As Boolean = True)
 
-    Dim filmServersec As New Galsatro.Common.Admin.frmServerSec
+    Dim filmServersec As New Link.Common.Admin.frmServerSec
     filmServersec.bTestConnetion = False
     ' Connection testing is turned off only while this dialog is open, then turned back on.
     Dim ret As DialogResult = filmServersec.ShowDialog
@@ -215,14 +217,14 @@ Partial Public Class frmMain
       If frmEntityInformation.ShowDialog = DialogResult.OK Then
         Exit Sub
       Else
-        GalsatroMessageBox.Show("İşletme bilgileri tanımlanmadı. Uygulamaya devam edilemiyor!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        LinkMessageBox.Show("İşletme bilgileri tanımlanmadı. Uygulamaya devam edilemiyor!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Application.Exit()
         isFormClosingOnStart = True
         Exit Sub
       End If
 
     Catch ex As Exception
-      GalsatroMessageBox.Show("İşletme bilgileri alınırken hata oluştu. Hata:" & vbCrLf &
+      LinkMessageBox.Show("İşletme bilgileri alınırken hata oluştu. Hata:" & vbCrLf &
                               ex.Message & vbCrLf &
                               "Uygulamaya devam edilemiyor!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
       Application.Exit()
@@ -264,11 +266,11 @@ Partial Public Class frmMain
     ElseIf Generics.EBookApplication = Enums.EBookApplicationType.Gunes Then
       ' Kod is the detail database name from its tenth character on. Tarih is read as an OLE
       ' Automation date, and a missing row leaves the period panel unchanged.
-      MasterDal_Helper.Parameters("Kod") = Galsatro.Common.Utils.Generics.DetailDbName.Substring(9)
+      MasterDal_Helper.Parameters("Kod") = Link.Common.Utils.Generics.DetailDbName.Substring(9)
       MasterDal_Helper.Parameters("Tip") = 1
       Dim date1 As Object = MasterDal_Helper.ExecuteScalar("SELECT Tarih FROM SDK WHERE Kod=@Kod AND Tip=@Tip")
       If date1 Is Nothing Then Exit Sub
-      period = DateTime.FromOADate(CDouble(date1))
+      period = DateTime.FromOADate(CDbl(date1))
     Else
       Exit Sub
     End If
@@ -281,7 +283,7 @@ Partial Public Class frmMain
       End If
       Mesaj = Mesaj & "Muhasebe hesap dönemi başlangıç tarihi(" & period.ToString("dd/MM/yyyy") &
                   ") ile e-Defter Mali Yıl başlangıç tarihi(" & JournalObject.Entity_Information.FiscalYearStart.ToDate.ToString("dd/MM/yyyy") & ") uyumsuz!"
-      GalsatroMessageBox.Show(Mesaj & vbCrLf & "Lütfen gerekli düzenlemeyi yaptıktan sonra uygulamaya devam edin.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+      LinkMessageBox.Show(Mesaj & vbCrLf & "Lütfen gerekli düzenlemeyi yaptıktan sonra uygulamaya devam edin.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
       Dim f As New frmEntityInformation
       f.StartPosition = FormStartPosition.CenterScreen
       f.ShowInTaskbar = False
@@ -289,7 +291,7 @@ Partial Public Class frmMain
       ' The check runs again after the dialog, and the application stops if the dates still
       ' differ.
       If period <> JournalObject.Entity_Information.FiscalYearStart.ToDate Then
-        GalsatroMessageBox.Show(Mesaj & " Uygulamaya devam edilemiyor!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        LinkMessageBox.Show(Mesaj & " Uygulamaya devam edilemiyor!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Application.Exit()
         isFormClosingOnStart = True
         Exit Sub
@@ -333,7 +335,7 @@ Partial Public Class frmMain
         DTE.ExecuteNonQuery(xmldoc.SelectSingleNode(path).InnerXml)
       End If
     Catch ex As Exception
-      GalsatroMessageBox.Show("Veritabanı tablosu '" & len(2) & "'oluşturulamadı Hata:" & vbCrLf & ex.Message & vbCrLf & "Uygulamaya devam edilemiyor!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+      LinkMessageBox.Show("Veritabanı tablosu '" & len(2) & "'oluşturulamadı Hata:" & vbCrLf & ex.Message & vbCrLf & "Uygulamaya devam edilemiyor!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
       Application.Exit()
       isFormClosingOnStart = True
       Exit Sub
@@ -354,7 +356,7 @@ Partial Public Class frmMain
     Dim pin As String
     ' The stored PIN is looked up per XbrlIdentifier. Only a PIN typed into the dialog is handed
     ' to both signers here, and Cancel returns an empty string.
-    Dim confEle As Configuration.KeyValueConfigurationElement = Galsatro.Common.Utils.Generics.Config.AppSettings.Settings("SCData" & JournalObject.Entity_Information.XbrlIdentifier)
+    Dim confEle As System.Configuration.KeyValueConfigurationElement = Link.Common.Utils.Generics.Config.AppSettings.Settings("SCData" & JournalObject.Entity_Information.XbrlIdentifier)
     If confEle IsNot Nothing Then
       pin = Tools.DencryptText(confEle.Value).ToString
     Else

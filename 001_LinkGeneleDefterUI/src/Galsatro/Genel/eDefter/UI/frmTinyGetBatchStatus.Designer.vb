@@ -1,5 +1,5 @@
 Imports Link.Genel.eDefter.UI
-Namespace Global.Galsatro.Genel.eDefter.UI
+Namespace Global.Link.Genel.eDefter.UI
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmTinyGetBatchStatus
     Inherits System.Windows.Forms.Form
@@ -61,7 +61,7 @@ Partial Class frmTinyGetBatchStatus
         Me.lblAciklama = New Infragistics.Win.Misc.UltraLabel()
         Me.lblRemaining = New Infragistics.Win.Misc.UltraLabel()
         Me.ProgressBar1 = New System.Windows.Forms.ProgressBar()
-        Me.grdListe = New Galsatro.Common.Controls.GalsatroGrid()
+        Me.grdListe = New Link.Common.Controls.LinkGrid()
         Me.txtEntrieTypes = New System.Windows.Forms.TextBox()
         Me.txtMonths = New System.Windows.Forms.TextBox()
         Me.txtUniqueIDNumericLengths = New System.Windows.Forms.TextBox()
@@ -80,7 +80,7 @@ Partial Class frmTinyGetBatchStatus
         Me.toolExportToExcel = New System.Windows.Forms.ToolStripButton()
         Me.miniToolStrip = New System.Windows.Forms.ToolStrip()
         Me.UltraTabSharedControlsPage1 = New Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage()
-        Me.tbDefs = New Galsatro.Common.Controls.WinContainers.WinTabControl()
+        Me.tbDefs = New Link.Common.Controls.WinContainers.WinTabControl()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.UltraTabPageControl2.SuspendLayout()
         Me.grpLastCheckedDocument.SuspendLayout()
@@ -584,10 +584,10 @@ Partial Class frmTinyGetBatchStatus
     Friend WithEvents lblMonth As Infragistics.Win.Misc.UltraLabel
     Friend WithEvents lblYear As Infragistics.Win.Misc.UltraLabel
     Friend WithEvents UltraTabSharedControlsPage1 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
-    Friend WithEvents tbDefs As Galsatro.Common.Controls.WinContainers.WinTabControl
+    Friend WithEvents tbDefs As Link.Common.Controls.WinContainers.WinTabControl
     Friend WithEvents txtMonths As System.Windows.Forms.TextBox
     Friend WithEvents txtYears As System.Windows.Forms.TextBox
-    Friend WithEvents grdListe As Galsatro.Common.Controls.GalsatroGrid
+    Friend WithEvents grdListe As Link.Common.Controls.LinkGrid
     Friend WithEvents txtEntrieTypes As System.Windows.Forms.TextBox
     Friend WithEvents txtBeratStart As System.Windows.Forms.TextBox
     Friend WithEvents lblEntrieTypes As Infragistics.Win.Misc.UltraLabel

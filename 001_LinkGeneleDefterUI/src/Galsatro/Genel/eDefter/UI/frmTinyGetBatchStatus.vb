@@ -3,11 +3,11 @@ Imports System.Threading
 Imports Infragistics.Documents.Excel
 Imports Infragistics.Win.UltraWinGrid.ExcelExport
 Imports Infragistics.Win.UltraWinTabControl
-Imports Galsatro.Common.Admin
-Imports Galsatro.Common.Controls
-Imports Galsatro.Genel.eDefter.Utils
-Imports Galsatro.Genel.Signature
-Namespace Global.Galsatro.Genel.eDefter.UI
+Imports Link.Common.Admin
+Imports Link.Common.Controls
+Imports Link.Genel.eDefter.Utils
+Imports Link.Genel.Signature
+Namespace Global.Link.Genel.eDefter.UI
 Public Class frmTinyGetBatchStatus
     Private _smartCardPin As String = String.Empty
     Private _th As System.Threading.Thread
@@ -53,7 +53,7 @@ Public Class frmTinyGetBatchStatus
 
     Private Sub toolOk_Click(sender As Object, e As EventArgs) Handles toolOk.Click
         If String.IsNullOrEmpty(CType(Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier) Then
-            GalsatroMessageBox.Show(Me, "VKN boş olamaz!", "Uyarı!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            LinkMessageBox.Show(Me, "VKN boş olamaz!", "Uyarı!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
 
@@ -94,7 +94,7 @@ Public Class frmTinyGetBatchStatus
         ' This runs after every source has been tried. An empty or blank PIN stops the run before
         ' the worker thread starts.
         If String.IsNullOrWhiteSpace(_smartCardPin) Then
-            GalsatroMessageBox.Show(Me, "Akıllı kart pin numarası girilmemiş!", "Uyarı!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            LinkMessageBox.Show(Me, "Akıllı kart pin numarası girilmemiş!", "Uyarı!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
 
@@ -116,7 +116,7 @@ Public Class frmTinyGetBatchStatus
     End Sub
     Private Sub tmpGetBatchStatus()
         Dim dtListe As DataTable
-        Dim ws As Galsatro.Genel.eDefter.Utils.WebService = New Galsatro.Genel.eDefter.Utils.WebService(CType(Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier, _smartCardPin, AddressOf GIBServiceFinishedProcess)
+        Dim ws As Link.Genel.eDefter.Utils.WebService = New Link.Genel.eDefter.Utils.WebService(CType(Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier, _smartCardPin, AddressOf GIBServiceFinishedProcess)
         ' The bar's maximum is the number of combinations queried: types × years × months ×
         ' certificate range × ID lengths. With the designer defaults "YB,KB", "2014", "9", 1 to 3
         ' and "6" it is 2 × 1 × 1 × 3 × 1 = 6. CInt throws if the start or end box is not a
