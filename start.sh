@@ -15,6 +15,8 @@ mono stubs/SqlServer/bin/Debug/SqlServer.exe --port 14330 --data "$DATA/sql" >"$
 mono stubs/EBookService/bin/Debug/EBookService.exe --data "$DATA/ebook" >"$DATA/ebook.log" 2>&1 & pids+=($!)
 mono stubs/TimeStampServer/bin/Debug/TimeStampServer.exe --data "$DATA/tsa" >"$DATA/tsa.log" 2>&1 & pids+=($!)
 mono stubs/UpdateServer/bin/Debug/UpdateServer.exe >"$DATA/update.log" 2>&1 & pids+=($!)
+mono stubs/CloudStorage/bin/Debug/CloudStorage.exe --data "$DATA/cloud" >"$DATA/cloud.log" 2>&1 & pids+=($!)
+mono stubs/GibService/bin/Debug/GibService.exe --data "$DATA/gib" >"$DATA/gib.log" 2>&1 & pids+=($!)
 export EDEFTER_CARD_PFX="$DATA/SmartCard.pfx"
 [ -f "$EDEFTER_CARD_PFX" ] || mono stubs/Link.Genel.Signature/MakeTestCard/bin/Debug/MakeTestCard.exe --make-test-card "$EDEFTER_CARD_PFX" 1234567890 1234
 until (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null; do sleep 0.5; done

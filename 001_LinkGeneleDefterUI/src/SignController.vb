@@ -620,7 +620,7 @@ Public Class SignController
 
         For Each _signService As AsyncSignService In _services
             If Not _signService.Quarantined Then
-                Exit Function 'false
+                Return False
             End If
         Next
 

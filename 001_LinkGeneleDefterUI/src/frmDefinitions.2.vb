@@ -160,7 +160,7 @@ Partial Public Class frmDefinitions
         ' LoadPath overwrites txtEBookArchieve and _defTip on every call, so the order matters:
         ' the type loaded last (YevmiyeDefteri) is the one shown in the textbox and used by the
         ' folder browser.
-        LoadPath(Defter.DefterType.CariDefter)
+        LoadPath(Defter.DefterType.Kebir)
         LoadPath(Defter.DefterType.YevmiyeDefteri)
 
         LoadSecondaryFolderPath()
@@ -461,7 +461,7 @@ Partial Public Class frmDefinitions
         Try
 
             SavePathDefinitions(Defter.DefterType.YevmiyeDefteri)
-            SavePathDefinitions(Defter.DefterType.CariDefter)
+            SavePathDefinitions(Defter.DefterType.Kebir)
 
             ' Copying the old archive is offered only when the folder levels differ from the
             ' defaults and a ledger exists; the prompt names the fiscal year of the current
@@ -471,8 +471,8 @@ Partial Public Class frmDefinitions
                                        Me.Text, System.Windows.Forms.MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
 
                     CopyArchieve()
-                    ' The owner is cast to frmMain so its archive list reflects the copied files.
-                    CType(Me.Owner, frmMain).PopulateDefterArsiv()
+                    ' An owning frmMain's archive list is refreshed to show the copied files.
+                    TryCast(Me.Owner, frmMain)?.PopulateDefterArsiv()
                     LinkMessageBox.Show(Me, "e-Defter arşiv başarıyla yeni dizine kopyalandı!", Me.Text, System.Windows.Forms.MessageBoxButtons.OK, MessageBoxIcon.Information)
 
                 End If

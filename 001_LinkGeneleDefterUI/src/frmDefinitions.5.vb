@@ -450,10 +450,9 @@ Partial Public Class frmDefinitions
         'Max. Kayıt Sayısı
         If IsNumeric(txtMaxDefterKayitSayisi.Value) Then
             intMaxKayitSayisi = CType(txtMaxDefterKayitSayisi.Value, Integer)
-            ' The limit is exclusive: 119999 is stored and 120000 throws. The throw is outside
-            ' every Try here, so it reaches the caller and nothing below runs, DialogResult
-            ' included.
-            If intMaxKayitSayisi < 120000L Then
+            ' The limit is inclusive, as ValidateEntry's. The throw is outside every Try here, so
+            ' it reaches the caller and nothing below runs, DialogResult included.
+            If intMaxKayitSayisi <= 120000L Then
                 Generics.MaxDefterKayitSayisi = CType(txtMaxDefterKayitSayisi.Value, Integer)
             Else
                 Throw New Exception(String.Concat("Deftere Alınabilecek Maksimum Kayıt Sayısı değeri üst limit olan [", CLng(120000).ToString(), "]'i geçmemelidir!"))

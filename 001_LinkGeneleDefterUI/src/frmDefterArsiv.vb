@@ -230,7 +230,7 @@ Public Class frmDefterArsiv
             Generics.MuhasebeDal_Helper.Parameters("SEntry_LastActivityStep") = "LastActivityStep"
             Generics.MuhasebeDal_Helper.Parameters("SEntry_LastActivityPeriod") = "LastActivityPeriod"
             ' Removes both the saved step and the saved period of the EDefterWorkFlow section.
-            Generics.MuhasebeDal_Helper.ExecuteNonQuery("DELETE FROM SIN WHERE SSection=@SSection AND (SEntry=@LastActivityStep OR SEntry=@LastActivityPeriod)")
+            Generics.MuhasebeDal_Helper.ExecuteNonQuery("DELETE FROM SIN WHERE SSection=@SSection AND (SEntry=@SEntry_LastActivityStep OR SEntry=@SEntry_LastActivityPeriod)")
         Catch ex As Exception
             LinkMessageBox.Show("Dönem başarılı biçimde arşivlendi, ancak panel durumu temizleme işlemi sırasında hata oluştu." & vbNewLine &
                                 "Hata Detayı:" & ex.Message, "Durum Temizleme Hatası!", MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -388,7 +388,7 @@ Public Class frmDefterRollback
         Catch ex As Exception
             Call Utils.Generics.JournalObject.LogDocument("0", Utils.Defter.DefterType.Journal, Utils.Defter.DefterSteps.None, Utils.Defter.MessageType.Error, 0, ex.ToString())
         End Try
-        Call LinkMessageBox.Show("İşletme bilgileri okunamadı! Hata: " & Link.Common.Utils.Generics.ExcelReportFolderPath.ToString)
+        If Not RunSilent Then Call LinkMessageBox.Show("İşletme bilgileri okunamadı! Hata: " & Link.Common.Utils.Generics.ExcelReportFolderPath.ToString)
         Return Nothing
     End Function
 

@@ -302,9 +302,8 @@ Partial Public Class frmDefterWorkFlow
                 ' Defterler arasında dosya ismi organizasyon identifier kısmında tutarsızlık olup olmadığını kontrol eder.
                 Dim ilgiliDefterStatuleri() As Utils.Defter.DefterStatus = Nothing
 
-                ' From period 2019/01 on, the consistency check also covers the two inventory book
-                ' statuses. Earlier periods check only the opening/closing journal, the final
-                ' journal and the ledger.
+                ' These lists name GİB's book operation types, which no book row holds as its
+                ' status, so the consistency check below covers every book of the period.
                 If Utils.Generics.YevmiyeDonemi_201901_Ve_Sonrasi_Mi(_periodYear, _periodMonth) Then
                     ' 9. Maddeye göre 2019/01 yevmiyeye ait berat içerisindeki defterişlemetürü "1"" Kebir defteri
                     ' "2" Yevmiye defteri, "3" Envanter defteri, "4" Büyükdefter, "5" Yevmiye defterine yeni açılış kaydı,
@@ -320,7 +319,7 @@ Partial Public Class frmDefterWorkFlow
                 End If
 
 
-                If Not FileNameConsistency(Utils.DefterExceptions.E_FILE_NAME_INCONSISTENCY, ilgiliDefterStatuleri) Then Exit Sub
+                If Not FileNameConsistency(Utils.DefterExceptions.E_FILE_NAME_INCONSISTENCY, Nothing) Then Exit Sub
 
                 If Not CrossCheck_BalanceSheetAndJournalEntries() Then Exit Sub
 

@@ -159,16 +159,15 @@ Partial Public Class frmDefterWorkFlow
 
         '04.02.2019 tarihinden sonraki defterlerde sadece rapor beratı gönderilmeli.
         Dim acceptedStatusList As DefterStatus()
-        ' For these periods the report receipt statuses are also accepted, so books that already
-        ' reached the report receipt stage are picked up as well.
+        ' Books whose berat is made, or already sent (sent again), are picked up.
         If YevmiyeDonemi_201901_Ve_Sonrasi_Mi(_periodYear, _periodMonth) Then
             acceptedStatusList = {DefterStatus.DefterBeratiGibeYuklendi,
-                                  DefterStatus.DefterBeratiGibdenIndirildi,
+                                  DefterStatus.BeratCreated,
                                   DefterStatus.RaporBeratiGibeYuklendi,
-                                  DefterStatus.RaporBeratiGibdenIndirildi}
+                                  DefterStatus.BeratCreated}
         Else
             acceptedStatusList = {DefterStatus.DefterBeratiGibeYuklendi,
-                                  DefterStatus.DefterBeratiGibdenIndirildi}
+                                  DefterStatus.BeratCreated}
         End If
 
         dtYevmiye = GetDocumentInfoData(JournalObject.Entity_Information.BatchID, DefterType.Yevmiye.ToString, acceptedStatusList)

@@ -108,6 +108,8 @@ Partial Public Class frmDefterWorkFlow
 
     Private Sub ArchieveDocument(Optional ByVal PeriodYear As Integer = 0,
                               Optional ByVal PeriodMonth As Integer = 0)
+        Dim keptPeriod = {_periodYear, _periodMonth}
+        If PeriodYear > 0 AndAlso PeriodMonth > 0 Then _periodYear = PeriodYear : _periodMonth = PeriodMonth
         Try
             ArchieveDocumentLocal(PeriodYear, PeriodMonth)
             ' "0" is passed as the document id because this log line covers the whole batch, not
@@ -116,6 +118,8 @@ Partial Public Class frmDefterWorkFlow
         Catch ex As Exception
             JournalObject.LogDocument("0", Defter.DefterType.YevmiyeDefteri, Defter.DefterSteps.ArsivleDefter, Defter.MessageType.Exception, 0, "Arşivleme Hatası!" & vbCrLf & ex.ToString)
             Throw ex
+        Finally
+            _periodYear = keptPeriod(0) : _periodMonth = keptPeriod(1)
         End Try
     End Sub
 

@@ -437,7 +437,7 @@ Partial Public Class frmDefterWorkFlow
                         tmpYear = CType(frmTinyArchieveObj.cboYear.Value, Integer)
                         tmpMonth = CType(frmTinyArchieveObj.cboMonth.Value, Integer)
 
-                        If tmpMonth > 0 AndAlso tmpMonth > 0 Then
+                        If tmpYear > 0 AndAlso tmpMonth > 0 Then
                             '
                             ' işlemleri background çalıştır
                             '

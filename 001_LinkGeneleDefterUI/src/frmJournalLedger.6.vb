@@ -9,13 +9,13 @@ Partial Public Class frmJournalLedger
     Private Sub toolExportToExcel_Click(sender As Object, e As EventArgs) Handles toolExportToExcel.Click
         Dim entryType As eDefter.Utils.Defter.DefterType = Defter.DefterType.Undefined
 
-        ' Undefined means the form shows the journal and trial balance tabs. Any other type
+        ' The journal type means the journal or trial balance tab is shown. The ledger type
         ' exports the ledger grid in the outer Else branch.
-        If _activeEntriesType = eDefter.Utils.Defter.DefterType.Undefined Then
+        If _activeEntriesType <> eDefter.Utils.Defter.DefterType.Kebir Then
             If Not IsNothing(tabMain.SelectedTab) Then
-                ' Selecting the LedgerAssets tab sends the export to the trial balance grid. Any
+                ' Selecting the trial balance tab sends the export to the trial balance grid. Any
                 ' other tab, or no tab at all, exports the journal.
-                If tabMain.SelectedTab.Key = Defter.DefterType.LedgerAssets.ToString() Then
+                If tabMain.SelectedTab.Key = Defter.DefterType.MizanOzeti.ToString() Then
                     entryType = Defter.DefterType.LedgerAssets
                 End If
 

@@ -20,7 +20,7 @@ Partial Public Class frmJournalLedger
         Dim tsql As String = "SELECT uniqueID,documentId,periodCoveredStart,periodCoveredEnd,lastJournalLineNumberCounter,divisionMethod " &
                                           "FROM documentInformation WHERE batchID='" & Replace(Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.BatchID, "'", "''") & "'" &
                                                      " AND entriesType='" & Link.Genel.eDefter.Utils.Defter.DefterType.Journal.ToString & "'" &
-                                                     " AND documentStatus<>" & Link.Genel.eDefter.Utils.Defter.DefterStatus.Created &
+                                                     " AND documentStatus<>" & Link.Genel.eDefter.Utils.Defter.DefterStatus.Empty &
                          " ORDER BY periodCoveredStart,lastJournalLineNumberCounter"
 
         _defterData = dalastik.ExecuteDataTable(tsql)
@@ -340,10 +340,10 @@ Partial Public Class frmJournalLedger
             .Bands(0).Override.SummaryFooterCaptionVisible = Infragistics.Win.DefaultableBoolean.False
 
             ' The description column carries the "Genel Toplam" caption through a Count summary.
-            ' The two amount columns are summed.
+            ' The two amount columns get the ledger's debit and credit totals (SummaryCalculatorLedger).
             AddFooterColumnLedger(.Bands(0), "accountMainDescription", Infragistics.Win.UltraWinGrid.SummaryType.Count, "Genel Toplam", Infragistics.Win.HAlign.Left, Nothing)
-            AddFooterColumnLedger(.Bands(0), "TotalDebit", Infragistics.Win.UltraWinGrid.SummaryType.Sum, "{0:N}", Infragistics.Win.HAlign.Right, "D")
-            AddFooterColumnLedger(.Bands(0), "TotalCredit", Infragistics.Win.UltraWinGrid.SummaryType.Sum, "{0:N}", Infragistics.Win.HAlign.Right, "C")
+            AddFooterColumnLedger(.Bands(0), "TotalDebit", Infragistics.Win.UltraWinGrid.SummaryType.Custom, "{0:N}", Infragistics.Win.HAlign.Right, "D")
+            AddFooterColumnLedger(.Bands(0), "TotalCredit", Infragistics.Win.UltraWinGrid.SummaryType.Custom, "{0:N}", Infragistics.Win.HAlign.Right, "C")
 
         End With
 

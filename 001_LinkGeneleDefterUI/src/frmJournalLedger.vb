@@ -113,7 +113,8 @@ Partial Public Class frmJournalLedger
     Private _nonNumberEntered As Boolean
     Private _waitingForm As frmWaiting
     Private _defterStep As DefterSteps
-    Private _activeEntriesType As DefterType
+    ' The form opens on the journal tab.
+    Private _activeEntriesType As DefterType = DefterType.Journal
     Private Const WINDOW_TEXT As String = "Yevmiye / Kebir Defteri"
 
 #End Region

@@ -17,7 +17,7 @@ Partial Public Class frmMizan
 
     ''' <summary>
     ''' Fills grd with the trial balance for the current mode and filters, and sets the four
-    ''' totals used elsewhere. Throws when no rows match.
+    ''' totals used elsewhere. No matching rows leave the grid empty.
     ''' </summary>
     Private Sub FillGrid2(grd As LinkGrid, bView As Boolean)
         arrMonths.Clear()
@@ -199,9 +199,6 @@ Partial Public Class frmMizan
             End Try
         End If
 
-        ' Only the totals table is checked here; an empty detail table still shows its totals.
-        If dt.Rows.Count <= 0 Then Throw New Exception("Belirtilen kriterlere uygun mizan kaydı bulunamadı.")
-
         Dim ds = New DataSet()
         ds.Tables.Add(dt)
         If bView AndAlso optTree.Checked Then
@@ -274,10 +271,10 @@ Partial Public Class frmMizan
 
     ''' <summary>
     ''' Reads the archive root from SIN (section EDefterPath_journal, entry root), then rebuilds
-    ''' balances from the first day of the month holding the latest periodCoveredEnd through
-    ''' that date. It returns without work when there are no documents.
+    ''' balances for the month holding the latest periodCoveredEnd, or for the year and period
+    ''' given. It returns without work when there are no documents.
     ''' </summary>
-    Public Sub SyncBalanceTable_ForTheLastMonth(Optional batchID As String = "", Optional startNum As Long = -1, Optional endNum As Long = -1)
+    Public Sub SyncBalanceTable_ForTheLastMonth(Optional batchID As String = "", Optional year As Long = -1, Optional period As Long = -1)
         Dim helperDAL = New DALHelper(New DAL(ConnectionTypes.EDefter, False, False, False))
         helperDAL.Parameters("SSection") = "EDefterPath_journal"
         Dim dtPath = helperDAL.ExecuteDataTable("SELECT SEntry, SValue FROM SIN WHERE SSection=@SSection", "")
@@ -295,6 +292,8 @@ Partial Public Class frmMizan
         Dim strSQL As String = "select max(periodCoveredEnd) FROM documentInformation"
         Dim dal As New DALHelper(New DAL(ConnectionTypes.Journal, False, False, False))
         Dim value As Object = dal.ExecuteScalar(strSQL)
+        ' A year and period given on the command line choose that month instead.
+        If year > 0 AndAlso period > 0 Then value = CLng(New DateTime(CInt(year), CInt(period), 1).ToOADate)
 
         Dim lastDate As Defter.glDate
         Dim dateBas As Defter.glDate
@@ -305,16 +304,14 @@ Partial Public Class frmMizan
         If Not IsDBNull(value) AndAlso CLng(value) > 0 Then
             lngBitTar = CLng(value)
             If lngBitTar <= 0 Then Exit Sub
-            lastDate = New Defter.glDate(Defter.DefterBitTarih(lngBitTar))
+            lastDate = New Defter.glDate(Defter.DefterBitTarih(lngBitTar - 1))
             If Not IsNothing(lastDate) Then
                 If lastDate.ToDate = Nothing Then Exit Sub
-                ' A last date on the 17th gives a range from the 1st to the 17th of the same
-                ' month.
                 dateBas = New Defter.glDate(New DateTime(lastDate.ToDate.Year, lastDate.ToDate.Month, 1))
                 If Not IsNothing(dateBas) Then
                     If dateBas.ToDate = Nothing Then Exit Sub
                     If dateBas.ToDate > lastDate.ToDate Then Exit Sub
-                    FillBalanceDataToTable(dateBas.ToDate, lastDate.ToDate, batchID, startNum, endNum)
+                    FillBalanceDataToTable(dateBas.ToDate, lastDate.ToDate, batchID)
                 End If
 
             End If

@@ -5,10 +5,10 @@ Public Class frmUygulamaSurumu
         Get
             If String.IsNullOrEmpty(_ProductID) Then
                 Dim kvElement As System.Configuration.KeyValueConfigurationElement
-                ' DBSeries is read from the executable's own config file only while no ID is set.
+                ' ProductSeries is read from the executable's own config file only while no ID is set.
                 ' A missing key leaves it empty, so the file is read again on the next access.
                 Dim exeConfig As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(My.Application.Info.DirectoryPath & "\" & My.Application.Info.AssemblyName & ".exe")
-                kvElement = exeConfig.AppSettings.Settings("DBSeries")
+                kvElement = exeConfig.AppSettings.Settings("ProductSeries")
                 If kvElement IsNot Nothing Then
                     _ProductID = kvElement.Value.ToString
                 End If

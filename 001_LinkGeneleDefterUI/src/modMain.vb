@@ -572,7 +572,7 @@ Module modMain
                 configuration.AppSettings.Settings.Remove("SCData" & vkn)
             End If
         End If
-        configuration.Save()
+        configuration.Save(System.Configuration.ConfigurationSaveMode.Full)
 
     End Sub
 
@@ -1531,7 +1531,7 @@ Module modMain
         ' Example: "C:\Arsiv\1111111111\01.01.2018-31.12.2018\11\1111111111-201811-Y-1-1.zip"
         ' reversed gives the file name, "11", the fiscal year folder, "1111111111", "Arsiv" and
         ' "C:".
-        For Each row In FilePath.Split("\")
+        For Each row In FilePath.Split("\"c, "/"c)
             rName.Add(row)
         Next
 

@@ -49,6 +49,8 @@ Public Class DALHelper
 
     Public Property Transaction As SqlTransaction
         Get
+            ' one committed or rolled back through the DAL is over
+            If _transaction IsNot Nothing AndAlso _transaction.Connection Is Nothing Then _transaction = Nothing
             Return If(_transaction, _dal.Transaction)
         End Get
         Set(value As SqlTransaction)

@@ -62,7 +62,7 @@ Partial Public MustInherit Class Defter
     End Enum
 
     ' documentInformation.documentStatus: 0 none, 1 being made, 2 approved (its documentInformation row
-    ' made), 4 the books made and signed, 5 berat made, 17 ready to send, 6 sent, 8 accepted by GİB,
+    ' made; the create step (re)writes its unsigned files until it is signed), 4 the books made and signed, 5 berat made, 17 ready to send, 6 sent, 8 accepted by GİB,
     ' 18 berat downloaded, 9 archived; the rest apart.
     Public Enum DefterStatus
         Empty = 0
@@ -76,6 +76,7 @@ Partial Public MustInherit Class Defter
         CheckErrors = 2
         Onaylandi = 2
         UpdatedApproved = 2
+        Recalculate = 2
         PartialApproved = 3
         Signed = 4
         eDefter_XBRL_olusturuldu = 4
@@ -101,6 +102,7 @@ Partial Public MustInherit Class Defter
         BeratCreated = 5
         BeratHesaplandi = 5
         eBeratImzalandi = 5
+        BeratGonderiminde = 5
         BeratGonderimeHazir = 17
         BeratSendError = 17
         BeratYuklemeBekliyor = 17
@@ -110,7 +112,6 @@ Partial Public MustInherit Class Defter
         GetBeratStatus = 6
         BeratResponseXmlSaved = 6
         BeratGonderildi = 6
-        BeratGonderiminde = 6
         BeratYuklendi = 6
         eBeratGonderildi = 6
         eBerat_Gonderildi = 6
@@ -159,7 +160,6 @@ Partial Public MustInherit Class Defter
         IslemSirasinda = 19
         ConversionCompleted = 20
         CRProcessing = 21
-        Recalculate = 22
         YevmiyeSonHali = 23
         EnvanterSonHali = 24
         EnvanterDonemSonuVersiyonu = 25
@@ -170,13 +170,25 @@ Partial Public MustInherit Class Defter
     ' A book step: the workflow's saved step (its buttons' Tag values 0-9), the step a journalLog
     ' record or a failed operation belongs to, the selector of GetDocuments_InPeriod. Names share a
     ' value only where the workflow sets one and reads the other.
+    ' frmJournalLedger's handlers set the step under one name and its worker dispatches it under
+    ' another: those names share one value. So do the workflow panel's: its worker runs the step of
+    ' a button's Tag (SaveCheck, FinalizeSaveCheck...), its completion handler tests the create step
+    ' as CreateJournal/CreateLedger, the signing step as EBookSendToSigner/EBookSignRequest/EBookSignWait.
     Public Enum DefterSteps
         None = -1
         ValidateBook = 0
+        SaveCheck = 0
         ApproveBook = 1
+        FinalizeSaveCheck = 1
         CreateBook = 2
+        CreateEDefterNormal = 2
+        CreateJournal = 2
+        CreateLedger = 2
         SignBook = 4
         DefterSignedByUser = 4
+        EBookSendToSigner = 4
+        EBookSignRequest = 4
+        EBookSignWait = 4
         CreateBerat = 5
         BeratCreate = 5
         UploadBerat = 7
@@ -186,33 +198,25 @@ Partial Public MustInherit Class Defter
         BeratIndirildi = 8
         ArchieveBook = 9
         ArchiveEBook = 9
+        SaveDocument = 9
         YevmiyeDefteriYuklemeIslemiBasladi = 10
         YevmiyeDefteriYuklendi = 11
         GENERATE_KEBIR_FOR_MADDE_NO = 12
         CreateYevmiyeEkler = 13
         Approve = 14
         ApproveDocument = 15
-        Journal_Approve = 16
+        Journal_Approve = ApproveDocument
         SiraNoVerIslemiBasladi = 17
-        CreateDocument = 18
-        CreateDocumentWithTimeStamp = 19
+        CreateDocument = CreateJournal
+        CreateDocumentWithTimeStamp = 24
         CreateDefterEBook = 20
-        CreateEDefterNormal = 21
-        CreateJournal = 22
-        CreateLedger = 23
         CreateAutoJournal = 24
         CreateAutoLedger = 25
-        SaveDocument = 26
-        Journal_Ledger_Save = 27
-        SaveCheck = 28
-        FinalizeSaveCheck = 29
-        Save_Sign_Zip_Register_Journal_Ledger_Berat = 30
+        Journal_Ledger_Save = CreateJournal
+        Save_Sign_Zip_Register_Journal_Ledger_Berat = CreateAutoJournal
         SignDocuments = 31
         BooksSigning = 32
         Signing = 33
-        EBookSendToSigner = 34
-        EBookSignRequest = 35
-        EBookSignWait = 36
         SignatureControl = 37
         CreateJournalBerat = 38
         CreateAutoJournalBerat = 39
@@ -220,10 +224,10 @@ Partial Public MustInherit Class Defter
         SerializeDefterRaporBerat = 41
         SerializeAutoDefterRaporBerat = 42
         EBerat_G = 43
-        EBerat_Imzalaniyor = 44
-        EBerat_Imzalaniyor_withTS = 45
-        MizanOzetiImzali_DefterRaporuBeratiImzalaniyor = 46
-        MizanOzetiImzali_DefterRaporuBeratiImzalaniyor_withTS = 47
+        EBerat_Imzalaniyor = CreateJournalBerat
+        EBerat_Imzalaniyor_withTS = CreateAutoJournalBerat
+        MizanOzetiImzali_DefterRaporuBeratiImzalaniyor = SerializeDefterRaporBerat
+        MizanOzetiImzali_DefterRaporuBeratiImzalaniyor_withTS = SerializeAutoDefterRaporBerat
         CreatedPackage = 48
         DefterPackagedUsingService = 49
         BeratYuklendi = 50
@@ -231,8 +235,8 @@ Partial Public MustInherit Class Defter
         PackageAndSendJournalBerat = 52
         PackageAndSendDefterRaporBerati = 53
         DefterUploadedSuccessfullyToGib = 54
-        EBerat_Indiriliyor = 55
-        EBerat_Gönderiliyor = 56
+        EBerat_Indiriliyor = DownloadBerat
+        EBerat_Gönderiliyor = PackageAndSendJournalBerat
         Archive = 57
         ArchiveDocument = 58
         ArchiveDocumentWithTimeStamp = 59
@@ -261,13 +265,15 @@ Partial Public MustInherit Class Defter
         Transmitted = 5
     End Enum
 
+    ' BeratDurumGIB.DurumKodu as the rollback reads it: the GİB client's -1 (no such package), 0 (GİB
+    ' holds it, approved) and 2 (refused) among them.
     Public Enum GIBResponseCodes
-        EBeratGonderilmedi = 0
+        EBeratGonderilmedi = -1
         EBERATMUKELLEFTASLAK = 1
-        EBERATMUKELLEFJOBBEKLEMEDE = 2
-        EBERATTEMELJOBBEKLEMEDE = 3
+        EBERATMUKELLEFJOBBEKLEMEDE = 3
+        EBERATTEMELJOBBEKLEMEDE = 0
         EBeratGonderilmedi_GeriAlmaIcinBeratDurumuSorgulanamadi = 4
-        GonderilecekEDefterDosyasininDurumuDegistirildi_GonderimIptalEdildi = 5
+        GonderilecekEDefterDosyasininDurumuDegistirildi_GonderimIptalEdildi = 2
         PIN_Kodlari_Eslesmiyor = 6
         PasswordExpired = 7
     End Enum

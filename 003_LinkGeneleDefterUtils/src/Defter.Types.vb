@@ -312,7 +312,7 @@ Partial Public MustInherit Class Defter
     Public Class DefterDocument
         Public DocumentID As Integer
         Public UniqueID As String = ""
-        Public EntriesType As String = ""
+        Public EntriesType As DefterType
         Public DefterUnSignedFullPath As String = ""
         Public DefterSignedFullPath As String = ""
         Public BeratFullPath As String = ""

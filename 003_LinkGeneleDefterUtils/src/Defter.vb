@@ -56,14 +56,17 @@ Partial Public MustInherit Class Defter
 
     Protected MustOverride ReadOnly Property BookType As DefterType
 
+    ' The book's file: that of the part Document_Info names (PartFileName).
     Public Overridable ReadOnly Property FileName As String
         Get
-            Return _fileName
+            Return PartFileName()
         End Get
     End Property
 
-    Public ReadOnly Property BeratName As String
+    ' The berat beside the book file (BeratPathOf); the stored name when no book file is known.
+    Public Overridable ReadOnly Property BeratName As String
         Get
+            If FileName <> "" Then Return BeratPathOf(FileName)
             Return _beratName
         End Get
     End Property
@@ -224,33 +227,9 @@ Partial Public MustInherit Class Defter
 
     Public MustOverride Function LoadVergiDetay() As DataTable
 
-    ' Fills the adapter's empty DataSource tables from an XBRL-GL book.
-    Public Overridable Sub DeSerialize(ByVal xbrlDocument As XmlDocument)
-        Throw New NotImplementedException()
-    End Sub
 #End Region
 
 #Region "Files, signature, berat (issues 11-14)"
-    Public Overridable Sub Serialize()
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Overridable Sub SerializeWithTimeStamp()
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Overridable Sub SerializeWithoutSignatureValue()
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Overridable Function SignEBook(ByVal dr As DataRow, ByVal checkSignature As Boolean, ByVal withTimeStamp As Boolean) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function CertificateValidityPeriod(ByRef isValid As Boolean) As String
-        Throw New NotImplementedException()
-    End Function
-
     ' The first sign server address of SignServerAddressesRows (column SValue), "" when none.
     Public ReadOnly Property SignServerAddress As String
         Get
@@ -275,82 +254,6 @@ Partial Public MustInherit Class Defter
         h.Parameters("periodCoveredEnd") = Document_Info.PeriodCoveredEnd.ToJulian
         Dim dt = h.ExecuteDataTable("SELECT TOP 1 * FROM documentInformation WHERE ISNULL(batchID,'')=@batchID AND entriesType=@entriesType AND periodCoveredStart>=@periodCoveredStart AND periodCoveredEnd<=@periodCoveredEnd ORDER BY documentId DESC", "documentInformation")
         Return If(dt.Rows.Count = 0, Nothing, dt.Rows(0))
-    End Function
-
-    Public Function MoveEBookFilesOnCloud(ByVal source As String, ByVal target As String, ByVal overwrite As Boolean) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function MoveDefterRaporBeratiOnCloud(ByVal source As String, ByVal target As String, ByVal overwrite As Boolean) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function DownloadEBookFilesFromCloud(ByVal beratFile As String) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function LateSendEBookFilesToCloud(ByVal beratFile As String, ByVal withBerat As Boolean) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function EDefterRaporBeratiGIBSorgulamasi() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Overridable Sub SerializeBerat(ByVal useTimeStamp As Boolean)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Overridable Sub SerializeDefterRaporBerat(ByVal useTimeStamp As Boolean)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function BeratiGonder() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function BeratiIndir(ByVal saveToDb As Boolean) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function EDefterRaporBeratiGonder() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function BeratDurumSorgulaGIB(ByVal onlyQuery As Boolean, ByVal forceCalculation As Boolean) As BeratDurumGIB
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function BeratDurumSorgulaGIBTEST(ByVal onlyQuery As Boolean, ByVal forceCalculation As Boolean) As BeratDurumGIB
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub DeleteBerat()
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Sub DeleteBerat_ForTrialBalance(ByVal year As Integer, ByVal month As Integer)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Overridable Sub Delete()
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function CheckBookConsistency() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub Archive(ByVal xmlDoc As XmlDocument, ByVal xsltDoc As XmlDocument, ByVal withTimeStamp As Boolean)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Shared Function GetDocuments_InPeriod(ByVal batchID As String, ByVal year As Integer, ByVal month As Integer, ByVal steps As DefterSteps) As List(Of DefterDocument)
-        Throw New NotImplementedException()
-    End Function
-
-    Public Shared Function DeletionPeriodCheck(ByVal periodDate As Long, ByRef message As String, ByVal defterYuklemeSekli As Integer) As Boolean
-        Throw New NotImplementedException()
     End Function
 
     ' The caption of a workflow panel stage; "" for the other steps.

@@ -407,7 +407,8 @@ Public Module Generics
     ' The program folder, where its settings files (e.g. xmlsignature-config.xml) lie.
     Public ReadOnly Property ConfigPath As String
         Get
-            Return AppDomain.CurrentDomain.BaseDirectory
+            ' callers append the file name, so it ends with a separator (a host may give it without)
+            Return AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         End Get
     End Property
 
@@ -470,13 +471,18 @@ Public Module Generics
         Throw New NotImplementedException()
     End Function
 
+    ' Renders the HTML file (a book or berat shown through its XSLT) into a PDF of the same name beside it; returns its path.
     Public Function GetPDF_FromHTML(ByVal htmlFile As String) As String
-        Throw New NotImplementedException()
+        Dim pdfFile As String = Path.ChangeExtension(htmlFile, ".pdf")
+        If PdfSharp.Fonts.GlobalFontSettings.FontResolver Is Nothing Then PdfSharp.Fonts.GlobalFontSettings.FontResolver = New PdfFontResolver()
+        ' Landscape, so that the wide line tables of a book fit the page.
+        Dim config As New TheArtOfDev.HtmlRenderer.PdfSharp.PdfGenerateConfig With {.PageSize = PdfSharp.PageSize.A4, .PageOrientation = PdfSharp.PageOrientation.Landscape}
+        config.SetMargins(20)
+        Using pdf = TheArtOfDev.HtmlRenderer.PdfSharp.PdfGenerator.GeneratePdf(File.ReadAllText(htmlFile), config)
+            pdf.Save(pdfFile)
+        End Using
+        Return pdfFile
     End Function
-
-    Public Sub GirilenVKNyeAitTumYillariYedekle(ByVal archiveFolder As String)
-        Throw New NotImplementedException()
-    End Sub
 #End Region
 
 #Region "Files and XML"

@@ -68,14 +68,25 @@ Public MustInherit Class IExtension
         _dal = Nothing
     End Sub
 
-    ' An entityInformation-shaped row from what the accounting program knows: the tax number and
-    ' the fiscal year.
+    ' An entityInformation-shaped row (every column of the company's table where it exists, as
+    ' frmEntityInformation reads them all) from what the accounting program knows: the tax number
+    ' and the fiscal year.
     Public Function CompanyDataFromErp() As DataRow
-        Dim dt As New DataTable("entityInformation")
-        dt.Columns.Add("entityIdentifier", GetType(String))
-        dt.Columns.Add("fiscalYearStart", GetType(Long))
-        dt.Columns.Add("fiscalYearEnd", GetType(Long))
+        Dim dt As DataTable = Nothing
+        Try
+            dt = Dal.ExecuteDataTable("SELECT * FROM entityInformation WHERE 1=0")
+        Catch
+        End Try
+        If dt Is Nothing Then dt = New DataTable("entityInformation")
+        If Not dt.Columns.Contains("entityIdentifier") Then dt.Columns.Add("entityIdentifier", GetType(String))
+        For Each c In {"fiscalYearStart", "fiscalYearEnd", "lastJournalPeriodStart"}
+            If Not dt.Columns.Contains(c) Then dt.Columns.Add(c, GetType(Long))
+        Next
         Dim r = dt.NewRow
+        ' Counters and dates start at zero: the form reads them as numbers.
+        For Each c As DataColumn In dt.Columns
+            If c.DataType IsNot GetType(String) AndAlso c.DataType IsNot GetType(Boolean) Then r(c) = 0
+        Next
         r("entityIdentifier") = VergiKimlikNumarasi
         Dim startMonth = MaliYilBaslangicAy
         If startMonth < 1 OrElse startMonth > 12 Then startMonth = 1

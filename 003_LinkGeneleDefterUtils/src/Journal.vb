@@ -179,7 +179,13 @@ Public MustInherit Class Journal
             If prev <> 0 AndAlso ln <> prev + 1 Then r("validation") = CInt(r("validation")) Or JournalValidation.SatirNumarasiUyusmuyor
             prev = ln
         Next
-        Return header.Select("validation>0").Length = 0 AndAlso detail.Select("validation>0").Length = 0
+        ' The marked entries and lines go to the log (journalLog), each with its reasons.
+        Dim bad = header.Select("validation>0").Concat(detail.Select("validation>0")).ToArray
+        For Each r In bad
+            Dim where = Date.FromOADate(CLng(r("Tarih"))).ToString("dd.MM.yyyy") & " fiş " & r(If(r.Table Is header, "EntryNumber", "DocumentReference")).ToString & " madde " & r(If(r.Table Is header, "EntryNumberCounter", "LineNumberCounter")).ToString
+            LogDocument(Document_Info.DocumentId.ToString, DefterType.YevmiyeDefteri, DefterSteps.ValidateBook, MessageType.Err, CInt(r("validation")), where & ": " & GetValidationErrorMessage(CInt(r("validation"))))
+        Next
+        Return bad.Length = 0
     End Function
 
     Private Shared Function Blank(ByVal r As DataRow, ByVal col As String) As Boolean
@@ -205,14 +211,18 @@ Public MustInherit Class Journal
         Next
     End Sub
 
-    ' Sets the period to work on: the month after the last approved one (the first of the fiscal
-    ' year before any). Throws when the company data is missing (7), the fiscal year has no period
-    ' left (34) or the period has not begun (33).
+    ' Sets the period to work on: the month after the last approved one (before any, the chosen or
+    ' the first month of the fiscal year). Throws when the company data is missing (7), the fiscal
+    ' year has no period left (34) or the period has not begun (33).
     Public Sub ValidateJournalPeriod()
         If Entity_Information.FiscalYearStart.ToJulian = 0 Then
             Throw New DefterException(DefterException.ErrorType.EntityError, "İşletme bilgileri (mali yıl başlangıcı) tanımlanmamış, yevmiye dönemi belirlenemiyor!")
         End If
         Dim lastEnd = Entity_Information.LastJournalPeriodEnd.ToJulian
+        ' Before any approval the first period is the month the caller chose inside the fiscal year
+        ' (the workflow's period list), else the fiscal year's first.
+        Dim chosen = Document_Info.PeriodCoveredStart.ToJulian
+        If lastEnd = 0 AndAlso chosen >= Entity_Information.FiscalYearStart.ToJulian AndAlso (Entity_Information.FiscalYearEnd.ToJulian = 0 OrElse chosen <= Entity_Information.FiscalYearEnd.ToJulian) Then lastEnd = chosen - 1
         If lastEnd = 0 Then lastEnd = Entity_Information.FiscalYearStart.ToJulian - 1
         If Entity_Information.FiscalYearEnd.ToJulian > 0 AndAlso lastEnd >= Entity_Information.FiscalYearEnd.ToJulian Then
             Throw New DefterException(DefterException.ErrorType.DonemKalmadi, "Mali yılın bütün dönemleri onaylanmış; onaylanacak yevmiye dönemi kalmadı.")
@@ -272,15 +282,17 @@ Public MustInherit Class Journal
         End If
     End Sub
 
-    ' Sets the month's period; the adapter then numbers the lines unless it finds them numbered.
+    ' Sets the month's period; the adapter then numbers the lines unless it finds them numbered, and
+    ' the approval it runs records the period in parts (InsertJournalParts).
     Public Overridable Sub ApproveAndAutoSplit(ByVal journalPeriodYear As Integer, ByVal journalPeriodMonth As Integer)
         Dim jul = CLng(Int(New Date(journalPeriodYear, journalPeriodMonth, 1).ToOADate)) - 1
         Document_Info.PeriodCoveredStart = New glDate(DefterBasTarih(jul))
         Document_Info.PeriodCoveredEnd = New glDate(DefterBitTarih(jul))
+        _autoSplitStart = Document_Info.PeriodCoveredStart.ToJulian
     End Sub
 
     ' Records the approved period: entityInformation's last period and numbers, and a
-    ' documentInformation row for the book; runs on the adapter's open transaction.
+    ' documentInformation row for each part of the book; runs on the adapter's open transaction.
     Public Sub UpdateJournalInformation(ByVal lastLineNumber As Decimal, ByVal lastLineNumberCounter As Long)
         Dim h As New DALHelper(Dal)
         Dim uniqueId = Entity_Information.LastJournalUniqueId + 1
@@ -288,7 +300,8 @@ Public MustInherit Class Journal
         Document_Info.DocumentId = If(docId Is Nothing OrElse docId Is DBNull.Value, 0, CInt(docId)) + 1
         Document_Info.UniqueID = uniqueId
         Document_Info.LineNumberEnd = lastLineNumber
-        InsertDocumentInformation(lastLineNumber, CInt(lastLineNumberCounter), uniqueId, 0, Document_Info.PeriodCoveredStart.ToJulian, Document_Info.PeriodCoveredEnd.ToJulian)
+        uniqueId = InsertJournalParts(lastLineNumber, CInt(lastLineNumberCounter), uniqueId)
+        Document_Info.UniqueID = uniqueId
         h.Parameters.Clear()
         h.Parameters("lastJournalLineNumber") = lastLineNumber
         h.Parameters("lastJournalLineNumberCounter") = lastLineNumberCounter
@@ -305,10 +318,10 @@ Public MustInherit Class Journal
         _status = DefterStatus.Approved
     End Sub
 
-    ' One documentInformation row for an approved journal part.
+    ' One documentInformation row for an approved journal part; its documentId is the part number
+    ' (0 for a book of one part), as the book's file name and the upload's checks have it.
     Protected Sub InsertDocumentInformation(ByVal lastLineNumber As Decimal, ByVal lastLineNumberCounter As Integer, ByVal uniqueId As Integer, ByVal partNo As Integer, ByVal periodStart As Long, ByVal periodEnd As Long)
         Dim h As New DALHelper(Dal)
-        Dim docId = h.ExecuteScalar("SELECT MAX(documentId) FROM documentInformation")
         h.Parameters("batchID") = Entity_Information.BatchID
         h.Parameters("uniqueID") = "YEV" & Date.FromOADate(periodStart).Year.ToString("0000") & uniqueId.ToString("000000")
         h.Parameters("entityIdentifier") = Entity_Information.XbrlIdentifier
@@ -318,7 +331,7 @@ Public MustInherit Class Journal
         h.Parameters("periodCoveredEnd") = periodEnd
         h.Parameters("lastJournalLineNumber") = lastLineNumber
         h.Parameters("lastJournalLineNumberCounter") = lastLineNumberCounter
-        h.Parameters("documentId") = If(docId Is Nothing OrElse docId Is DBNull.Value, 0, CInt(docId)) + 1
+        h.Parameters("documentId") = partNo
         h.Parameters("documentStatus") = CInt(DefterStatus.Approved)
         h.Parameters("createdVia") = CInt(Document_Info.CreatedVia)
         h.Parameters("divisionMethod") = CInt(Document_Info.DivisionMethod)
@@ -372,25 +385,9 @@ Public MustInherit Class Journal
 #End Region
 
 #Region "Later issues (11-14)"
-    Public Function GIBdenSubelerinBeratlariniSorgula(ByVal year As Integer, ByVal month As Integer, ByRef errorMessage As String, ByVal onlyQuery As Boolean) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
     Public Function YevmiyeDonemi_201901_Ve_Sonrasi_DefterRaporuBerati() As Boolean
         Return Generics.YevmiyeDonemi_201901_Ve_Sonrasi_Mi(Document_Info.PeriodCoveredStart.Year, Document_Info.PeriodCoveredStart.Month)
     End Function
-
-    Public Function FillBalanceTableFromJournalPeriod(Optional ByVal year As Integer = 0, Optional ByVal month As Integer = 0) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function CompareEntryDetailsWith_BalanceSheet_Journal() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub DeleteBalanceTableRecordsFromJournalPeriod()
-        Throw New NotImplementedException()
-    End Sub
 
     ' True when the tax-detail accounts moved in the month of the period.
     Public Function VergiDetayHareketiVarMi() As Boolean
@@ -404,34 +401,6 @@ Public MustInherit Class Journal
         Return LoadVergiDetay()
     End Function
 
-    Public Function CrossCheck_VergiDetayHareketi_IfExist_ForPreviousPeriod(ByVal periodStart As Long, ByVal periodEnd As Long, Optional ByVal p1 As Boolean = False, Optional ByVal p2 As Boolean = False, Optional ByVal p3 As Boolean = False, Optional ByVal p4 As String = "") As DataSet
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function Compare_PreviousVergiDetayi_With_NextVergiDetayi(ByVal previous As DataSet, ByVal nextDetail As DataTable) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function CrossCheck_BalanceSheetAndJournalEntries(ByVal d1 As Decimal, ByVal c1 As Decimal, ByVal d2 As Decimal, ByVal c2 As Decimal) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function CheckBookConsistency_For_CreatePackageSendDownload(ByVal p1 As Boolean, ByVal p2 As Boolean, ByVal p3 As Boolean, ByVal p4 As Boolean, ByVal p5 As Boolean, ByVal p6 As Boolean, ByVal p7 As Integer) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function CheckCloudLicense() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function CloudUsage_CrossCheck() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub CheckBeratDurum_ForPeriod(ByVal journal As Journal, ByVal ledger As Ledger, ByVal createdVia As DefterCreatedVia)
-        Throw New NotImplementedException()
-    End Sub
-
     ' Sets the status of the given documentInformation rows (keeping the one before).
     Public Sub UpdateDocumentInfo_With_Status(ByVal documents As DataTable, ByVal status As DefterStatus)
         If documents Is Nothing Then Return
@@ -444,21 +413,6 @@ Public MustInherit Class Journal
         Next
     End Sub
 
-    Public Function BalanceFileExportedBefore(ByVal fileName As String) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub GetFirstAndLastInfo(ByVal xdoc As XmlDocument, ByRef startLine As Long, ByRef endLine As Long, ByRef firstLineNo As String, ByRef lastLineNo As String)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function DeSerializeForOneAccount(ByVal xdoc As XmlDocument, ByVal account As String) As DataTable
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub DeSerializeAcc(ByVal xdoc As XmlDocument, ByVal dt As DataTable, ByRef dtSub As DataTable, ByVal dt1 As Long, ByVal dt2 As Long, ByVal l1 As Long, ByVal l2 As Long, ByVal h1 As String, ByVal h2 As String)
-        Throw New NotImplementedException()
-    End Sub
 #End Region
 
 End Class

@@ -50,6 +50,12 @@ Public Class ServiceStatus
                     host = u.Host
                     port = u.Port
                 End If
+                ' A setting HostAddress:<host> = "ip:port" points a named host at another address.
+                Dim mapped = Configuration.ConfigurationManager.AppSettings("HostAddress:" & host)
+                If Not String.IsNullOrEmpty(mapped) Then
+                    host = mapped.Split(":"c)(0)
+                    If mapped.Contains(":") Then port = CInt(mapped.Split(":"c)(1))
+                End If
                 Using c As New TcpClient
                     Dim r = c.BeginConnect(host, port, Nothing, Nothing)
                     _connected = r.AsyncWaitHandle.WaitOne(3000) AndAlso c.Connected

@@ -35,24 +35,4 @@ Public MustInherit Class TrialBalance
         Document_Info = document
     End Sub
 
-    Public Function CompareEntryDetailsWith_BalanceSheet() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function DownloadDefterRaporBeratiFromCloud() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub Archive_DefterRaporBerati(ByVal useArchiveSign As Boolean)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function LateSendDefterRaporBeratiToCloud() As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetHesapDetayOnly_Flatten() As DataTable
-        Throw New NotImplementedException()
-    End Function
-
 End Class

@@ -66,7 +66,14 @@ Namespace Infragistics.Win.UltraWinGrid
                 For Each dc As DataColumn In table.Columns
                     Columns.AddBound(dc)
                 Next
+                AddHandler table.Columns.CollectionChanged, AddressOf TableColumnsChanged
             End If
+        End Sub
+
+        ' A column added to the bound table after binding becomes a bound column of the band.
+        Private Sub TableColumnsChanged(sender As Object, e As System.ComponentModel.CollectionChangeEventArgs)
+            Dim dc = TryCast(e.Element, DataColumn)
+            If e.Action = System.ComponentModel.CollectionChangeAction.Add AndAlso dc IsNot Nothing AndAlso dc.Table Is Table AndAlso Not Columns.Exists(dc.ColumnName) Then Columns.AddBound(dc)
         End Sub
 
         Public ReadOnly Property Layout As UltraGridLayout

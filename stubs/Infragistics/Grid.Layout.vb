@@ -489,6 +489,8 @@ Namespace Infragistics.Win.UltraWinGrid
         End Sub
         Public Sub LoadFromXml(stream As Stream)
             Dim root = XElement.Load(stream)
+            ' A loaded layout replaces the layout's value lists too.
+            ValueLists.Clear()
             _pendingLayout = root
             ApplyPendingLayout()
         End Sub

@@ -120,6 +120,14 @@ Namespace Infragistics.Win.Misc
 
         Public Property ViewStyle As GroupBoxViewStyle
 
+        ' Without a header text the box keeps only its thin border, as the designers place a docked child at (2, 2).
+        Public Overrides ReadOnly Property DisplayRectangle As Rectangle
+            Get
+                If Text <> "" Then Return MyBase.DisplayRectangle
+                Return New Rectangle(2, 2, Math.Max(0, Width - 4), Math.Max(0, Height - 4))
+            End Get
+        End Property
+
         Public Property Appearance As Appearance
             Get
                 Return _link.Appearance

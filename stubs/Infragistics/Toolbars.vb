@@ -688,6 +688,24 @@ Namespace Infragistics.Win.UltraWinToolbars
             End Set
         End Property
 
+        ' The layout kept between runs: each toolbar's place and visibility.
+        Public Sub SaveAsXml(fileName As String)
+            Dim doc As New XDocument(New XElement("Toolbars", Toolbars.Select(Function(t) New XElement("Toolbar",
+                New XAttribute("Key", t.Key), New XAttribute("Visible", t.Visible),
+                New XAttribute("DockedPosition", t.DockedPosition.ToString()), New XAttribute("DockedRow", t.DockedRow)))))
+            doc.Save(fileName)
+        End Sub
+
+        Public Sub LoadFromXml(fileName As String)
+            For Each e In XDocument.Load(fileName).Root.Elements("Toolbar")
+                Dim key = CStr(e.Attribute("Key"))
+                Dim t = If(Toolbars.Exists(key), Toolbars(key), Toolbars.AddToolbar(key))
+                t.Visible = CBool(e.Attribute("Visible"))
+                t.DockedPosition = CType([Enum].Parse(GetType(DockedPosition), CStr(e.Attribute("DockedPosition"))), DockedPosition)
+                t.DockedRow = CInt(e.Attribute("DockedRow"))
+            Next
+        End Sub
+
         Friend Sub OnToolClick(e As ToolClickEventArgs)
             RaiseEvent ToolClick(Me, e)
         End Sub

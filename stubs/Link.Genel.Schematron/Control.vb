@@ -11,6 +11,13 @@ Namespace Link.Genel.Schematron
     Public Class Control
         Private Shared ReadOnly Xbrli As XNamespace = "http://www.xbrl.org/2003/instance"
         Private Shared ReadOnly Cor As XNamespace = "http://www.xbrl.org/int/gl/cor/2006-10-25"
+        Private Shared ReadOnly EDefter As XNamespace = "http://www.edefter.gov.tr"
+
+        ' The XBRL document: the root, or the one a berat or book report (edefter:berat, edefter:defterRaporu) wraps.
+        Private Shared Function Xbrl(ByVal doc As XDocument) As XElement
+            If doc.Root.Name.Namespace = EDefter AndAlso doc.Root.Element(Xbrli + "xbrl") IsNot Nothing Then Return doc.Root.Element(Xbrli + "xbrl")
+            Return doc.Root
+        End Function
 
         ' The schema check: document shape and value types. A file that is no XML throws.
         Public Shared Function SchemaControl(ByVal path As String) As String
@@ -51,11 +58,12 @@ Namespace Link.Genel.Schematron
 
         Private Shared Function SchemaErrors(ByVal doc As XDocument) As List(Of String)
             Dim errors As New List(Of String)
-            If doc.Root.Name <> Xbrli + "xbrl" Then
-                errors.Add(At(doc.Root) & "Kök eleman xbrli:xbrl olmalıdır, '" & doc.Root.Name.LocalName & "' bulundu.")
+            Dim root = Xbrl(doc)
+            If root.Name <> Xbrli + "xbrl" Then
+                errors.Add(At(root) & "Kök eleman xbrli:xbrl olmalıdır, '" & root.Name.LocalName & "' bulundu.")
                 Return errors
             End If
-            Dim entries = doc.Root.Elements(Cor + "accountingEntries").ToList()
+            Dim entries = root.Elements(Cor + "accountingEntries").ToList()
             If entries.Count <> 1 Then errors.Add("xbrli:xbrl altında bir adet gl-cor:accountingEntries olmalıdır, " & entries.Count & " bulundu.")
             For Each h In doc.Descendants(Cor + "entryHeader").Where(Function(x) x.Parent.Name <> Cor + "accountingEntries")
                 errors.Add(At(h) & "gl-cor:entryHeader, gl-cor:accountingEntries altında olmalıdır.")
@@ -108,7 +116,7 @@ Namespace Link.Genel.Schematron
 
         Private Shared Function SchematronErrors(ByVal doc As XDocument) As List(Of String)
             Dim errors As New List(Of String)
-            Dim entries = doc.Root.Element(Cor + "accountingEntries")
+            Dim entries = Xbrl(doc).Element(Cor + "accountingEntries")
             If entries Is Nothing Then
                 errors.Add("gl-cor:accountingEntries bulunamadı.")
                 Return errors

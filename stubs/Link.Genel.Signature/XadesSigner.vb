@@ -72,7 +72,24 @@ Namespace Link.Genel.Signature
         End Function
 
         ' Verifies every signature of the file; throws when there is none or one fails. Returns True otherwise.
+        ' A zip (a packed book or berat) is checked entry by entry.
         Public Function validateSignature(ByVal path As String) As Boolean
+            Dim head(1) As Byte
+            Using fs = File.OpenRead(path)
+                fs.Read(head, 0, 2)
+            End Using
+            If head(0) = AscW("P"c) AndAlso head(1) = AscW("K"c) Then
+                Using zip = IO.Compression.ZipFile.OpenRead(path)
+                    For Each entry In zip.Entries.Where(Function(e) e.Name.EndsWith(".xml", StringComparison.OrdinalIgnoreCase))
+                        Dim entryDoc As New XmlDocument With {.PreserveWhitespace = True}
+                        Using s = entry.Open()
+                            entryDoc.Load(s)
+                        End Using
+                        validateSignature(entryDoc)
+                    Next
+                End Using
+                Return True
+            End If
             Dim doc As New XmlDocument With {.PreserveWhitespace = True}
             doc.Load(path)
             Return validateSignature(doc)
@@ -115,8 +132,22 @@ Namespace Link.Genel.Signature
 
         ' The time stamp of the signature value, kept as the XAdES SignatureTimeStamp of an unsigned ds:Object.
         Private Sub AddTimeStamp(ByVal doc As XmlDocument, ByVal sigElement As XmlElement, ByVal sigId As String, ByVal signatureValue As Byte())
+            Dim x = sigElement.OwnerDocument
+            Dim obj = x.CreateElement("ds", "Object", SignedXml.XmlDsigNamespaceUrl)
+            Dim qp = x.CreateElement("xades", "QualifyingProperties", XADES_NAMESPACE)
+            qp.SetAttribute("Target", "#" & sigId)
+            Dim e = qp.AppendChild(x.CreateElement("xades", "UnsignedProperties", XADES_NAMESPACE)) _
+                      .AppendChild(x.CreateElement("xades", "UnsignedSignatureProperties", XADES_NAMESPACE)) _
+                      .AppendChild(x.CreateElement("xades", "SignatureTimeStamp", XADES_NAMESPACE)) _
+                      .AppendChild(x.CreateElement("xades", "EncapsulatedTimeStamp", XADES_NAMESPACE))
+            e.InnerText = Convert.ToBase64String(GetTimeStampToken(SHA256.Create().ComputeHash(signatureValue)))
+            obj.AppendChild(qp)
+            sigElement.AppendChild(obj)
+        End Sub
+
+        ' The RFC 3161 time-stamp token (DER) of a SHA-256 hash from the time-stamp server.
+        Public Function GetTimeStampToken(ByVal hash As Byte()) As Byte()
             If String.IsNullOrWhiteSpace(TimeStampHost) Then Throw New InvalidOperationException("Zaman damgası sunucusu tanımlı değil.")
-            Dim hash As Byte() = SHA256.Create().ComputeHash(signatureValue)
             Dim reqGen As New Org.BouncyCastle.Tsp.TimeStampRequestGenerator()
             reqGen.SetCertReq(True)
             Dim nonce As New Org.BouncyCastle.Math.BigInteger(64, New Org.BouncyCastle.Security.SecureRandom())
@@ -130,19 +161,8 @@ Namespace Link.Genel.Signature
             Dim reply As New Org.BouncyCastle.Tsp.TimeStampResponse(replyBytes)
             reply.Validate(req)
             If reply.TimeStampToken Is Nothing Then Throw New CryptographicException("Zaman damgası alınamadı: " & reply.GetStatusString())
-
-            Dim x = sigElement.OwnerDocument
-            Dim obj = x.CreateElement("ds", "Object", SignedXml.XmlDsigNamespaceUrl)
-            Dim qp = x.CreateElement("xades", "QualifyingProperties", XADES_NAMESPACE)
-            qp.SetAttribute("Target", "#" & sigId)
-            Dim e = qp.AppendChild(x.CreateElement("xades", "UnsignedProperties", XADES_NAMESPACE)) _
-                      .AppendChild(x.CreateElement("xades", "UnsignedSignatureProperties", XADES_NAMESPACE)) _
-                      .AppendChild(x.CreateElement("xades", "SignatureTimeStamp", XADES_NAMESPACE)) _
-                      .AppendChild(x.CreateElement("xades", "EncapsulatedTimeStamp", XADES_NAMESPACE))
-            e.InnerText = Convert.ToBase64String(reply.TimeStampToken.GetEncoded())
-            obj.AppendChild(qp)
-            sigElement.AppendChild(obj)
-        End Sub
+            Return reply.TimeStampToken.GetEncoded()
+        End Function
 
         ' A time stamp, when present, must be over this signature value and signed by the time-stamp server's certificate.
         Private Shared Sub CheckTimeStamp(ByVal sigElement As XmlElement, ByVal signatureValue As Byte())

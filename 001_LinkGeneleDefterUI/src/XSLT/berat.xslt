@@ -1,6 +1,6 @@
 <?xml version="1.0" encoding="utf-8"?>
 <!-- Shows an e-Defter berat (the signed certificate of a journal or ledger, XBRL-GL) as HTML: the
-     document and entity information and the signatures' certificate and time fields. Elements are
+     context (VKN, berat UUID, book hash), the document and entity information and the signatures' certificate and time fields. Elements are
      matched by local name, so any prefix or namespace version is read. -->
 <xsl:stylesheet version="1.0" xmlns:xsl="http://www.w3.org/1999/XSL/Transform">
   <xsl:output method="html" encoding="utf-8" indent="yes" />
@@ -14,7 +14,7 @@
       </head>
       <body>
         <h2>Berat</h2>
-        <xsl:apply-templates select="//*[local-name()='documentInfo'] | //*[local-name()='entityInformation']" />
+        <xsl:apply-templates select="//*[local-name()='context'] | //*[local-name()='documentInfo'] | //*[local-name()='entityInformation']" />
         <xsl:for-each select="//*[local-name()='Signature']">
           <table>
             <tr><th colspan="2">İmza</th></tr>

@@ -43,8 +43,9 @@ Namespace Link.Common.Admin
             End Using
         End Function
 
+        ' An empty address passes: the caller checks a required field's blank itself.
         Public Function EmailAddressCheck(ByVal address As String) As Boolean
-            Return Text.RegularExpressions.Regex.IsMatch(If(address, String.Empty), "^[^@\s]+@[^@\s]+\.[^@\s]+$")
+            Return String.IsNullOrEmpty(address) OrElse Text.RegularExpressions.Regex.IsMatch(address, "^[^@\s]+@[^@\s]+\.[^@\s]+$")
         End Function
 
         ' Runs each statement with its parameters (name, value pairs) on one connection.

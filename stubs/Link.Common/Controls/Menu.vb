@@ -36,11 +36,12 @@ Namespace Link.Common.Controls
             Return If(same Is Nothing, key, CStr(same.Attribute("Text")))
         End Function
 
-        ' The manager's tool for a node: a drop-down menu when the node has nodes, else a button.
+        ' The manager's tool for a node: a drop-down menu when the node has nodes, a two-state
+        ' button for Type="State", else a button.
         Friend Shared Function EnsureTool(ByVal manager As UltraToolbarsManager, ByVal node As XElement, ByVal asMenu As Boolean) As ToolBase
             Dim key As String = CStr(node.Attribute("Key"))
             If manager.Tools.Exists(key) Then Return manager.Tools(key)
-            Dim tool As ToolBase = If(asMenu, CType(New PopupMenuTool(key), ToolBase), New ButtonTool(key))
+            Dim tool As ToolBase = If(asMenu, CType(New PopupMenuTool(key), ToolBase), If(CStr(node.Attribute("Type")) = "State", New StateButtonTool(key), New ButtonTool(key)))
             tool.SharedProps.Caption = NodeText(node)
             Dim image As Image = AppImages.GetImage(CStr(node.Attribute("Image")))
             If image IsNot Nothing Then tool.SharedProps.AppearancesSmall.Appearance.Image = image

@@ -26,5 +26,9 @@ Namespace Link.Common.Security.Cryptography
         Public Shared Function EncryptText(ByVal text As String) As String
             Return Admin.Tools.EncryptText(text)
         End Function
+
+        Public Shared Function DencryptText(ByVal text As String) As String
+            Return Admin.Tools.DencryptText(text)
+        End Function
     End Class
 End Namespace

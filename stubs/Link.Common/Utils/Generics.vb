@@ -12,8 +12,8 @@ Namespace Link.Common.Utils.Generics
             DbName = 1
             InitialCatalog = 1
             MasterDbCatalog = 1
+            MasterDbDatasource = 1
             ServerName = 2
-            MasterDbDatasource = 2
             MasterDbUser = 3
             Password = 4
             masterconn = 4

@@ -1,0 +1,222 @@
+Imports System.ComponentModel
+Imports System.IO
+Imports System.Net.Sockets
+Imports System.Security.Cryptography
+Imports System.Windows.Forms
+Imports Ionic.Zip
+Imports Link.Common.Data
+Imports Link.Genel.eDefter.UI
+Imports Link.Genel.eDefter.Utils
+Imports Xunit
+
+' Archiving: the panel's "Arşive Gönder", frmDefterArsiv and frmDefterHistory's cloud actions, with
+' the time-stamp and cloud storage stand-ins. The signed books, berats, report berat and GİB berats
+' of December 2019 are made as the book, berat and GİB steps leave them.
+<Collection("StandIns")>
+Public Class ArchiveTests
+    Implements IDisposable
+
+    Private ReadOnly _hosts As New List(Of Process)
+    Private ReadOnly _folder, _cloud, _tsConfig As String
+    Private ReadOnly _db As New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False))
+
+    Public Sub New(s As StandIns)
+        ScreenSetup.Join(s.Work)
+        _cloud = Path.Combine(s.Work, "cloud")
+        Dim cloudPort = Host("CloudStorage.exe", "--data """ & _cloud & """")
+        Dim tsaPort = Host("TimeStampServer.exe", "--data """ & Path.Combine(s.Work, "tsa") & """")
+        ' the settings as frmDefinitions' backup and time-stamp tabs keep them
+        Link.Common.Utils.Generics.Config.AppSettings.Settings("CloudServiceAddress").Value = $"http://127.0.0.1:{cloudPort}/"
+        Cloud.CloudType(True) = 5
+        Cloud.CompanyCode = StandIns.Vkn
+        Cloud.UserName = "arsiv"
+        Cloud.Padw = "gizli"
+        _tsConfig = Generics.ConfigPath & Link.Genel.Signature.SignatureHelper.CONFIG_FILE
+        File.WriteAllText(_tsConfig, $"<xml-signature-config xmlns=""http://uekae.tubitak.gov.tr/xml/signature#""><timestamp-server><host>http://127.0.0.1:{tsaPort}/</host></timestamp-server></xml-signature-config>")
+        _folder = Path.Combine(ScreenSetup.Archive, StandIns.Vkn, "2019", "12")
+        Directory.CreateDirectory(_folder)
+        _db.ExecuteNonQuery("DELETE FROM documentInformation WHERE uniqueID LIKE '___2019%'")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Cloud.CloudType(True) = 0
+        File.Delete(_tsConfig)
+        For Each p In _hosts
+            If Not p.HasExited Then p.Kill()
+        Next
+    End Sub
+
+    Private Function Host(exe As String, args As String) As Integer
+        Dim free As New TcpListener(Net.IPAddress.Loopback, 0)
+        free.Start()
+        Dim port = CType(free.LocalEndpoint, Net.IPEndPoint).Port
+        free.Stop()
+        _hosts.Add(Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe)}"" --port {port} {args}") With {.UseShellExecute = False, .RedirectStandardOutput = True}))
+        For i = 1 To 100
+            Try
+                Using c As New TcpClient("127.0.0.1", port)
+                End Using
+                Return port
+            Catch ex As SocketException
+                Threading.Thread.Sleep(200)
+            End Try
+        Next
+        Throw New InvalidOperationException(exe & " did not start")
+    End Function
+
+    ' A signed part: book, berat and GİB berat (zipped when asked) and its row in status Imzalandi.
+    Private Function Book(kind As String, no As Integer, Optional gibZipped As Boolean = False) As String
+        Dim name = $"{StandIns.Vkn}-201912-{kind}-{no:000000}"
+        Dim beratName = name.Replace($"-{kind}-", $"-{kind}B-")
+        Dim uniqueID = If(kind = "Y", "YEV", "KEB") & "2019" & no.ToString("000000")
+        Dim type = If(kind = "Y", Defter.DefterType.Journal, Defter.DefterType.Ledger).ToString
+        For Each f In {name, beratName, "GIB-" & beratName}
+            File.WriteAllText(Path.Combine(_folder, f & ".xml"), "<xbrli:xbrl xmlns:xbrli=""http://www.xbrl.org/2003/instance"" xmlns:gl-cor=""http://www.xbrl.org/int/gl/cor/2006-10-25""><gl-cor:accountingEntries><gl-cor:documentInfo>" &
+                $"<gl-cor:entriesType>{type}</gl-cor:entriesType><gl-cor:uniqueID>{uniqueID}</gl-cor:uniqueID><gl-cor:entriesComment>{f}</gl-cor:entriesComment>" &
+                "<gl-cor:periodCoveredStart>2019-12-01</gl-cor:periodCoveredStart><gl-cor:periodCoveredEnd>2019-12-31</gl-cor:periodCoveredEnd></gl-cor:documentInfo></gl-cor:accountingEntries></xbrli:xbrl>")
+        Next
+        If gibZipped Then
+            Using z As New ZipFile
+                z.AddFile(Path.Combine(_folder, "GIB-" & beratName & ".xml"), "")
+                z.Save(Path.Combine(_folder, "GIB-" & beratName & ".zip"))
+            End Using
+            File.Delete(Path.Combine(_folder, "GIB-" & beratName & ".xml"))
+        End If
+        _db.Parameters("u") = uniqueID
+        _db.Parameters("t") = type
+        _db.Parameters("s") = CLng(New Date(2019, 12, 1).ToOADate)
+        _db.Parameters("e") = CLng(New Date(2019, 12, 31).ToOADate)
+        _db.Parameters("no") = no
+        _db.Parameters("p") = _folder
+        _db.Parameters("n") = name & ".xml"
+        _db.Parameters("b") = beratName & ".xml"
+        _db.Parameters("id") = Guid.NewGuid
+        _db.ExecuteNonQuery("INSERT INTO documentInformation (batchID, uniqueID, entityIdentifier, entriesType, periodCoveredStart, periodCoveredEnd, documentId, documentPath, documentName, beratName, documentStatus, createdVia, sentToCloud, UUID) " &
+                            "VALUES ('', @u, '1234567890', @t, @s, @e, @no, @p, @n, @b, 4, 2, -1, @id)")
+        Return name
+    End Function
+
+    Private Function Row(name As String) As DataRow
+        _db.Parameters("n") = name & ".xml"
+        Return _db.ExecuteDataTable("SELECT documentStatus, sentToCloud FROM documentInformation WHERE documentName=@n").Rows(0)
+    End Function
+
+    Private Function InCloud(file As String) As Boolean
+        Return IO.File.Exists(Path.Combine(_cloud, StandIns.Vkn, "arsiv", StandIns.Vkn, "2019", "12", file))
+    End Function
+
+    ' Runs the action answering the message boxes it shows; returns their texts.
+    Private Shared Function Answering(action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
+                                   texts.Add(String.Join(" ", f.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f)))))
+                                   f.Close()
+                               Next
+                           End Sub
+        Application.DoEvents()
+        t.Start()
+        Try
+            action()
+        Finally
+            t.Stop()
+        End Try
+        Return texts
+    End Function
+
+    <Fact>
+    Public Sub Panel_archives_the_signed_period_and_frmDefterArsiv_one_more_book_with_time_stamps_and_the_cloud_copy_comes_back()
+        Dim journal = Book("Y", 1, gibZipped:=True), ledger = Book("K", 1)
+        Dim archived = 0
+        AddHandler Generics.JournalObject.EDefterArsivlendi, Sub() archived += 1
+
+        Dim report = Path.Combine(_folder, $"{StandIns.Vkn}-201912-DR-000001")
+        File.WriteAllText(report & ".xml", "<defterRaporu/>")
+        File.WriteAllText(Path.Combine(_folder, "GIB-" & Path.GetFileName(report) & ".xml"), "<defterRaporu/>")
+        ' the period LoadJournalPeriod would choose
+        Generics.JournalObject.Document_Info.PeriodCoveredStart = New Defter.glDate(New Date(2019, 12, 1))
+        Generics.JournalObject.Document_Info.PeriodCoveredEnd = New Defter.glDate(New Date(2019, 12, 31))
+        Dim panel As New frmDefterWorkFlow
+        panel.GetType.GetField("_periodYear", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(panel, 2019)
+        panel.GetType.GetField("_periodMonth", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(panel, 12)
+        Dim work As New DoWorkEventArgs(Defter.DefterSteps.SaveDocument)
+        MizanTests.Run(panel, "bgWorker_DoWork", panel, work)
+        Answering(Sub() MizanTests.Run(panel, "bgWorker_RunWorkerCompleted", panel, New RunWorkerCompletedEventArgs(work.Result, Nothing, False)))
+        Assert.Equal(1, archived)
+        For Each name In {journal, ledger}
+            Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(Row(name)("documentStatus")))
+            Assert.Equal(1, CInt(Row(name)("sentToCloud")))
+            Dim berat = name.Replace("-Y-", "-YB-").Replace("-K-", "-KB-")
+            For Each z In {name, berat, "GIB-" & berat}
+                Assert.True(File.Exists(Path.Combine(_folder, z & ".zip")), z)
+                Assert.True(InCloud(z & ".zip"), z)
+            Next
+        Next
+        Assert.False(File.Exists(Path.Combine(_folder, "GIB-" & journal.Replace("-Y-", "-YB-") & ".xml")))
+        Assert.True(InCloud(Path.GetFileName(report) & ".zip") AndAlso InCloud("GIB-" & Path.GetFileName(report) & ".zip"))
+
+        ' one more book through frmDefterArsiv, its GİB berat dropped as a zip from elsewhere, time-stamped
+        Dim other = Book("Y", 2)
+        Dim chosen = Path.Combine(ScreenSetup.Archive, "GIB-" & other.Replace("-Y-", "-YB-") & ".zip")
+        Using z As New ZipFile
+            z.AddFile(Path.Combine(_folder, "GIB-" & other.Replace("-Y-", "-YB-") & ".xml"), "")
+            z.Save(chosen)
+        End Using
+        Dim form As New frmDefterArsiv
+        form.Show()
+        Dim drop As New DataObject(DataFormats.FileDrop, {chosen})
+        MizanTests.Run(form, "txtBerat_DragDrop", form, New DragEventArgs(drop, 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
+        MizanTests.Part(form, "chkSignWithArchive").Checked = True
+        Dim sin = Generics.MuhasebeDal_Helper
+        sin.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterWorkFlow'")
+        sin.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES ('EDefterWorkFlow', 'LastActivityStep', '9')")
+        Dim said = Answering(Sub() MizanTests.Run(form, "toolOk_Click", form, EventArgs.Empty))
+        Assert.True(said.Any(Function(m) m.Contains("Başarıyla arşivlendi")), String.Join(" | ", said))
+        Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(Row(other)("documentStatus")))
+        Assert.Equal(0, CInt(sin.ExecuteScalar("SELECT COUNT(*) FROM SIN WHERE SSection='EDefterWorkFlow'")))
+        Assert.True(File.Exists(Path.Combine(_folder, Path.GetFileName(chosen))))
+        Using z = ZipFile.Read(Path.Combine(_folder, other & ".zip"))
+            ' the token's message imprint is the book's SHA-256
+            Dim token = BitConverter.ToString(Read(z(other & ".xml.tst")))
+            Assert.Contains(BitConverter.ToString(SHA256.Create().ComputeHash(Read(z(other & ".xml")))), token)
+        End Using
+        Assert.True(InCloud(other & ".zip"))
+
+        ' frmDefterHistory shows it sent and downloads it back
+        Dim main As New Form With {.IsMdiContainer = True}
+        main.Show()
+        Dim history As New frmDefterHistory With {.MdiParent = main}
+        history.Show()
+        Application.DoEvents()
+        Dim grid = CType(MizanTests.Part(history, "grdListe"), Infragistics.Win.UltraWinGrid.UltraGrid)
+        Dim gridRow = grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) CStr(r.Cells("documentName").Value) = other & ".xml")
+        Assert.Equal(1, CInt(gridRow.Cells("sentToCloud").Value))
+        File.Delete(Path.Combine(_folder, other & ".xml"))
+        Dim result = MizanTests.Run(history, "DownloadEBookDocumentsFromCloud", gridRow)
+        Assert.True(CBool(MizanTests.Part(result, "Result")), CStr(MizanTests.Part(result, "Message")))
+        Assert.True(File.Exists(Path.Combine(_folder, other & ".xml")))
+        main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub frmDefterArsiv_refuses_a_file_that_is_no_berat_with_its_message()
+        Dim notBerat = Path.Combine(ScreenSetup.Archive, "not-a-berat.xml")
+        File.WriteAllText(notBerat, "<fatura><no>1</no></fatura>")
+        Dim form As New frmDefterArsiv
+        form.Show()
+        Dim ok As Boolean
+        Dim said = Answering(Sub() ok = CBool(MizanTests.Run(form, "ValidateBerat", notBerat)))
+        Assert.False(ok)
+        Assert.Contains(said, Function(m) m.Contains("Berat dosyası doğrulanamadı!") AndAlso m.Contains("Geçersiz berat dosyası!"))
+        form.Close()
+    End Sub
+
+    Private Shared Function Read(e As ZipEntry) As Byte()
+        Using m As New MemoryStream
+            e.Extract(m)
+            Return m.ToArray
+        End Using
+    End Function
+
+End Class

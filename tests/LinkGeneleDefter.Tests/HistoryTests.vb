@@ -1,0 +1,153 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Link.Common.Data
+Imports Link.Common.Metabase
+Imports Link.Genel.eDefter.UI
+Imports Link.Genel.eDefter.Utils
+Imports Xunit
+Imports CG = Link.Common.Utils.Generics
+
+' The book history (frmDefterHistory), its viewer (modMain.ShowXslt, frmDefterViewer, the PDF) and
+' the import of former books (frmFormerBooks), on a company chosen and set up as frmMain does.
+<Collection("StandIns")>
+Public Class HistoryTests
+
+    Private ReadOnly _fx As StandIns
+
+    Public Sub New(fx As StandIns)
+        _fx = fx
+        ScreenSetup.Join(fx.Work)
+    End Sub
+
+    ' The company chosen as at the start (ScreenSetup.Join): its database, tables and entity row.
+    Private Shared Sub ChooseCompany(db As String)
+        Generics.ExtensionObject.SetCompanyDb(db, "")
+        CG.ChangeConnectionStringSetting("userconn", CG.ConnectionStringSectionType.DbName, CG.DetailDbName, False)
+        CG.ChangeConnectionStringSetting("userconn", CG.ConnectionStringSectionType.Password, "PSW" & CG.DetailDbName.Substring(3), False)
+        MetaBase.UpdateTableVersions(ConnectionTypes.Detail, False, MetaBase.WaitingType.None)
+        Dim rows = Sql("SELECT * FROM entityInformation").Rows
+        If rows.Count = 0 Then Return
+        Generics.JournalObject.Entity_Information.Load(rows(0))
+        Generics.LedgerObject.Entity_Information.Load(rows(0))
+    End Sub
+
+    Private Shared Sub SetArchiveRoot(value As String)
+        Dim master As New DALHelper(New DAL(ConnectionTypes.LinkTemp, False, False, False))
+        master.Parameters("v") = value
+        master.ExecuteNonQuery("UPDATE SIN SET SValue=@v WHERE SSection='EDefterPath_journal' AND SEntry='root'")
+    End Sub
+
+    Private Shared Function Sql(text As String) As DataTable
+        Return New DAL(ConnectionTypes.LocalDefter, False, False, False).ExecuteDataTable(text)
+    End Function
+
+    Private Shared Sub Exec(text As String)
+        Call New DAL(ConnectionTypes.LocalDefter, False, False, False).ExecuteNonQuery(text)
+    End Sub
+
+    Private Shared Function Oa(d As Date) As Long
+        Return CLng(d.ToOADate())
+    End Function
+
+    ' The history in an MDI parent, as frmMain opens it; returns its grid's table.
+    Private Shared Function History(parent As Form) As DataTable
+        Dim h As New frmDefterHistory With {.MdiParent = parent}
+        h.Show()
+        Application.DoEvents()
+        Return CType(CType(Ui.Member(h, "grdListe"), Object).DataSource, DataTable)
+    End Function
+
+    <Fact>
+    Public Sub History_lists_the_companys_books_with_their_stages_reloads_on_a_new_book_and_shows_a_book_as_html_and_pdf()
+        Dim dir = Path.Combine(_fx.Work, "history")
+        Directory.CreateDirectory(dir)
+        Dim book = Books.MakeSigned(Path.Combine(dir, StandIns.Vkn & "-202401-Y-000001.xml"), 2024, 1, 1)
+        Dim insert = "INSERT INTO documentInformation (batchID,uniqueID,entityIdentifier,entriesType,periodCoveredStart,periodCoveredEnd,lastJournalLineNumber,lastJournalLineNumberCounter,documentId,documentPath,documentName,beratName,documentStatus,sentToCloud,creator,creationDate) VALUES ('','{0}','" & StandIns.Vkn & "','{1}'," &
+                     Oa(#2024-01-01#) & "," & Oa(#2024-01-31#) & ",4,2,0,'" & dir & "','{2}','{3}',{4},-1,'Test'," & Oa(#2024-02-01#) & ")"
+        Exec(String.Format(insert, "YEV2023000001", Defter.DefterType.Yevmiye, Path.GetFileName(book), StandIns.Vkn & "-202401-YB-000001.xml", 3))
+        Exec(String.Format(insert, "KEB2023000001", Defter.DefterType.Kebir, StandIns.Vkn & "-202401-K-000001.xml", StandIns.Vkn & "-202401-KB-000001.xml", 5))
+
+        Dim parent As New Form With {.IsMdiContainer = True}
+        parent.Show()
+        Dim grid = History(parent)
+        Dim rows = grid.Rows.Cast(Of DataRow).Where(Function(r) r("documentPath").ToString() = dir).OrderBy(Function(r) CStr(r("uniqueID"))).ToList()
+        Assert.Equal({"Kebir", "Yevmiye"}, rows.Select(Function(r) CStr(r("entriesType"))))
+        Assert.Equal({1, 1, 1, 1, 1, 1, 1}, {"created", "beratCreated", "edrCreated", "beratPackaged", "edrPackaged", "beratApproved", "archived"}.Select(Function(c) CInt(rows(1)(c))))
+        Assert.Equal({1, 1, 0, 0}, {"created", "beratCreated", "beratPackaged", "archived"}.Select(Function(c) CInt(rows(0)(c))))
+
+        ' A book made by the core (its creation event) shows at once.
+        Exec(String.Format(insert, "YEV2023000005", Defter.DefterType.Yevmiye, "x.xml", "xb.xml", 1))
+        Dim h = parent.MdiChildren.OfType(Of frmDefterHistory).Single()
+        Dim before = grid.Rows.Count
+        Generics.JournalObject.RaiseEventEBookCreated()
+        Assert.Equal(before + 1, CType(CType(Ui.Member(h, "grdListe"), Object).DataSource, DataTable).Rows.Count)
+
+        ' The book through the journal XSLT, in the viewer, then as PDF.
+        GetType(frmDefterViewer).Assembly.GetType("Link.Genel.eDefter.UI.modMain").GetMethod("ShowXslt").Invoke(Nothing, {book, parent})
+        Dim viewer = parent.MdiChildren.OfType(Of frmDefterViewer).Single()
+        Application.DoEvents()
+        ' The viewer's title is the HTML it was given (Mono's WebBrowser has no engine here and reads its Url back as Nothing).
+        Dim shownFile = viewer.Text
+        Dim html = File.ReadAllText(shownFile)
+        Assert.Contains("SATIŞLAR", html)
+        Dim pdf = Generics.GetPDF_FromHTML(shownFile)
+        Dim p = Process.Start(New ProcessStartInfo("pdftotext", $"""{pdf}"" -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text = p.StandardOutput.ReadToEnd()
+        Assert.Contains("KASA", text)
+        Assert.Contains("250.00", text)
+        parent.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Former_books_of_the_archive_go_into_an_empty_company_all_of_them()
+        ChooseCompany("YNS00002")
+        Dim root = Path.Combine(_fx.Work, "archive")
+        SetArchiveRoot(root)
+        Try
+            Exec("INSERT INTO entityInformation (entityIdentifier,batchID,fiscalYearStart,fiscalYearEnd,lastJournalLineNumber,lastJournalLineNumberCounter) VALUES ('" & StandIns.Vkn & "',''," & Oa(#2024-01-01#) & "," & Oa(#2024-12-31#) & ",0,0)")
+            ChooseCompany("YNS00002")
+            ' The first company's books of January and February, each kept as xml and zip.
+            For Each m In {1, 2}
+                Dim folder = Path.Combine(root, StandIns.Vkn, "2024", m.ToString("00"))
+                Directory.CreateDirectory(folder)
+                Dim file = Books.MakeSigned(Path.Combine(folder, $"{StandIns.Vkn}-2024{m:00}-Y-{m:000000}.xml"), 2024, m, 1 + (m - 1) * 4)
+                Using zip As New Ionic.Zip.ZipFile()
+                    zip.AddFile(file, "")
+                    zip.Save(Path.ChangeExtension(file, ".zip"))
+                End Using
+            Next
+            Import()
+        Finally
+            SetArchiveRoot(ScreenSetup.Archive)
+            ChooseCompany("YNS00001")
+        End Try
+    End Sub
+
+    Private Sub Import()
+        Dim frm As New frmFormerBooks()
+        frm.Show()
+        Ui.Invoke(frm, "toolCheckBooks_Click", Nothing, EventArgs.Empty)
+        Dim worker = CType(Ui.Member(frm, "bgCheckBooks"), System.ComponentModel.BackgroundWorker)
+        Dim until = Now.AddSeconds(60)
+        While (worker.IsBusy OrElse CType(Ui.Member(frm, "toolSpin"), ToolStripItem).Visible) AndAlso Now < until
+            Application.DoEvents()
+        End While
+        Assert.Empty(CType(Ui.Member(frm, "_dtError"), DataTable).Rows)
+        Assert.Equal(4, CType(Ui.Member(frm, "_dtSuccession"), DataTable).Rows.Count)
+
+        ' "Aktar": confirmed, no trial balance.
+        Dim shown = Ui.WithDialogs(Sub() Ui.Invoke(frm, "toolLoadBooks_Click", Nothing, EventArgs.Empty),
+                                   Function(t) If(t.StartsWith("Defterler programa aktarılacak"), DialogResult.Yes, If(t.StartsWith("Bu defterlere"), DialogResult.No, DialogResult.OK)))
+        Assert.Contains("Aktarım işlemi başarıyla gerçekleşti!", shown)
+        Assert.True(frm.ProcessCompletedSuccessfully)
+
+        Dim parent As New Form With {.IsMdiContainer = True}
+        parent.Show()
+        Dim grid = History(parent)
+        Assert.Equal({"KEB2024000001", "KEB2024000005", "YEV2024000001", "YEV2024000005"}, grid.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("uniqueID"))).OrderBy(Function(s) s, StringComparer.Ordinal))
+        Dim entity = Sql("SELECT lastJournalLineNumber, lastJournalUniqueId FROM entityInformation").Rows(0)
+        Assert.Equal({8L, 5L}, {CLng(entity(0)), CLng(entity(1))})
+        parent.Close()
+    End Sub
+
+End Class

@@ -1,0 +1,134 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports System.Xml.Linq
+Imports Link.Common.Data
+Imports Link.Genel.eDefter.UI
+Imports Link.Genel.eDefter.Utils
+Imports Xunit
+
+' The main window (frmMain): the command-line runs its ExecuteBatchOperations makes (the exe run
+' as a scheduler runs it, with this test's configuration), the archive tree and the tab view key.
+<Collection("StandIns")>
+Public Class MainWindowTests
+    Private Const BF = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+    Private ReadOnly _s As StandIns
+
+    Public Sub New(s As StandIns)
+        _s = s
+        ScreenSetup.Join(s.Work)
+    End Sub
+
+    ' The exe run from a folder of its own (its config: this test's connection strings and stand-ins,
+    ' the update check bypassed as its setting allows), signing in as an ERP user of the PWD table.
+    ' Returns the exit code (the low byte on Linux).
+    Private Function Batch(ParamArray args() As String) As Integer
+        Dim bin = AppDomain.CurrentDomain.BaseDirectory, dir = Path.Combine(_s.Work, "batch")
+        If Not Directory.Exists(dir) Then
+            Process.Start("cp", $"-r ""{bin.TrimEnd("/"c)}"" ""{dir}""").WaitForExit()
+            Dim crypt = Path.Combine(dir, "Link.Common.Security.Cryptography.Crypt.dll")
+            For Each arch In {"x86", "x64"}
+                Directory.CreateDirectory(Path.Combine(dir, arch))
+                File.Copy(crypt, Path.Combine(dir, arch, Path.GetFileName(crypt)), True)
+            Next
+            Dim config = Path.Combine(dir, "LinkGeneleDefterUI.exe.config")
+            Dim doc = XDocument.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
+            For Each e In doc.Root.Element("connectionStrings").Elements("add")
+                e.SetAttributeValue("connectionString", Link.Common.Utils.Generics.ConnectionStrings(CStr(e.Attribute("name"))))
+            Next
+            For Each e In doc.Root.Element("appSettings").Elements("add").Where(Function(x) CStr(x.Attribute("key")).StartsWith("GIB"))
+                e.SetAttributeValue("value", Link.Common.Utils.Generics.Config.AppSettings.Settings(CStr(e.Attribute("key"))).Value)
+            Next
+            doc.Root.Element("appSettings").Add(New XElement("add", New XAttribute("key", "ByPassLinkUpdateCheck"), New XAttribute("value", "True")))
+            doc.Save(config)
+        End If
+        Dim master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
+        Try
+            master.ExecuteNonQuery("CREATE TABLE PWD (Kod nvarchar(20) NOT NULL, Sifre nvarchar(100) NULL, eDefterYetkiSeviye int NULL)")
+        Catch ex As Exception ' the seed's own
+        End Try
+        master.Parameters("s") = Activator.CreateInstance(Assembly.LoadFrom(Path.Combine(dir, "x86", "Link.Common.Security.Cryptography.Crypt.dll")).GetType("Link.Common.Security.Cryptography.Crypt")).Crypto("sifre1")
+        master.ExecuteNonQuery("DELETE FROM PWD WHERE Kod='ADMIN'")
+        master.ExecuteNonQuery("INSERT INTO PWD (Kod, Sifre, eDefterYetkiSeviye) VALUES ('ADMIN', @s, 3)")
+        Dim p = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(dir, "LinkGeneleDefterUI.exe")}"" " & String.Join(" ", args)) With {.UseShellExecute = False})
+        If Not p.WaitForExit(180000) Then p.Kill()
+        Return p.ExitCode
+    End Function
+
+    <Fact>
+    Public Sub Command_line_unknown_action_and_trial_balance_sync_end_with_their_codes()
+        Assert.Equal(298 And 255, Batch("Q", "YNS00001", "YNS00001", "ADMIN", "sifre1"))
+        Assert.Equal(111, Batch("M", "YNS00001", "YNS00001", "ADMIN", "sifre1", "2024", "1"))
+    End Sub
+
+    <Fact>
+    Public Sub Command_line_R_makes_the_next_months_signed_books_and_berats_and_stops_before_the_upload()
+        Dim before = Directory.GetFiles(ScreenSetup.Archive, "*.xml", SearchOption.AllDirectories).Length
+        ' the sign server of the definitions (a local address), holding the card's PIN
+        Dim master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
+        Dim up = Link.Common.Utils.Generics.Config.AppSettings.Settings("GIBServiceAddress").Value
+        Dim dir = Environment.GetEnvironmentVariable(Link.Genel.Signature.SignService.FOLDER_ENVIRONMENT_VARIABLE)
+        Try
+            Environment.SetEnvironmentVariable(Link.Genel.Signature.SignService.FOLDER_ENVIRONMENT_VARIABLE, Path.Combine(_s.Work, "imzasunucu"))
+            master.Parameters("v") = up
+            master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterServices'")
+            master.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES ('EDefterServices', '1', @v)")
+            Link.Genel.Signature.SignService.Initialize(up)
+            Link.Genel.Signature.SignService.SavePIN2Service(StandIns.Vkn, Link.Common.Security.Cryptography.Tools.EncryptText(StandIns.Pin), "")
+
+            Assert.Equal(106, Batch("R", "YNS00001", "YNS00001", "ADMIN", "sifre1"))
+            Dim made = Directory.GetFiles(ScreenSetup.Archive, "*.xml", SearchOption.AllDirectories).ToList()
+            Assert.True(made.Count >= before + 4, String.Join(", ", Directory.GetFiles(_s.Work, "*", SearchOption.AllDirectories).Where(Function(x) Not x.Contains("/batch/"))))
+            Assert.Contains(made, Function(f) File.ReadAllText(f).Contains("SignatureValue"))
+        Finally
+            master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterServices'")
+            Environment.SetEnvironmentVariable(Link.Genel.Signature.SignService.FOLDER_ENVIRONMENT_VARIABLE, dir)
+        End Try
+    End Sub
+
+    ' frmMain made without its constructor (which would take the test host's own arguments for a
+    ' command-line run) and laid out by its designer part.
+    Private Shared Function MainWindow() As frmMain
+        Dim f = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(frmMain)), frmMain)
+        GetType(Form).GetConstructor(Type.EmptyTypes).Invoke(f, Nothing)
+        GetType(frmMain).GetMethod("InitializeComponent", BF).Invoke(f, Nothing)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub Archive_tree_lists_the_companys_archived_book()
+        Dim book = Path.Combine(ScreenSetup.Archive, "1234567890-202401-Y-000009.xml")
+        File.WriteAllText(book, "<defter/>")
+        Dim f = MainWindow()
+        Try
+            Dim tree = CType(GetType(frmMain).GetField("_menuTreeAdmin", BF).GetValue(f), Link.Common.Controls.MenuTree)
+            tree.MenuName = "DEFTER"
+            tree.RePopulate(CType(GetType(frmMain).GetField("_tbmMain", BF).GetValue(f), Infragistics.Win.UltraWinToolbars.UltraToolbarsManager))
+            f.PopulateDefterArsiv()
+            Dim folder = tree.Nodes("DEFTER").Nodes("ARSIVDEKI_DEFTERLER").Nodes(ScreenSetup.Archive)
+            Assert.True(folder.Nodes.Exists(book))
+        Finally
+            File.Delete(book)
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Tab_view_key_toggles_tabbed_windows_and_saves_the_choice()
+        Dim f = MainWindow()
+        GetType(frmMain).GetField("isFormLoaded", BF).SetValue(f, True)
+        Dim st = CType(GetType(frmMain).Assembly.GetType("Link.Genel.eDefter.UI.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+        Dim was = CBool(st("TABGORUNUM"))
+        Try
+            GetType(frmMain).GetMethod("ShowForm", BF).Invoke(f, {"TABGORUNUM"})
+            Assert.Equal(Not was, CBool(st("TABGORUNUM")))
+            Assert.Equal(Not was, CBool(GetType(frmMain).GetField("_tabbedMdiMananger", BF).GetValue(f).Enabled))
+            st.Reload()
+            Assert.Equal(Not was, CBool(st("TABGORUNUM")))
+        Finally
+            st("TABGORUNUM") = was
+            st.Save()
+            f.Dispose()
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,80 @@
+Imports System.IO
+Imports System.Reflection
+Imports Infragistics.Documents.Excel
+Imports Link.Genel.eDefter.UI
+Imports Link.Genel.eDefter.Utils
+Imports Xunit
+
+' The trial-balance screens (frmMizan) driven through their own members.
+<Collection("StandIns")>
+Public Class MizanTests
+    Private ReadOnly _s As StandIns
+
+    Public Sub New(s As StandIns)
+        _s = s
+        ScreenSetup.Join(s.Work)
+    End Sub
+
+    Friend Shared Function Run(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
+    End Function
+
+    ' A control or field of the form (Friend or Private in the program).
+    Friend Shared Function Part(target As Object, name As String) As Object
+        Dim t = target.GetType()
+        Dim p = t.GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+        If p IsNot Nothing Then Return p.GetValue(target)
+        Return t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(target)
+    End Function
+
+    Private Shared Function Opened(nType As Integer) As frmMizan
+        Dim f As New frmMizan(nType)
+        f.Show()
+        Return f
+    End Function
+
+    ' The month's debit and credit in the journal the adapter reads.
+    Private Shared Function JournalTotals(year As Integer, month As Integer) As Decimal()
+        Dim jo = Generics.JournalObject
+        jo.Document_Info.PeriodCoveredStart = New Defter.glDate(New Date(year, month, 1))
+        jo.Document_Info.PeriodCoveredEnd = New Defter.glDate(New Date(year, month, Date.DaysInMonth(year, month)))
+        jo.Load()
+        Dim d = jo.DataSource.Tables(1)
+        Return {CDec(d.Compute("SUM(amount)", "DebitCreditCode='D'")), CDec(d.Compute("SUM(amount)", "DebitCreditCode='C'"))}
+    End Function
+
+    <Fact>
+    Public Sub Command_line_M_fills_the_month_and_the_monthly_trial_balance_totals_equal_the_journals()
+        Dim sync As New frmMizan
+        sync.SyncBalanceTable_ForTheLastMonth("", 2024, 3)
+
+        Dim f = Opened(1)
+        Dim combo = CType(Part(f, "cboDefterDonem"), Infragistics.Win.UltraWinGrid.UltraCombo)
+        combo.SelectedRow = combo.Rows(2)
+        Dim grd = CType(Part(f, "grdListe"), Link.Common.Controls.LinkGrid)
+        Run(f, "FillGrid2", grd, True)
+        Dim expected = JournalTotals(2024, 3)
+        Assert.True(grd.Rows.Count > 0)
+        Assert.Equal(expected(0), CDec(Part(f, "_debitTotal")))
+        Assert.Equal(expected(1), CDec(Part(f, "_creditTotal")))
+
+        ' The Excel export writes the grid's rows below its five title rows.
+        Dim xls = Path.Combine(_s.Work, "Mizan.xls")
+        Run(f, "ExportExcel", grd, New Workbook, xls)
+        Dim sheet = Workbook.Load(xls).Worksheets(0)
+        Assert.Equal(grd.Rows(0).Cells("AccountID").Value.ToString, sheet.Rows(6).Cells(0).Value.ToString)
+        Assert.Equal(grd.Rows(grd.Rows.Count - 1).Cells("AccountID").Value.ToString, sheet.Rows(5 + grd.Rows.Count).Cells(0).Value.ToString)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub A_date_range_with_no_balance_rows_gives_an_empty_list()
+        Dim f = Opened(0)
+        CType(Part(f, "dteBasTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 1)
+        CType(Part(f, "dteBitTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 31)
+        Dim grd = CType(Part(f, "grdListe"), Link.Common.Controls.LinkGrid)
+        Run(f, "FillGrid2", grd, True)
+        Assert.Equal(0, grd.Rows.Count)
+        f.Close()
+    End Sub
+End Class
