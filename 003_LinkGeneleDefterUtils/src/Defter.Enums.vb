@@ -62,8 +62,8 @@ Partial Public MustInherit Class Defter
     End Enum
 
     ' documentInformation.documentStatus: 0 none, 1 being made, 2 approved (its documentInformation row
-    ' made; the create step (re)writes its unsigned files until it is signed), 4 the books made and signed, 5 berat made, 17 ready to send, 6 sent, 8 accepted by GİB,
-    ' 18 berat downloaded, 9 archived; the rest apart.
+    ' made; the create step (re)writes its unsigned files until it is signed), 4 the books made and signed, 5 berat made, 17 ready to send, 6 sent, 8 accepted
+    ' (signed) by GİB, its berat downloaded: the rows the archive step takes (Imzalandi) and frmDefterHistory shows approved, 9 archived; the rest apart.
     Public Enum DefterStatus
         Empty = 0
         eEmpty = 0
@@ -88,7 +88,6 @@ Partial Public MustInherit Class Defter
         LedgerBatchSaved = 4
         SigneningXmlCreated = 4
         WaitingForDocumentSigning = 4
-        Imzalandi = 4
         DefterSigned = 4
         JournalBatchSigned = 4
         LedgerBatchSigned = 4
@@ -130,11 +129,12 @@ Partial Public MustInherit Class Defter
         GonderildiOnaylandi = 8
         eBeratSozlesmesiOnaylandi = 8
         Successfull = 8
-        DocumentCreated = 18
-        BeratIndirildi = 18
-        eBeratIndirildi = 18
-        DefterBeratiGibdenIndirildi = 18
-        RaporBeratiGibdenIndirildi = 18
+        Imzalandi = 8
+        DocumentCreated = 8
+        BeratIndirildi = 8
+        eBeratIndirildi = 8
+        DefterBeratiGibdenIndirildi = 8
+        RaporBeratiGibdenIndirildi = 8
         Archived = 9
         DocumentIsArchived = 9
         Closed = 10

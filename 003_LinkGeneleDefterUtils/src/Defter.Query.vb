@@ -4,19 +4,13 @@ Imports System.IO
 ' part Document_Info names, and the check of a book's parts before its berats are sent.
 Partial Public MustInherit Class Defter
 
-    ' The file of the part Document_Info names: its documentInformation row's file, else where the
-    ' archive settings put it; the file made or read last when no part is named.
+    ' The file of the part Document_Info names, where the archive settings put it (BookFilePath, as
+    ' the book was written there and frmDefinitions moves the archive along); with no part named,
+    ' the file made or read last.
     Private Function PartFileName() As String
-        If Entity_Information.XbrlIdentifier = "" Then Return _fileName
+        If Entity_Information.XbrlIdentifier = "" OrElse (Document_Info.UniqueID = 0 AndAlso _fileName <> "") Then Return _fileName
         Try
-            If Document_Info.UniqueID > 0 Then
-                Dim r = DocumentRow()
-                If r IsNot Nothing AndAlso r("documentName") IsNot DBNull.Value AndAlso r("documentName").ToString <> "" Then
-                    Return Path.Combine(r("documentPath").ToString, r("documentName").ToString)
-                End If
-                Return BookFilePath()
-            End If
-            If _fileName = "" Then Return BookFilePath()
+            Return BookFilePath()
         Catch ex As Exception
             Generics.WriteLog("Defter dosya adı belirlenemedi: " & ex.Message, Enums.LogType.Debug)
         End Try
@@ -71,7 +65,7 @@ Partial Public MustInherit Class Defter
     End Function
 
     ' The book statuses in the order of the steps; failed or removed books stand outside.
-    Private Shared ReadOnly StatusOrder As Integer() = {0, 1, 2, 3, 4, 5, 17, 6, 7, 8, 18, 9, 10}
+    Private Shared ReadOnly StatusOrder As Integer() = {0, 1, 2, 3, 4, 5, 17, 6, 7, 8, 9, 10}
 
     ' The parts of this book in the period of Document_Info: each has its file, named after the
     ' company, the period, the book and its part number, numbered one after another. Throws

@@ -88,7 +88,9 @@ Partial Public MustInherit Class Defter
         If u.Length > 7 AndAlso IsNumeric(u.Substring(7)) Then Document_Info.UniqueID = CInt(u.Substring(7))
         Document_Info.CheckCreator()
         Dim file = BookFilePath()
-        CreateXbrlDocument().Save(file)
+        ' Books signed on the sign servers are left as "<book>.xml.unsigned" for them to sign into
+        ' "<book>.xml" (SignController, GetDocuments_InPeriod).
+        CreateXbrlDocument().Save(If(UseSignServer, file & ".unsigned", file))
         _fileName = file
 
         Dim h As New DALHelper(Dal)
@@ -142,6 +144,7 @@ Partial Public MustInherit Class Defter
         If withTimeStamp Then XadesSigner.LoadTimeStampSettings(Generics.ConfigPath & SignatureHelper.CONFIG_FILE)
         Dim vkn = Entity_Information.XbrlIdentifier
         If String.IsNullOrEmpty(vkn) Then vkn = dr("entityIdentifier").ToString.Trim
+        CheckSchemaAndSchematron(file)
 
         Dim doc As New XmlDocument With {.PreserveWhitespace = True}
         doc.Load(file)
@@ -220,6 +223,7 @@ Partial Public MustInherit Class Defter
         Item(info, "gl-cor", "uniqueID", Document_Info.UniqueIDStr)
         Item(info, "gl-cor", "language", "iso639:tr")
         Item(info, "gl-cor", "creationDate", Today)
+        Item(info, "gl-bus", "creator", Document_Info.Creator)
         Item(info, "gl-cor", "entriesComment", Document_Info.EntriesComment)
         Item(info, "gl-cor", "periodCoveredStart", Document_Info.PeriodCoveredStart.ToDate)
         Item(info, "gl-cor", "periodCoveredEnd", Document_Info.PeriodCoveredEnd.ToDate)

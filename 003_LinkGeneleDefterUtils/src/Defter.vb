@@ -24,7 +24,23 @@ Partial Public MustInherit Class Defter
     Public LicenceManager As Lisans
     Public SmartCardPinProc As SmartCardPinDelegate
     Public XadesSigner As New XadesSigner
-    Public UseSignServer As Boolean
+    Private _useSignServer As Boolean?
+    ' The definitions keep the sign servers' addresses in SIN EDefterServices (entries above '0')
+    ' only while they are in use, so the choice is read from there unless it was set.
+    Public Property UseSignServer As Boolean
+        Get
+            If _useSignServer.HasValue Then Return _useSignServer.Value
+            Try
+                SignServerAddressesRows = MasterDal.ExecuteDataTable("SELECT * FROM SIN WHERE SSection='EDefterServices' AND SEntry>'0'").Select()
+            Catch ex As Exception
+                Return False
+            End Try
+            Return SignServerAddressesRows.Length > 0
+        End Get
+        Set(value As Boolean)
+            _useSignServer = value
+        End Set
+    End Property
     Public SignServerAddressesRows As DataRow()
     Public SchemaError As String = ""
     Public SchematronError As String = ""

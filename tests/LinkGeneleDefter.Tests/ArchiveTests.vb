@@ -92,7 +92,7 @@ Public Class ArchiveTests
         _db.Parameters("b") = beratName & ".xml"
         _db.Parameters("id") = Guid.NewGuid
         _db.ExecuteNonQuery("INSERT INTO documentInformation (batchID, uniqueID, entityIdentifier, entriesType, periodCoveredStart, periodCoveredEnd, documentId, documentPath, documentName, beratName, documentStatus, createdVia, sentToCloud, UUID) " &
-                            "VALUES ('', @u, '1234567890', @t, @s, @e, @no, @p, @n, @b, 4, 2, -1, @id)")
+                            "VALUES ('', @u, '1234567890', @t, @s, @e, @no, @p, @n, @b, " & CInt(Defter.DefterStatus.Imzalandi) & ", 2, -1, @id)")
         Return name
     End Function
 
@@ -103,26 +103,6 @@ Public Class ArchiveTests
 
     Private Function InCloud(file As String) As Boolean
         Return IO.File.Exists(Path.Combine(_cloud, StandIns.Vkn, "arsiv", StandIns.Vkn, "2019", "12", file))
-    End Function
-
-    ' Runs the action answering the message boxes it shows; returns their texts.
-    Private Shared Function Answering(action As Action) As List(Of String)
-        Dim texts As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
-                                   texts.Add(String.Join(" ", f.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f)))))
-                                   f.Close()
-                               Next
-                           End Sub
-        Application.DoEvents()
-        t.Start()
-        Try
-            action()
-        Finally
-            t.Stop()
-        End Try
-        Return texts
     End Function
 
     <Fact>
@@ -142,7 +122,7 @@ Public Class ArchiveTests
         panel.GetType.GetField("_periodMonth", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(panel, 12)
         Dim work As New DoWorkEventArgs(Defter.DefterSteps.SaveDocument)
         MizanTests.Run(panel, "bgWorker_DoWork", panel, work)
-        Answering(Sub() MizanTests.Run(panel, "bgWorker_RunWorkerCompleted", panel, New RunWorkerCompletedEventArgs(work.Result, Nothing, False)))
+        Ui.WithDialogs(Sub() MizanTests.Run(panel, "bgWorker_RunWorkerCompleted", panel, New RunWorkerCompletedEventArgs(work.Result, Nothing, False)))
         Assert.Equal(1, archived)
         For Each name In {journal, ledger}
             Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(Row(name)("documentStatus")))
@@ -171,8 +151,8 @@ Public Class ArchiveTests
         Dim sin = Generics.MuhasebeDal_Helper
         sin.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterWorkFlow'")
         sin.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES ('EDefterWorkFlow', 'LastActivityStep', '9')")
-        Dim said = Answering(Sub() MizanTests.Run(form, "toolOk_Click", form, EventArgs.Empty))
-        Assert.True(said.Any(Function(m) m.Contains("Başarıyla arşivlendi")), String.Join(" | ", said))
+        Dim said = Ui.WithDialogs(Sub() MizanTests.Run(form, "toolOk_Click", form, EventArgs.Empty))
+        Assert.True(said.Any(Function(m) CStr(m).Contains("Başarıyla arşivlendi")), String.Join(" | ", said))
         Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(Row(other)("documentStatus")))
         Assert.Equal(0, CInt(sin.ExecuteScalar("SELECT COUNT(*) FROM SIN WHERE SSection='EDefterWorkFlow'")))
         Assert.True(File.Exists(Path.Combine(_folder, Path.GetFileName(chosen))))
@@ -190,7 +170,7 @@ Public Class ArchiveTests
         history.Show()
         Application.DoEvents()
         Dim grid = CType(MizanTests.Part(history, "grdListe"), Infragistics.Win.UltraWinGrid.UltraGrid)
-        Dim gridRow = grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) CStr(r.Cells("documentName").Value) = other & ".xml")
+        Dim gridRow = grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) r.Cells("documentName").Value.ToString = other & ".xml")
         Assert.Equal(1, CInt(gridRow.Cells("sentToCloud").Value))
         File.Delete(Path.Combine(_folder, other & ".xml"))
         Dim result = MizanTests.Run(history, "DownloadEBookDocumentsFromCloud", gridRow)
@@ -206,9 +186,9 @@ Public Class ArchiveTests
         Dim form As New frmDefterArsiv
         form.Show()
         Dim ok As Boolean
-        Dim said = Answering(Sub() ok = CBool(MizanTests.Run(form, "ValidateBerat", notBerat)))
+        Dim said = Ui.WithDialogs(Sub() ok = CBool(MizanTests.Run(form, "ValidateBerat", notBerat)))
         Assert.False(ok)
-        Assert.Contains(said, Function(m) m.Contains("Berat dosyası doğrulanamadı!") AndAlso m.Contains("Geçersiz berat dosyası!"))
+        Assert.Contains(said, Function(m) CStr(m).Contains("Berat dosyası doğrulanamadı!") AndAlso CStr(m).Contains("Geçersiz berat dosyası!"))
         form.Close()
     End Sub
 

@@ -92,6 +92,14 @@ Public Class BookTests
 
         ' a step button resumes the flow before its step runs
         Run(panel, "ResumeWorkFlow")
+        ' A journal part failing the rule check is not signed: the step stops with KebirTasdikAsamasi, its errors kept.
+        Dim broken = Path.Combine(journals(0)("documentPath").ToString, journals(0)("documentName").ToString)
+        Dim written = File.ReadAllText(broken)
+        File.WriteAllText(broken, written.Replace(">D</gl-cor:debitCreditCode>", ">C</gl-cor:debitCreditCode>"))
+        Dim failed = Assert.Throws(Of DefterException)(Sub() Run(panel, "SignBooks"))
+        Assert.Equal(CInt(DefterException.ErrorType.KebirTasdikAsamasi), CInt(failed.ExceptionId))
+        Assert.Contains("borç toplamı", Generics.JournalObject.SchematronError)
+        File.WriteAllText(broken, written)
         Run(panel, "SignBooks")
         ' Run again, the step leaves the signed parts as they are.
         Run(panel, "CreateJournal")
@@ -113,6 +121,7 @@ Public Class BookTests
                 doc.Load(file)
                 lines.AddRange(doc.GetElementsByTagName("entryDetail", Cor).Cast(Of XmlElement))
                 Assert.True(Generics.JournalObject.XadesSigner.validateSignature(file))
+                Assert.NotEmpty(doc.GetElementsByTagName("creator", "http://www.xbrl.org/int/gl/bus/2006-10-25")(0).InnerText)
                 Assert.Equal("", Link.Genel.Schematron.Control.SchemaControl(file))
                 Assert.Equal("", Link.Genel.Schematron.Control.SchematronControl(file))
             Next

@@ -20,8 +20,27 @@ Public Class JournalScreenTests
         Return f
     End Function
 
+    ' Runs body with the company at the start of the fiscal year begun in year, no journal approved yet
+    ' (other tests approve months), as frmEntityInformation keeps it; the company is restored after.
+    Private Shared Sub AtFiscalYearStart(year As Integer, body As Action)
+        Dim e = Generics.JournalObject.Entity_Information
+        Dim was = {e.FiscalYearStart, e.FiscalYearEnd, e.LastJournalPeriodEnd}
+        e.FiscalYearStart = New Defter.glDate(New Date(year, 1, 1))
+        e.FiscalYearEnd = New Defter.glDate(New Date(year, 12, 31))
+        e.LastJournalPeriodEnd = New Defter.glDate(0)
+        Try
+            body()
+        Finally
+            e.FiscalYearStart = was(0) : e.FiscalYearEnd = was(1) : e.LastJournalPeriodEnd = was(2)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub The_screen_shows_the_next_periods_entries_and_the_ledger_tab_carries_the_same_totals()
+        AtFiscalYearStart(2024, AddressOf ShowsTheNextPeriod)
+    End Sub
+
+    Private Shared Sub ShowsTheNextPeriod()
         Dim f = Opened()
         Dim journal = CType(MizanTests.Part(f, "grdListeJournal"), LinkGrid)
         Dim header = Generics.JournalObject.DataSource.Tables("Header")
@@ -42,15 +61,10 @@ Public Class JournalScreenTests
 
     <Fact>
     Public Sub A_period_without_entries_opens_with_an_empty_journal()
-        Dim entity = Generics.JournalObject.Entity_Information
-        Dim last = entity.LastJournalPeriodEnd
-        entity.LastJournalPeriodEnd = New Defter.glDate(New Date(2025, 12, 31))
-        Try
-            Dim f = Opened()
-            Assert.Equal(0, CType(MizanTests.Part(f, "grdListeJournal"), LinkGrid).Rows.Count)
-            f.MdiParent.Close()
-        Finally
-            entity.LastJournalPeriodEnd = last
-        End Try
+        AtFiscalYearStart(2026, Sub()
+                                    Dim f = Opened()
+                                    Assert.Equal(0, CType(MizanTests.Part(f, "grdListeJournal"), LinkGrid).Rows.Count)
+                                    f.MdiParent.Close()
+                                End Sub)
     End Sub
 End Class

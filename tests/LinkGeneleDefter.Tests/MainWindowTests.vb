@@ -63,7 +63,6 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub Command_line_R_makes_the_next_months_signed_books_and_berats_and_stops_before_the_upload()
-        Dim before = Directory.GetFiles(ScreenSetup.Archive, "*.xml", SearchOption.AllDirectories).Length
         ' the sign server of the definitions (a local address), holding the card's PIN
         Dim master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
         Dim up = Link.Common.Utils.Generics.Config.AppSettings.Settings("GIBServiceAddress").Value
@@ -77,9 +76,14 @@ Public Class MainWindowTests
             Link.Genel.Signature.SignService.SavePIN2Service(StandIns.Vkn, Link.Common.Security.Cryptography.Tools.EncryptText(StandIns.Pin), "")
 
             Assert.Equal(106, Batch("R", "YNS00001", "YNS00001", "ADMIN", "sifre1"))
-            Dim made = Directory.GetFiles(ScreenSetup.Archive, "*.xml", SearchOption.AllDirectories).ToList()
-            Assert.True(made.Count >= before + 4, String.Join(", ", Directory.GetFiles(_s.Work, "*", SearchOption.AllDirectories).Where(Function(x) Not x.Contains("/batch/"))))
-            Assert.Contains(made, Function(f) File.ReadAllText(f).Contains("SignatureValue"))
+            ' the month's journal and ledger: signed, each with its berat beside it
+            Dim rows = New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False)).ExecuteDataTable("SELECT * FROM documentInformation WHERE periodCoveredStart=(SELECT MAX(periodCoveredStart) FROM documentInformation)").Select()
+            Assert.Equal(2, rows.Length)
+            For Each r In rows
+                Dim book = Path.Combine(r("documentPath").ToString, r("documentName").ToString)
+                Assert.Contains("SignatureValue", File.ReadAllText(book))
+                Assert.Contains("SignatureValue", File.ReadAllText(Defter.BeratPathOf(book)))
+            Next
         Finally
             master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterServices'")
             Environment.SetEnvironmentVariable(Link.Genel.Signature.SignService.FOLDER_ENVIRONMENT_VARIABLE, dir)
