@@ -240,6 +240,8 @@ Partial Public Class frmDefterWorkFlow
     ''' </summary>
     Public Sub RunWorkFlow(Optional ByVal ArchiveStep As Boolean = False)
         Load_DefterWorkFlow()
+        ' The form starts paused; like a step button, the run clears it before its steps.
+        ResumeWorkFlow()
         SilentWorkFlow(ArchiveStep)
     End Sub
 

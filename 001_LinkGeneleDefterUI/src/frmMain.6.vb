@@ -96,9 +96,9 @@ Partial Public Class frmMain
             Dim dalHelper As DALHelper = Nothing
             Dim dt As DataTable = Nothing
 
-            ' Documents are read one ledger type at a time. A type with no factory case of its
+            ' Documents are read one ledger type at a time, each value once (its names share it). A type with no factory case of its
             ' own is built as a journal object.
-            For Each defter_Type In [Enum].GetValues(GetType(Defter.DefterType))
+            For Each defter_Type In [Enum].GetValues(GetType(Defter.DefterType)).Cast(Of Defter.DefterType).Distinct()
 
                 Dim currentNewFileFolder As String = Nothing
 

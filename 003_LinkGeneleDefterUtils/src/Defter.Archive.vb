@@ -10,11 +10,12 @@ Imports Link.Genel.Signature
 Partial Public MustInherit Class Defter
 
     Public Sub Archive(ByVal xmlDoc As XmlDocument, ByVal xsltDoc As XmlDocument, ByVal withTimeStamp As Boolean)
-        ' The berat names the book it belongs to (its uniqueID, 20 characters kept as 7 + 6).
+        ' The berat names the book it belongs to in its documentInfo (its uniqueID, 20 characters kept
+        ' as 7 + 6; the uniqueID of its context segment is the berat's ETTN).
         Dim uniqueID = Document_Info.UniqueIDStr
-        Dim node = If(xsltDoc Is Nothing, Nothing, xsltDoc.GetElementsByTagName("uniqueID", "http://www.xbrl.org/int/gl/cor/2006-10-25"))
-        If node IsNot Nothing AndAlso node.Count > 0 AndAlso node(0).InnerText.Length >= 13 Then
-            uniqueID = node(0).InnerText.Substring(0, 7) & node(0).InnerText.Substring(node(0).InnerText.Length - 6)
+        Dim node = If(xsltDoc Is Nothing, Nothing, xsltDoc.GetElementsByTagName("uniqueID", "http://www.xbrl.org/int/gl/cor/2006-10-25").Cast(Of XmlNode).FirstOrDefault(Function(n) n.ParentNode.LocalName = "documentInfo"))
+        If node IsNot Nothing AndAlso node.InnerText.Length >= 13 Then
+            uniqueID = node.InnerText.Substring(0, 7) & node.InnerText.Substring(node.InnerText.Length - 6)
         End If
         Dim h As New DALHelper(Dal)
         h.Parameters("uniqueID") = uniqueID
@@ -106,7 +107,7 @@ Partial Public MustInherit Class Defter
             _fileName = Path.Combine(dt.Rows(0)("documentPath").ToString, dt.Rows(0)("documentName").ToString)
             gibBeratFile = GibBeratOf(Path.Combine(dt.Rows(0)("documentPath").ToString, dt.Rows(0)("beratName").ToString))
         End If
-        Dim l As New List(Of String) From {Path.ChangeExtension(FileName, ".zip")}
+        Dim l As New List(Of String) From {Path.ChangeExtension(If(dt.Rows.Count > 0, _fileName, FileName), ".zip")}
         If withBerat Then
             l.Add(Path.Combine(Path.GetDirectoryName(gibBeratFile), Path.GetFileNameWithoutExtension(gibBeratFile).Substring(4) & ".zip"))
             l.Add(Path.ChangeExtension(gibBeratFile, ".zip"))

@@ -63,7 +63,8 @@ Partial Public MustInherit Class Defter
 
     ' documentInformation.documentStatus: 0 none, 1 being made, 2 approved (its documentInformation row
     ' made; the create step (re)writes its unsigned files until it is signed), 4 the books made and signed, 5 berat made, 17 ready to send, 6 sent, 8 accepted
-    ' (signed) by GİB, its berat downloaded: the rows the archive step takes (Imzalandi) and frmDefterHistory shows approved, 9 archived; the rest apart.
+    ' (signed) by GİB, its berat downloaded: the rows the archive step takes (Imzalandi) and frmDefterHistory shows approved, 3 archived
+    ' (as frmDefterHistory's stage flags read them), 22 partly approved; the rest apart.
     Public Enum DefterStatus
         Empty = 0
         eEmpty = 0
@@ -77,7 +78,7 @@ Partial Public MustInherit Class Defter
         Onaylandi = 2
         UpdatedApproved = 2
         Recalculate = 2
-        PartialApproved = 3
+        PartialApproved = 22
         Signed = 4
         eDefter_XBRL_olusturuldu = 4
         eDefterOnay = 4
@@ -135,8 +136,8 @@ Partial Public MustInherit Class Defter
         eBeratIndirildi = 8
         DefterBeratiGibdenIndirildi = 8
         RaporBeratiGibdenIndirildi = 8
-        Archived = 9
-        DocumentIsArchived = 9
+        Archived = 3
+        DocumentIsArchived = 3
         Closed = 10
         Deleted = 11
         eDefterSilindi = 11

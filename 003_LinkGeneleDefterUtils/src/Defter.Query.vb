@@ -65,7 +65,7 @@ Partial Public MustInherit Class Defter
     End Function
 
     ' The book statuses in the order of the steps; failed or removed books stand outside.
-    Private Shared ReadOnly StatusOrder As Integer() = {0, 1, 2, 3, 4, 5, 17, 6, 7, 8, 9, 10}
+    Private Shared ReadOnly StatusOrder As Integer() = {0, 1, 2, 22, 4, 5, 17, 6, 7, 8, 3, 10}
 
     ' The parts of this book in the period of Document_Info: each has its file, named after the
     ' company, the period, the book and its part number, numbered one after another. Throws

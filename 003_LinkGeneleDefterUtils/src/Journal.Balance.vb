@@ -147,7 +147,7 @@ Partial Public Class Journal
 
     ' The order of the book statuses along the steps; failed or removed books come first.
     Private Shared Function StageOf(ByVal status As Integer) As Integer
-        Dim order = {0, 1, 2, 3, 4, 5, 17, 6, 7, 8, 9, 10}
+        Dim order = {0, 1, 2, 22, 4, 5, 17, 6, 7, 8, 3, 10}
         Return Array.IndexOf(order, status)
     End Function
 

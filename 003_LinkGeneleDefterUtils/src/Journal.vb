@@ -59,7 +59,7 @@ Public MustInherit Class Journal
     Private _archiveChangeDals As Dictionary(Of Integer, DAL)
 
     ' The company databases of this taxpayer whose archive folders move together, keyed 1..n in
-    ' the adapter's list order; Nothing where a database cannot be used. Made on first use.
+    ' the adapter's list order, those that cannot be used left out (frmMain commits each). Made on first use.
     Public ReadOnly Property MuhasebeDataBaseForArchiveChange As Dictionary(Of Integer, DAL)
         Get
             If _archiveChangeDals Is Nothing Then
@@ -67,7 +67,8 @@ Public MustInherit Class Journal
                 Dim list = GetMuhasebeDataBaseListForArchiveChange()
                 If list IsNot Nothing Then
                     For i = 0 To list.Rows.Count - 1
-                        d(i + 1) = Check_MuhasebeDataBaseForArchiveChange(list.Rows(i))
+                        Dim db = Check_MuhasebeDataBaseForArchiveChange(list.Rows(i))
+                        If db IsNot Nothing Then d(d.Count + 1) = db
                     Next
                 End If
                 _archiveChangeDals = d

@@ -104,8 +104,8 @@ Public Class GibTests
             Assert.True(counter.CheckSignature(gibCert, True))
         Next
         ' "Arşive Gönder" (step SaveDocument) takes the same rows.
-        'XX Ui.Invoke(panel, "ArchieveDocument", 0, 0)
-        'XX Assert.All(Rows(first), Sub(r) Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(r("documentStatus"))))
+        Ui.Invoke(panel, "ArchieveDocument", 0, 0)
+        Assert.All(Rows(first), Sub(r) Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(r("documentStatus"))))
 
         ' frmTinyGetBatchStatus (the panel's hidden picture) lists the period's journal berats.
         Dim ids = books.Where(Function(r) r("entriesType").ToString = Defter.DefterType.Yevmiye.ToString).Select(Function(r) CInt(r("documentId"))).ToList

@@ -20,7 +20,8 @@ Public Class MainWindowTests
     End Sub
 
     ' The exe run from a folder of its own (its config: this test's connection strings and stand-ins,
-    ' the update check bypassed as its setting allows), signing in as an ERP user of the PWD table.
+    ' the update check bypassed as its setting allows, the card's PIN remembered as the PIN dialog's
+    ' "Hatırla" keeps it), signing in as an ERP user of the PWD table.
     ' Returns the exit code (the low byte on Linux).
     Private Function Batch(ParamArray args() As String) As Integer
         Dim bin = AppDomain.CurrentDomain.BaseDirectory, dir = Path.Combine(_s.Work, "batch")
@@ -40,6 +41,7 @@ Public Class MainWindowTests
                 e.SetAttributeValue("value", Link.Common.Utils.Generics.Config.AppSettings.Settings(CStr(e.Attribute("key"))).Value)
             Next
             doc.Root.Element("appSettings").Add(New XElement("add", New XAttribute("key", "ByPassLinkUpdateCheck"), New XAttribute("value", "True")))
+            doc.Root.Element("appSettings").Add(New XElement("add", New XAttribute("key", "SCData" & StandIns.Vkn), New XAttribute("value", Link.Common.Security.Cryptography.Tools.EncryptText(StandIns.Pin))))
             doc.Save(config)
         End If
         Dim master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
