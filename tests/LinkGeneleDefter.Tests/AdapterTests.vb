@@ -1,14 +1,15 @@
-Imports Link.Genel.eDefter.Utils
-Imports Link.Genel.eDefter.Utils.YNS
+Imports Link.Genel.eDefter.UI
 Imports Xunit
 
-' The YNS adapter's own queries on the seeded ERP, through the SQL Server stand-in.
+' The YNS adapter, as the program's DefterFactory loads it from appSettings ApplicationAdapter,
+' running its own queries on the seeded ERP through the SQL Server stand-in.
 <Collection("StandIns")>
 Public Class AdapterTests
 
     <Fact>
     Public Sub Adapter_lists_the_seeded_companies_and_reads_the_chosen_ones_fiscal_year_and_tax_number()
-        Dim ext As New YNSExtension()
+        Dim ext = DefterFactory.CreateExtensionObject()
+        Assert.Equal("YNSExtension", ext.GetType().Name)
         Dim companies = ext.LoadCompanies("")
         Dim names = companies.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("VTADI"))).OrderBy(Function(s) s).ToArray()
         Assert.Equal({"YNS00001", "YNS00002"}, names)
