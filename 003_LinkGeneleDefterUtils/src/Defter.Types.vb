@@ -100,15 +100,18 @@ Partial Public MustInherit Class Defter
     ' The company's e-Defter data: one row of the company database's entityInformation table.
     Public Class EntityInformation
 
+        ' entityInformation.tasfiyeDurumu: 0 no liquidation; 1 the liquidation period (optTasfiye,
+        ' "Tasfiye Dönemi"); 2 the period before it, ending on tasfiyeTarihi (optTasfiyeOncesi,
+        ' "Tasfiye Öncesi Dönem"; the adapter's TasfiyeTarihiGetir reads 2).
         Public Enum TasfiyeDurumu
             None = 0
             Tasfiye_Degil = 0
             TasfiyeninIlkYili = 1
+            Tasfiye_Yapilan_Donemi_Kapsiyor = 1
+            KismiTasfiye = 1
             TasfiyeIslemiVar = 2
-            Tasfiye_Yapilan_Donemi_Kapsiyor = 2
-            KismiTasfiye = 3
-            TamTasfiye = 4
-            TasfiyeninSonrasindakiYillar = 5
+            TasfiyeninSonrasindakiYillar = 2
+            TamTasfiye = 2
         End Enum
 
         Public Class OrganizationIdentifierInfo

@@ -105,12 +105,33 @@ Public Class DefinitionsTests
 
     <Fact>
     Public Sub Company_information_saved_is_written_into_the_next_book()
+        ' An accountant (the role SaveData stores liquidation for) saves the period before
+        ' liquidation; the adapter finds its date, and a YMM (the role LoadData shows it to) sees it again.
+        Dim profile = GetType(IExtension).GetField("_userProfile", BindingFlags.Instance Or BindingFlags.NonPublic)
+        profile.SetValue(Generics.ExtensionObject, Link.Common.Admin.MembershipProfile.ProfileLevels.Muhasebeci)
         Dim f = OpenEntity()
+        Dim endDate = CType(Ui.Member(f, "dteFiscalYearEnd"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime.Date
+        CType(Ui.Member(f, "chkTasfiye"), Infragistics.Win.UltraWinEditors.UltraCheckEditor).Checked = True
+        CType(Ui.Member(f, "optTasfiyeOncesi"), RadioButton).Checked = True
+        CType(Ui.Member(f, "dteTasfiyeTarihi"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = endDate
         Dim shown = Ui.WithDialogs(Sub() Ui.Invoke(f, "toolSave_Click_1", Nothing, EventArgs.Empty))
         Assert.Equal({"İşletme bilgileri başarıyla kaydedildi."}, shown)
         f.DialogResult = DialogResult.No
         f.Close()
         Assert.Equal("Deneme Değişti A.Ş.", Detail().ExecuteScalar("SELECT organizationDescription FROM entityInformation"))
+        Try
+            Assert.Equal(endDate, Generics.ExtensionObject.TasfiyeTarihiGetir(StandIns.Vkn).ToDate)
+            profile.SetValue(Generics.ExtensionObject, Link.Common.Admin.MembershipProfile.ProfileLevels.YMM)
+            Dim again As New frmEntityInformation()
+            Ui.WithDialogs(Sub() again.Show())
+            Assert.True(CType(Ui.Member(again, "optTasfiyeOncesi"), RadioButton).Checked)
+            Assert.Equal(endDate, CType(Ui.Member(again, "dteTasfiyeTarihi"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime.Date)
+            again.DialogResult = DialogResult.No
+            again.Close()
+        Finally
+            profile.SetValue(Generics.ExtensionObject, Nothing)
+            Detail().ExecuteNonQuery("UPDATE entityInformation SET tasfiyeDurumu=0, tasfiyeTarihi=0")
+        End Try
         Generics.JournalObject.XadesSigner.smartCardPin = StandIns.Pin
         Dim book = MakeJournal()
         Dim xml = File.ReadAllText(Path.Combine(book("documentPath").ToString, book("documentName").ToString))

@@ -23,7 +23,7 @@ Public Class MainWindowTests
     ' the update check bypassed as its setting allows, the card's PIN remembered as the PIN dialog's
     ' "Hatırla" keeps it), signing in as an ERP user of the PWD table.
     ' Returns the exit code (the low byte on Linux).
-    Private Function Batch(ParamArray args() As String) As Integer
+    Friend Function Batch(ParamArray args() As String) As Integer
         Dim bin = AppDomain.CurrentDomain.BaseDirectory, dir = Path.Combine(_s.Work, "batch")
         If Not Directory.Exists(dir) Then
             Process.Start("cp", $"-r ""{bin.TrimEnd("/"c)}"" ""{dir}""").WaitForExit()

@@ -14,7 +14,10 @@ Public Class RollbackTests
     Private ReadOnly _db As New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False))
     Private ReadOnly _master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
 
+    Private ReadOnly _s As StandIns
+
     Public Sub New(s As StandIns)
+        _s = s
         ' the ledger's archive folder and the card's PIN, as GibTests sets them
         Call New GibTests(s).GetHashCode()
         ' the folder levels frmDefinitions saves with the archive folder (VKN\year\month)
@@ -135,6 +138,18 @@ Public Class RollbackTests
         Assert.Contains("GİB'na gönderilmiş. Geri alma işlemi yapılamaz!", CStr(shown.Last()))
         Assert.Equal(sent, Count(Docs, first))
         Assert.True(Count(Balance, first) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub Command_line_B_takes_back_the_last_month_and_ends_with_its_code()
+        Dim first As Date
+        MadeMonth(first)
+        Dim before = State()
+        MadeMonth(first)
+        Assert.Equal(110, New MainWindowTests(_s).Batch("B", "YNS00001", "YNS00001", "ADMIN", "sifre1"))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM documentInformation WHERE periodCoveredStart>=@s AND periodCoveredEnd<=@e", first))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM BalanceSheet WHERE balanceDate>=@ds AND balanceDate<=@de", first))
+        Assert.Equal(before, State())
     End Sub
 
 End Class
