@@ -146,7 +146,10 @@ Namespace Infragistics.Win.UltraWinGrid
                 _next += 1
             End While
             Dim lastPage = _next >= _rows.Count
-            If lastPage AndAlso Grid.Rows.Band IsNot Nothing AndAlso Grid.Rows.Band.Summaries.Count > 0 AndAlso y + rowH <= b.Bottom - footerH Then
+            Dim totals = lastPage AndAlso Grid.Rows.Band IsNot Nothing AndAlso Grid.Rows.Band.Summaries.Count > 0
+            ' totals that don't fit below the last rows go on one more page
+            If totals AndAlso y + rowH > b.Bottom - footerH Then lastPage = False : totals = False
+            If totals Then
                 Dim texts = _cols.Select(Function(c) "").ToList()
                 For Each sv In Grid.Rows.SummaryValues
                     Dim ss = sv.SummarySettings

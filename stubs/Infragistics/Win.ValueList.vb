@@ -177,8 +177,10 @@ Namespace Infragistics.Win
         Protected Overrides Function GetKeyForItem(item As ValueList) As String
             Return If(item.Key, "")
         End Function
+        ' A list added again under its key (a grid formatted on each refresh) takes the old one's place.
         Public Overloads Function Add(key As String) As ValueList
             Dim vl As New ValueList(key)
+            If Contains(key) Then Remove(key)
             MyBase.Add(vl)
             Return vl
         End Function

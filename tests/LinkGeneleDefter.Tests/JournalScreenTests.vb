@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports Link.Common.Data
 Imports Link.Common.Controls
 Imports Link.Genel.eDefter.UI
 Imports Link.Genel.eDefter.Utils
@@ -66,5 +67,66 @@ Public Class JournalScreenTests
                                     Assert.Equal(0, CType(MizanTests.Part(f, "grdListeJournal"), LinkGrid).Rows.Count)
                                     f.MdiParent.Close()
                                 End Sub)
+    End Sub
+
+    ' A tool action as the user clicks it: the menu item's handler, its worker run to its end, each
+    ' dialog answered Yes; returns the messages shown.
+    Private Shared Function Click(f As frmJournalLedger, item As String) As List(Of Object)
+        Dim worker = CType(MizanTests.Part(f, "bgWorker"), System.ComponentModel.BackgroundWorker)
+        Return Ui.WithDialogs(Sub()
+                                  MizanTests.Run(f, item & "_Click", MizanTests.Part(f, item), EventArgs.Empty)
+                                  Dim until = Date.Now.AddSeconds(60)
+                                  Do While (worker.IsBusy OrElse Application.OpenForms.Cast(Of Form).Any(Function(w) w.Modal)) AndAlso Date.Now < until
+                                      Application.DoEvents()
+                                      Threading.Thread.Sleep(20)
+                                  Loop
+                              End Sub, Function(t) DialogResult.Yes)
+    End Function
+
+    Private Shared Function Status(book As Defter) As Integer()
+        Dim h As New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False))
+        h.Parameters("n") = IO.Path.GetFileName(book.FileName)
+        Return h.ExecuteDataTable("SELECT documentStatus FROM documentInformation WHERE documentName=@n").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToArray()
+    End Function
+
+    ' The month's tool actions in the menu's order, as far as they run here: approve, save (the books
+    ' written and signed), berat create, berat delete and book delete (the approval undone).
+    <Fact>
+    Public Sub The_tool_actions_approve_save_make_and_delete_the_berats_and_the_books_of_a_fresh_month()
+        ' The card's PIN remembered, as frmSmartCardPin keeps it, so the signing asks for none.
+        Dim settings = Link.Common.Utils.Generics.Config.AppSettings.Settings
+        settings.Add("SCData" & StandIns.Vkn, Link.Common.Admin.Tools.EncryptText(StandIns.Pin).ToString())
+        Try
+            Actions()
+        Finally
+            settings.Remove("SCData" & StandIns.Vkn)
+        End Try
+    End Sub
+
+    Private Shared Sub Actions()
+        Dim jo = Generics.JournalObject, lo = Generics.LedgerObject
+        ' The company as a fresh start reads it: its next month is the fresh one (panel tests approve months).
+        Dim row = New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False)).ExecuteDataTable("SELECT * FROM entityInformation").Rows(0)
+        jo.Entity_Information.Load(row)
+        lo.Entity_Information.Load(row)
+        Dim f = Opened()
+        Assert.Contains("Yevmiye onaylandı!", Click(f, "mnuToolDefterOnayla"))
+        Assert.Contains("Yevmiye ve Kebir Defterleri kaydedildi!", Click(f, "mnuToolDefterKaydet"))
+        Assert.True(IO.File.Exists(jo.FileName) AndAlso IO.File.Exists(lo.FileName))
+        Assert.Equal({CInt(Defter.DefterStatus.Signed)}, Status(jo))
+
+        Assert.Contains("Yevmiye ve Kebir Defterleri için Berat dosyaları oluşturuldu!", Click(f, "mnuToolBeratKaydet"))
+        Assert.True(IO.File.Exists(jo.BeratName) AndAlso IO.File.Exists(lo.BeratName))
+        Assert.Equal({CInt(Defter.DefterStatus.BeratCreated)}, Status(lo))
+
+        Assert.Contains("Seçmiş olduğunuz döneme ait Yevmiye / Kebir Beratlarınız ve Defter Raporu Beratınız başarıyla silinmiştir.", Click(f, "mnuToolBeratSil"))
+        Assert.False(IO.File.Exists(jo.BeratName) OrElse IO.File.Exists(lo.BeratName))
+        Assert.True(IO.File.Exists(jo.FileName))
+
+        Dim book = jo.FileName
+        Assert.Contains("başarıyla silinerek", CStr(Click(f, "mnuToolDefterSil").Last()))
+        Assert.False(IO.File.Exists(book))
+        Assert.False(Status(jo).Any(), book)
+        f.MdiParent.Close()
     End Sub
 End Class

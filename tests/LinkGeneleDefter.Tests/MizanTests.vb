@@ -64,6 +64,32 @@ Public Class MizanTests
         Dim sheet = Workbook.Load(xls).Worksheets(0)
         Assert.Equal(grd.Rows(0).Cells("AccountID").Value.ToString, sheet.Rows(6).Cells(0).Value.ToString)
         Assert.Equal(grd.Rows(grd.Rows.Count - 1).Cells("AccountID").Value.ToString, sheet.Rows(5 + grd.Rows.Count).Cells(0).Value.ToString)
+
+        ' The print button, its print dialog answered, renders every row and the totals into preview pages.
+        Dim doc = CType(Part(f, "UltraGridPrintDocument1"), Infragistics.Win.UltraWinGrid.UltraGridPrintDocument)
+        Dim preview As New Drawing.Printing.PreviewPrintController
+        doc.PrintController = preview
+        ' No printer here: Mono's CUPS printing is told of one A4 printer that the preview stands for.
+        Dim cups = GetType(Drawing.Printing.PrinterSettings).Assembly.GetType("System.Drawing.Printing.PrintingServicesUnix")
+        Dim flags = BindingFlags.Static Or BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim hadCups = cups.GetField("cups_installed", flags).GetValue(Nothing)
+        Dim printer = Function(text As String) As Windows.Forms.DialogResult
+                          cups.GetField("cups_installed", flags).SetValue(Nothing, True)
+                          CType(cups.GetField("installed_printers", flags).GetValue(Nothing), Hashtable)("preview") = Nothing
+                          GetType(Drawing.Printing.PrinterSettings).GetField("printer_name", flags).SetValue(doc.PrinterSettings, "preview")
+                          doc.DefaultPageSettings.PaperSize = New Drawing.Printing.PaperSize("A4", 827, 1169)
+                          doc.DefaultPageSettings.PrinterResolution = New Drawing.Printing.PrinterResolution With {.X = 100, .Y = 100}
+                          Return Windows.Forms.DialogResult.OK
+                      End Function
+        Try
+            Ui.WithDialogs(Sub() Run(f, "toolPrint_Click", f, EventArgs.Empty), printer)
+        Finally
+            CType(cups.GetField("installed_printers", flags).GetValue(Nothing), Hashtable).Remove("preview")
+            cups.GetField("cups_installed", flags).SetValue(Nothing, hadCups)
+        End Try
+        Assert.True(preview.GetPreviewPageInfo().Length > 0)
+        Assert.Equal(doc.Grid.Rows.Count, CInt(Part(doc, "_next")))
+        Assert.True(doc.Grid.Rows.SummaryValues.Count > 0)
         f.Close()
     End Sub
 
