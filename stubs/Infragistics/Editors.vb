@@ -77,27 +77,18 @@ Namespace Infragistics.Win.UltraWinEditors
     End Class
 
     Public Class EditorButtonsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of EditorButtonBase)
+        Inherits KeyedItems(Of EditorButtonBase)
+
+        Protected Overrides Function KeyOf(item As EditorButtonBase) As String
+            Return item.Key
+        End Function
 
         Friend Event ItemsChanged As EventHandler
-
-        Default Public Overloads ReadOnly Property Item(key As String) As EditorButtonBase
-            Get
-                For Each b In Me
-                    If String.Equals(b.Key, key, StringComparison.OrdinalIgnoreCase) Then Return b
-                Next
-                Throw New ArgumentException("Key not found: " & key)
-            End Get
-        End Property
 
         Public Overloads Function Add(key As String) As EditorButton
             Dim b As New EditorButton(key)
             Add(b)
             Return b
-        End Function
-
-        Public Function Exists(key As String) As Boolean
-            Return Me.Any(Function(b) String.Equals(b.Key, key, StringComparison.OrdinalIgnoreCase))
         End Function
 
         Friend Sub OnChanged()

@@ -140,26 +140,17 @@ Namespace Infragistics.Win.UltraWinExplorerBar
     End Class
 
     Public Class UltraExplorerBarItemsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of UltraExplorerBarItem)
+        Inherits KeyedItems(Of UltraExplorerBarItem)
+
+        Protected Overrides Function KeyOf(item As UltraExplorerBarItem) As String
+            Return item.Key
+        End Function
 
         Private ReadOnly _group As UltraExplorerBarGroup
 
         Friend Sub New(group As UltraExplorerBarGroup)
             _group = group
         End Sub
-
-        Default Public Overloads ReadOnly Property Item(key As String) As UltraExplorerBarItem
-            Get
-                For Each i In Me
-                    If String.Equals(i.Key, key, StringComparison.OrdinalIgnoreCase) Then Return i
-                Next
-                Throw New ArgumentException("Key not found: " & key, NameOf(key))
-            End Get
-        End Property
-
-        Public Function Exists(key As String) As Boolean
-            Return Me.Any(Function(i) String.Equals(i.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
 
         Public Overloads Function Add(key As String, text As String) As UltraExplorerBarItem
             Dim i As New UltraExplorerBarItem(key) With {.Text = text}
@@ -270,26 +261,17 @@ Namespace Infragistics.Win.UltraWinExplorerBar
     End Class
 
     Public Class UltraExplorerBarGroupsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of UltraExplorerBarGroup)
+        Inherits KeyedItems(Of UltraExplorerBarGroup)
+
+        Protected Overrides Function KeyOf(item As UltraExplorerBarGroup) As String
+            Return item.Key
+        End Function
 
         Private ReadOnly _bar As UltraExplorerBar
 
         Friend Sub New(bar As UltraExplorerBar)
             _bar = bar
         End Sub
-
-        Default Public Overloads ReadOnly Property Item(key As String) As UltraExplorerBarGroup
-            Get
-                For Each g In Me
-                    If String.Equals(g.Key, key, StringComparison.OrdinalIgnoreCase) Then Return g
-                Next
-                Throw New ArgumentException("Key not found: " & key, NameOf(key))
-            End Get
-        End Property
-
-        Public Function Exists(key As String) As Boolean
-            Return Me.Any(Function(g) String.Equals(g.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
 
         Public Overloads Function Add(key As String, text As String) As UltraExplorerBarGroup
             Dim g As New UltraExplorerBarGroup(key) With {.Text = text}

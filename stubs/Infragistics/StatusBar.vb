@@ -105,26 +105,17 @@ Namespace Infragistics.Win.UltraWinStatusBar
     End Class
 
     Public Class UltraStatusPanelsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of UltraStatusPanel)
+        Inherits KeyedItems(Of UltraStatusPanel)
+
+        Protected Overrides Function KeyOf(item As UltraStatusPanel) As String
+            Return item.Key
+        End Function
 
         Private ReadOnly _owner As UltraStatusBar
 
         Friend Sub New(owner As UltraStatusBar)
             _owner = owner
         End Sub
-
-        Default Public Overloads ReadOnly Property Item(key As String) As UltraStatusPanel
-            Get
-                For Each p In Me
-                    If String.Equals(p.Key, key, StringComparison.OrdinalIgnoreCase) Then Return p
-                Next
-                Throw New ArgumentException("Key not found: " & key, NameOf(key))
-            End Get
-        End Property
-
-        Public Function Exists(key As String) As Boolean
-            Return Me.Any(Function(p) String.Equals(p.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
 
         Public Overloads Function Add(key As String) As UltraStatusPanel
             Dim p As New UltraStatusPanel() With {.Key = key}

@@ -112,26 +112,17 @@ Namespace Infragistics.Win.UltraWinTabControl
     End Class
 
     Public Class UltraTabsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of UltraTab)
+        Inherits KeyedItems(Of UltraTab)
+
+        Protected Overrides Function KeyOf(item As UltraTab) As String
+            Return item.Key
+        End Function
 
         Private ReadOnly _owner As UltraTabControl
 
         Friend Sub New(owner As UltraTabControl)
             _owner = owner
         End Sub
-
-        Default Public Overloads ReadOnly Property Item(key As String) As UltraTab
-            Get
-                For Each t In Me
-                    If String.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase) Then Return t
-                Next
-                Throw New ArgumentException("Key not found: " & key, NameOf(key))
-            End Get
-        End Property
-
-        Public Function Exists(key As String) As Boolean
-            Return Me.Any(Function(t) String.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
 
         Public Overloads Function Add(key As String, text As String) As UltraTab
             Dim t As New UltraTab(key) With {.Text = text}

@@ -536,26 +536,17 @@ Namespace Infragistics.Win.UltraWinToolbars
     End Class
 
     Public Class ToolbarsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of UltraToolbar)
+        Inherits KeyedItems(Of UltraToolbar)
+
+        Protected Overrides Function KeyOf(item As UltraToolbar) As String
+            Return item.Key
+        End Function
 
         Private ReadOnly _manager As UltraToolbarsManager
 
         Friend Sub New(manager As UltraToolbarsManager)
             _manager = manager
         End Sub
-
-        Default Public Overloads ReadOnly Property Item(key As String) As UltraToolbar
-            Get
-                For Each t In Me
-                    If String.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase) Then Return t
-                Next
-                Throw New ArgumentException("Key not found: " & key, NameOf(key))
-            End Get
-        End Property
-
-        Public Function Exists(key As String) As Boolean
-            Return Me.Any(Function(t) String.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
 
         Public Function AddToolbar(key As String) As UltraToolbar
             Dim t As New UltraToolbar(key)
