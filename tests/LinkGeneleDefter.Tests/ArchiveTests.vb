@@ -118,8 +118,8 @@ Public Class ArchiveTests
         Generics.JournalObject.Document_Info.PeriodCoveredStart = New Defter.glDate(New Date(2019, 12, 1))
         Generics.JournalObject.Document_Info.PeriodCoveredEnd = New Defter.glDate(New Date(2019, 12, 31))
         Dim panel As New frmDefterWorkFlow
-        panel.GetType.GetField("_periodYear", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(panel, 2019)
-        panel.GetType.GetField("_periodMonth", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(panel, 12)
+        Ui.SetField(panel, "_periodYear", 2019)
+        Ui.SetField(panel, "_periodMonth", 12)
         Dim work As New DoWorkEventArgs(Defter.DefterSteps.SaveDocument)
         MizanTests.Run(panel, "bgWorker_DoWork", panel, work)
         Ui.WithDialogs(Sub() MizanTests.Run(panel, "bgWorker_RunWorkerCompleted", panel, New RunWorkerCompletedEventArgs(work.Result, Nothing, False)))
@@ -147,7 +147,7 @@ Public Class ArchiveTests
         form.Show()
         Dim drop As New DataObject(DataFormats.FileDrop, {chosen})
         MizanTests.Run(form, "txtBerat_DragDrop", form, New DragEventArgs(drop, 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
-        MizanTests.Part(form, "chkSignWithArchive").Checked = True
+        Ui.Member(form, "chkSignWithArchive").Checked = True
         Dim sin = Generics.MuhasebeDal_Helper
         sin.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterWorkFlow'")
         sin.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES ('EDefterWorkFlow', 'LastActivityStep', '9')")
@@ -169,12 +169,12 @@ Public Class ArchiveTests
         Dim history As New frmDefterHistory With {.MdiParent = main}
         history.Show()
         Application.DoEvents()
-        Dim grid = CType(MizanTests.Part(history, "grdListe"), Infragistics.Win.UltraWinGrid.UltraGrid)
+        Dim grid = CType(Ui.Member(history, "grdListe"), Infragistics.Win.UltraWinGrid.UltraGrid)
         Dim gridRow = grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) r.Cells("documentName").Value.ToString = other & ".xml")
         Assert.Equal(1, CInt(gridRow.Cells("sentToCloud").Value))
         File.Delete(Path.Combine(_folder, other & ".xml"))
         Dim result = MizanTests.Run(history, "DownloadEBookDocumentsFromCloud", gridRow)
-        Assert.True(CBool(MizanTests.Part(result, "Result")), CStr(MizanTests.Part(result, "Message")))
+        Assert.True(CBool(Ui.Member(result, "Result")), CStr(Ui.Member(result, "Message")))
         Assert.True(File.Exists(Path.Combine(_folder, other & ".xml")))
         main.Close()
     End Sub

@@ -36,8 +36,8 @@ Public Class BeratTests
         jo.XadesSigner.smartCardPin = StandIns.Pin
         lo.XadesSigner.smartCardPin = StandIns.Pin
         _panel = New frmDefterWorkFlow()
-        _panel.GetType().GetField("_periodYear", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(_panel, _first.Year)
-        _panel.GetType().GetField("_periodMonth", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(_panel, _first.Month)
+        Ui.SetField(_panel, "_periodYear", _first.Year)
+        Ui.SetField(_panel, "_periodMonth", _first.Month)
         ' as a step button does before its step runs
         Run("ResumeWorkFlow")
         Run("CreateJournal")
@@ -46,11 +46,7 @@ Public Class BeratTests
     End Sub
 
     Private Shared Sub Run(name As String)
-        Try
-            _panel.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_panel, Nothing)
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        End Try
+        Ui.Invoke(_panel, name)
     End Sub
 
     Private Function Parts() As DataRow()

@@ -29,18 +29,6 @@ Public Class BookTests
         Next
     End Sub
 
-    Private Shared Sub Run(target As Object, name As String)
-        Try
-            target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, Nothing)
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        End Try
-    End Sub
-
-    Private Shared Sub SetField(target As Object, name As String, value As Object)
-        target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(target, value)
-    End Sub
-
     ' Approves the company's next period as the panel's Approve does; returns its first day.
     Private Shared Function ApproveNextPeriod() As Date
         Dim jo = Generics.JournalObject, lo = Generics.LedgerObject
@@ -77,33 +65,33 @@ Public Class BookTests
             Generics.MuhasebeDal_Helper.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='General' AND SEntry='MaxDefterKayitSayisi'")
         End Try
         Dim panel As New frmDefterWorkFlow()
-        SetField(panel, "_periodYear", first.Year)
-        SetField(panel, "_periodMonth", first.Month)
+        Ui.SetField(panel, "_periodYear", first.Year)
+        Ui.SetField(panel, "_periodMonth", first.Month)
         ' the PIN frmMain's start took from the card
         Generics.JournalObject.XadesSigner.smartCardPin = StandIns.Pin
         Generics.LedgerObject.XadesSigner.smartCardPin = StandIns.Pin
 
-        Run(panel, "CreateJournal")
-        Run(panel, "CreateLedger")
+        Ui.Invoke(panel, "CreateJournal")
+        Ui.Invoke(panel, "CreateLedger")
         Dim journals = Rows(first, Defter.DefterType.Yevmiye), ledgers = Rows(first, Defter.DefterType.Kebir)
         Assert.True(journals.Length > 1)
         Assert.Equal(journals.Length, ledgers.Length)
         Assert.All(journals.Concat(ledgers), Sub(r) Assert.Equal(CInt(Defter.DefterStatus.Approved), CInt(r("documentStatus"))))
 
         ' a step button resumes the flow before its step runs
-        Run(panel, "ResumeWorkFlow")
+        Ui.Invoke(panel, "ResumeWorkFlow")
         ' A journal part failing the rule check is not signed: the step stops with KebirTasdikAsamasi, its errors kept.
         Dim broken = Path.Combine(journals(0)("documentPath").ToString, journals(0)("documentName").ToString)
         Dim written = File.ReadAllText(broken)
         File.WriteAllText(broken, written.Replace(">D</gl-cor:debitCreditCode>", ">C</gl-cor:debitCreditCode>"))
-        Dim failed = Assert.Throws(Of DefterException)(Sub() Run(panel, "SignBooks"))
+        Dim failed = Assert.Throws(Of DefterException)(Sub() Ui.Invoke(panel, "SignBooks"))
         Assert.Equal(CInt(DefterException.ErrorType.KebirTasdikAsamasi), CInt(failed.ExceptionId))
         Assert.Contains("borç toplamı", Generics.JournalObject.SchematronError)
         File.WriteAllText(broken, written)
-        Run(panel, "SignBooks")
+        Ui.Invoke(panel, "SignBooks")
         ' Run again, the step leaves the signed parts as they are.
-        Run(panel, "CreateJournal")
-        Run(panel, "CreateLedger")
+        Ui.Invoke(panel, "CreateJournal")
+        Ui.Invoke(panel, "CreateLedger")
 
         ' The ERP's lines of the period: count and debit/credit sums.
         Dim erp As New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False))

@@ -14,10 +14,6 @@ Public Class CoreQueryTests
         ScreenSetup.Join(s.Work)
     End Sub
 
-    Private Shared Sub SetField(target As Object, name As String, value As Object)
-        target.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(target, value)
-    End Sub
-
     <Fact>
     Public Sub Mizan_account_double_click_lists_its_lines_from_the_archived_book_and_a_line_opens_its_whole_voucher()
         ' March's journal as the program writes it, archived as root\VKN\year\month\.
@@ -34,10 +30,10 @@ Public Class CoreQueryTests
         Dim own = detail.Select("AccountSubID='" & acc & "'")
 
         Dim f As New frmMizan(1)
-        SetField(f, "_rootPath", root)
-        CType(MizanTests.Part(f, "arrMonths"), ArrayList).Add(3)
-        CType(MizanTests.Part(f, "arrYears"), ArrayList).Add(2024)
-        Dim list = CType(MizanTests.Part(f, "grdListe"), Link.Common.Controls.LinkGrid)
+        Ui.SetField(f, "_rootPath", root)
+        CType(Ui.Member(f, "arrMonths"), ArrayList).Add(3)
+        CType(Ui.Member(f, "arrYears"), ArrayList).Add(2024)
+        Dim list = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
         Dim accounts As New DataTable
         accounts.Columns.Add("AccountID")
         accounts.Rows.Add(acc)
@@ -45,19 +41,19 @@ Public Class CoreQueryTests
         list.ActiveRow = list.Rows(0)
         MizanTests.Run(f, "OpenSelectedHesap")
 
-        Dim trans = CType(CType(MizanTests.Part(f, "grdIslem"), Link.Common.Controls.LinkGrid).DataSource, DataSet).Tables("Trans")
+        Dim trans = CType(CType(Ui.Member(f, "grdIslem"), Link.Common.Controls.LinkGrid).DataSource, DataSet).Tables("Trans")
         Assert.Equal(own.Length, trans.Rows.Count)
         Assert.Equal(own.Where(Function(r) r("DebitCreditCode").ToString = "D").Sum(Function(r) CDec(r("amount"))), trans.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("Debit"))))
         Assert.Equal(own.Where(Function(r) r("DebitCreditCode").ToString <> "D").Sum(Function(r) CDec(r("amount"))), trans.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("Credit"))))
 
         ' Double-clicking the first line opens the voucher view of its entry; read and close it.
-        Dim grid = CType(MizanTests.Part(f, "grdIslem"), Link.Common.Controls.LinkGrid)
+        Dim grid = CType(Ui.Member(f, "grdIslem"), Link.Common.Controls.LinkGrid)
         grid.ActiveRow = grid.Rows(0).ChildBands(0).Rows(0)
         Dim voucher As DataTable = Nothing
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each o In Application.OpenForms.OfType(Of frmFisView).ToList
-                                   voucher = CType(MizanTests.Part(o, "_dtView"), DataTable)
+                                   voucher = CType(Ui.Member(o, "_dtView"), DataTable)
                                    o.Close()
                                Next
                            End Sub

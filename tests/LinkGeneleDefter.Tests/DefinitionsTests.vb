@@ -25,8 +25,8 @@ Public Class DefinitionsTests
     Private Shared Function MakeJournal() As DataRow
         Dim first = CDate(GetType(BookTests).GetMethod("ApproveNextPeriod", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing))
         Dim panel As New frmDefterWorkFlow()
-        panel.GetType().GetField("_periodYear", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(panel, first.Year)
-        panel.GetType().GetField("_periodMonth", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(panel, first.Month)
+        Ui.SetField(panel, "_periodYear", first.Year)
+        Ui.SetField(panel, "_periodMonth", first.Month)
         Ui.Invoke(panel, "CreateJournal")
         Return Detail().ExecuteDataTable("SELECT TOP 1 * FROM documentInformation WHERE entriesType='journal' ORDER BY uniqueID DESC").Rows(0)
     End Function

@@ -43,7 +43,7 @@ Public Class JournalScreenTests
 
     Private Shared Sub ShowsTheNextPeriod()
         Dim f = Opened()
-        Dim journal = CType(MizanTests.Part(f, "grdListeJournal"), LinkGrid)
+        Dim journal = CType(Ui.Member(f, "grdListeJournal"), LinkGrid)
         Dim header = Generics.JournalObject.DataSource.Tables("Header")
         Assert.Equal(New Date(2024, 1, 1), Generics.JournalObject.Document_Info.PeriodCoveredStart.ToDate)
         Assert.True(header.Rows.Count > 0)
@@ -51,9 +51,9 @@ Public Class JournalScreenTests
         Dim debit = CDec(header.Compute("SUM(TotalDebit)", ""))
         Assert.Equal(debit, CDec(journal.Rows.SummaryValues(1).Value))
 
-        Dim tabs = MizanTests.Part(f, "tabMain")
+        Dim tabs = Ui.Member(f, "tabMain")
         tabs.SelectedTab = tabs.Tabs("ledger")
-        Dim ledger = CType(MizanTests.Part(f, "grdListeLedger"), LinkGrid)
+        Dim ledger = CType(Ui.Member(f, "grdListeLedger"), LinkGrid)
         Assert.True(ledger.Rows.Count > 0)
         Assert.Equal(debit, CDec(ledger.Rows.SummaryValues("TotalDebit").Value))
         Assert.Equal(debit, CDec(ledger.Rows.SummaryValues("TotalCredit").Value))
@@ -64,7 +64,7 @@ Public Class JournalScreenTests
     Public Sub A_period_without_entries_opens_with_an_empty_journal()
         AtFiscalYearStart(2026, Sub()
                                     Dim f = Opened()
-                                    Assert.Equal(0, CType(MizanTests.Part(f, "grdListeJournal"), LinkGrid).Rows.Count)
+                                    Assert.Equal(0, CType(Ui.Member(f, "grdListeJournal"), LinkGrid).Rows.Count)
                                     f.MdiParent.Close()
                                 End Sub)
     End Sub
@@ -72,9 +72,9 @@ Public Class JournalScreenTests
     ' A tool action as the user clicks it: the menu item's handler, its worker run to its end, each
     ' dialog answered Yes; returns the messages shown.
     Private Shared Function Click(f As frmJournalLedger, item As String) As List(Of Object)
-        Dim worker = CType(MizanTests.Part(f, "bgWorker"), System.ComponentModel.BackgroundWorker)
+        Dim worker = CType(Ui.Member(f, "bgWorker"), System.ComponentModel.BackgroundWorker)
         Return Ui.WithDialogs(Sub()
-                                  MizanTests.Run(f, item & "_Click", MizanTests.Part(f, item), EventArgs.Empty)
+                                  MizanTests.Run(f, item & "_Click", Ui.Member(f, item), EventArgs.Empty)
                                   Dim until = Date.Now.AddSeconds(60)
                                   Do While (worker.IsBusy OrElse Application.OpenForms.Cast(Of Form).Any(Function(w) w.Modal)) AndAlso Date.Now < until
                                       Application.DoEvents()

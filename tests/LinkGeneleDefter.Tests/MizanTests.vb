@@ -19,14 +19,6 @@ Public Class MizanTests
         Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
     End Function
 
-    ' A control or field of the form (Friend or Private in the program).
-    Friend Shared Function Part(target As Object, name As String) As Object
-        Dim t = target.GetType()
-        Dim p = t.GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
-        If p IsNot Nothing Then Return p.GetValue(target)
-        Return t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(target)
-    End Function
-
     Private Shared Function Opened(nType As Integer) As frmMizan
         Dim f As New frmMizan(nType)
         f.Show()
@@ -49,14 +41,14 @@ Public Class MizanTests
         sync.SyncBalanceTable_ForTheLastMonth("", 2024, 3)
 
         Dim f = Opened(1)
-        Dim combo = CType(Part(f, "cboDefterDonem"), Infragistics.Win.UltraWinGrid.UltraCombo)
+        Dim combo = CType(Ui.Member(f, "cboDefterDonem"), Infragistics.Win.UltraWinGrid.UltraCombo)
         combo.SelectedRow = combo.Rows(2)
-        Dim grd = CType(Part(f, "grdListe"), Link.Common.Controls.LinkGrid)
+        Dim grd = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
         Run(f, "FillGrid2", grd, True)
         Dim expected = JournalTotals(2024, 3)
         Assert.True(grd.Rows.Count > 0)
-        Assert.Equal(expected(0), CDec(Part(f, "_debitTotal")))
-        Assert.Equal(expected(1), CDec(Part(f, "_creditTotal")))
+        Assert.Equal(expected(0), CDec(Ui.Member(f, "_debitTotal")))
+        Assert.Equal(expected(1), CDec(Ui.Member(f, "_creditTotal")))
 
         ' The Excel export writes the grid's rows below its five title rows.
         Dim xls = Path.Combine(_s.Work, "Mizan.xls")
@@ -66,7 +58,7 @@ Public Class MizanTests
         Assert.Equal(grd.Rows(grd.Rows.Count - 1).Cells("AccountID").Value.ToString, sheet.Rows(5 + grd.Rows.Count).Cells(0).Value.ToString)
 
         ' The print button, its print dialog answered, renders every row and the totals into preview pages.
-        Dim doc = CType(Part(f, "UltraGridPrintDocument1"), Infragistics.Win.UltraWinGrid.UltraGridPrintDocument)
+        Dim doc = CType(Ui.Member(f, "UltraGridPrintDocument1"), Infragistics.Win.UltraWinGrid.UltraGridPrintDocument)
         Dim preview As New Drawing.Printing.PreviewPrintController
         doc.PrintController = preview
         ' No printer here: Mono's CUPS printing is told of one A4 printer that the preview stands for.
@@ -88,7 +80,7 @@ Public Class MizanTests
             cups.GetField("cups_installed", flags).SetValue(Nothing, hadCups)
         End Try
         Assert.True(preview.GetPreviewPageInfo().Length > 0)
-        Assert.Equal(doc.Grid.Rows.Count, CInt(Part(doc, "_next")))
+        Assert.Equal(doc.Grid.Rows.Count, CInt(Ui.Member(doc, "_next")))
         Assert.True(doc.Grid.Rows.SummaryValues.Count > 0)
         f.Close()
     End Sub
@@ -96,9 +88,9 @@ Public Class MizanTests
     <Fact>
     Public Sub A_date_range_with_no_balance_rows_gives_an_empty_list()
         Dim f = Opened(0)
-        CType(Part(f, "dteBasTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 1)
-        CType(Part(f, "dteBitTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 31)
-        Dim grd = CType(Part(f, "grdListe"), Link.Common.Controls.LinkGrid)
+        CType(Ui.Member(f, "dteBasTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 1)
+        CType(Ui.Member(f, "dteBitTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 31)
+        Dim grd = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
         Run(f, "FillGrid2", grd, True)
         Assert.Equal(0, grd.Rows.Count)
         f.Close()

@@ -123,6 +123,10 @@ Friend Module Ui
         Return If(p IsNot Nothing, p.GetValue(o), o.GetType().GetField(name, Any).GetValue(o))
     End Function
 
+    Public Sub SetField(o As Object, name As String, value As Object)
+        o.GetType().GetField(name, Any).SetValue(o, value)
+    End Sub
+
     Public Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
         Try
             Return o.GetType().GetMethod(name, Any).Invoke(o, args)
