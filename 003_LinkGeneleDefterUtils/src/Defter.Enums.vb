@@ -65,6 +65,8 @@ Partial Public MustInherit Class Defter
     ' made; the create step (re)writes its unsigned files until it is signed), 4 the books made and signed, 5 berat made, 17 ready to send, 6 sent, 8 accepted
     ' (signed) by GİB, its berat downloaded: the rows the archive step takes (Imzalandi) and frmDefterHistory shows approved, 3 archived
     ' (as frmDefterHistory's stage flags read them), 22 partly approved; the rest apart.
+    ' frmJournalLedger's download check names the steps "eDefter_XBRL_olusturuldu >> eBerat_Gönderiliyor":
+    ' eDefter_XBRL_olusturuldu is the berat made (5), where the screen offers the report berat.
     Public Enum DefterStatus
         Empty = 0
         eEmpty = 0
@@ -80,7 +82,6 @@ Partial Public MustInherit Class Defter
         Recalculate = 2
         PartialApproved = 22
         Signed = 4
-        eDefter_XBRL_olusturuldu = 4
         eDefterOnay = 4
         Olusturuldu = 4
         JournalBatchCreated = 4
@@ -94,6 +95,7 @@ Partial Public MustInherit Class Defter
         LedgerBatchSigned = 4
         Ready_To_Send_To_Program = 4
         Packaged = 5
+        eDefter_XBRL_olusturuldu = 5
         DocumentIsValid = 5
         BeratSigningFailed = 5
         JournalPackageCreated = 5

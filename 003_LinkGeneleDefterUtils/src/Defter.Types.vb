@@ -254,7 +254,7 @@ Partial Public MustInherit Class Defter
     Public Class DocumentInfo
         Public DocumentId As Integer
         Public UniqueID As Integer
-        Public EntriesType As String = ""
+        Public EntriesType As DefterType
         Public EntriesComment As String = ""
         Public Creator As String = ""
         Public Property PeriodCoveredStart As New glDate(0)

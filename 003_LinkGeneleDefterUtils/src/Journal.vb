@@ -79,6 +79,7 @@ Public MustInherit Class Journal
 
     Public Sub New()
         Document_Info.Prefix = "YEV"
+        Document_Info.EntriesType = DefterType.YevmiyeDefteri
     End Sub
 
     Protected Overrides ReadOnly Property BookType As DefterType

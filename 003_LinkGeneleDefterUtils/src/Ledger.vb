@@ -4,6 +4,7 @@ Public MustInherit Class Ledger
 
     Public Sub New()
         Document_Info.Prefix = "KEB"
+        Document_Info.EntriesType = DefterType.KebirDefteri
     End Sub
 
     Protected Overrides ReadOnly Property BookType As DefterType

@@ -311,7 +311,9 @@ Namespace Infragistics.Win.UltraWinGrid
             Get
                 If Column.DataColumn IsNot Nothing AndAlso Row.DataRow IsNot Nothing Then
                     If Row.DataRow.RowState = DataRowState.Deleted OrElse Row.DataRow.RowState = DataRowState.Detached Then Return DBNull.Value
-                    Return Row.DataRow(Column.DataColumn)
+                    ' a paint while a new table is bound may pair a row of it with a column of the old one
+                    Dim i = Row.DataRow.Table.Columns.IndexOf(Column.DataColumn.ColumnName)
+                    Return If(i < 0, DBNull.Value, Row.DataRow(i))
                 End If
                 Return _unbound
             End Get

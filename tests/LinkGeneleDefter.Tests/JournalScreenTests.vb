@@ -90,7 +90,7 @@ Public Class JournalScreenTests
     End Function
 
     ' The month's tool actions in the menu's order, as far as they run here: approve, save (the books
-    ' written and signed), berat create, berat delete and book delete (the approval undone).
+    ' written and signed), berat create, report berat create, berat delete and book delete (the approval undone).
     <Fact>
     Public Sub The_tool_actions_approve_save_make_and_delete_the_berats_and_the_books_of_a_fresh_month()
         ' The card's PIN remembered, as frmSmartCardPin keeps it, so the signing asks for none.
@@ -119,8 +119,13 @@ Public Class JournalScreenTests
         Assert.True(IO.File.Exists(jo.BeratName) AndAlso IO.File.Exists(lo.BeratName))
         Assert.Equal({CInt(Defter.DefterStatus.BeratCreated)}, Status(lo))
 
+        ' With the berats made (a 2024 month), the report berat: the period's trial balance signed.
+        Assert.Contains("Yevmiye Dönemi'ne ait Defter Rapor Beratı oluşturuldu!", Click(f, "mnuToolDefterRaporBeratiKaydet"))
+        Dim report = jo.TrialBalanceObject.BeratName
+        Assert.True(jo.XadesSigner.validateSignature(report))
+
         Assert.Contains("Seçmiş olduğunuz döneme ait Yevmiye / Kebir Beratlarınız ve Defter Raporu Beratınız başarıyla silinmiştir.", Click(f, "mnuToolBeratSil"))
-        Assert.False(IO.File.Exists(jo.BeratName) OrElse IO.File.Exists(lo.BeratName))
+        Assert.False(IO.File.Exists(jo.BeratName) OrElse IO.File.Exists(lo.BeratName) OrElse IO.File.Exists(report))
         Assert.True(IO.File.Exists(jo.FileName))
 
         Dim book = jo.FileName
