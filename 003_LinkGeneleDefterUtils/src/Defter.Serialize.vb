@@ -167,8 +167,8 @@ Partial Public MustInherit Class Defter
         Return True
     End Function
 
-    ' Removes the book file of the loaded part; the journal's row goes back to approved, the
-    ' ledger's row is dropped.
+    ' Removes the book file of the loaded part; the journal's row stays as eDefterSilindi (the status
+    ' frmJournalLedger's delete waits for to undo the approval), the ledger's row is dropped.
     Public Overridable Sub Delete()
         If RunReadOnly Then Throw New DefterException(DefterException.ErrorType.Onaylamahatasi, "Salt okunur kullanıcı defter silemez!")
         Dim h As New DALHelper(Dal)
@@ -180,9 +180,9 @@ Partial Public MustInherit Class Defter
             If r("documentName").ToString <> "" AndAlso IO.File.Exists(file) Then IO.File.Delete(file)
         Next
         If IsJournalBook Then
-            h.Parameters("documentStatus") = CInt(DefterStatus.Approved)
+            h.Parameters("documentStatus") = CInt(DefterStatus.eDefterSilindi)
             h.ExecuteNonQuery("UPDATE documentInformation SET documentPath=NULL,documentName=NULL,previousDocumentStatus=documentStatus,documentStatus=@documentStatus WHERE ISNULL(batchID,'')=@batchID AND uniqueID=@uniqueID")
-            _status = DefterStatus.Approved
+            _status = DefterStatus.eDefterSilindi
         Else
             h.ExecuteNonQuery("DELETE FROM documentInformation WHERE ISNULL(batchID,'')=@batchID AND uniqueID=@uniqueID")
             _status = DefterStatus.Empty

@@ -211,11 +211,13 @@ Partial Public MustInherit Class Defter
     End Sub
 
     ' The stored state of the period's book (its newest documentInformation row): status, number,
-    ' how it was made, its files. With no row the book is Empty and keeps the caller's CreatedVia.
+    ' how it was made, its files. With no row the book is Empty; a journal keeps the caller's
+    ' CreatedVia, a ledger takes the one of the period's journal row, which its row is made from.
     Protected Sub LoadDocumentState()
         Dim row As DataRow = Nothing
         Try
             row = Get_LatestDocumentRow_ForPeriod()
+            If row Is Nothing AndAlso Not IsJournalBook Then Document_Info.CreatedVia = CInt(JournalRowOfPart()("createdVia"))
         Catch ex As Exception
             Generics.WriteLog("documentInformation okunamadı: " & ex.Message, Enums.LogType.Err)
         End Try

@@ -37,6 +37,7 @@ Public Class GibTests
         jo.ValidateJournalPeriod()
         first = jo.Document_Info.PeriodCoveredStart.ToDate
         jo.Document_Info.DivisionMethod = Enums.EBookDivisionMethod.eDefterDesktop
+        jo.Document_Info.CreatedVia = Defter.DefterCreatedVia.eDefterGIB ' as the panel's approval sets it
         jo.ApproveAndAutoSplit(first.Year, first.Month)
         lo.Document_Info.PeriodCoveredStart = jo.Document_Info.PeriodCoveredStart
         lo.Document_Info.PeriodCoveredEnd = jo.Document_Info.PeriodCoveredEnd

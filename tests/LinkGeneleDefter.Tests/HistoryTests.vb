@@ -7,7 +7,7 @@ Imports Link.Genel.eDefter.Utils
 Imports Xunit
 Imports CG = Link.Common.Utils.Generics
 
-' The book history (frmDefterHistory), its viewer (modMain.ShowXslt, frmDefterViewer, the PDF) and
+' The book history (frmDefterHistory, its Excel export), its viewer (modMain.ShowXslt, frmDefterViewer, the PDF) and
 ' the import of former books (frmFormerBooks), on a company chosen and set up as frmMain does.
 <Collection("StandIns")>
 Public Class HistoryTests
@@ -81,6 +81,13 @@ Public Class HistoryTests
         Dim before = grid.Rows.Count
         Generics.JournalObject.RaiseEventEBookCreated()
         Assert.Equal(before + 1, CType(CType(Ui.Member(h, "grdListe"), Object).DataSource, DataTable).Rows.Count)
+
+        ' The grid exported as the user saves it: the workbook reopens with a header and a line per book.
+        Dim xls = Path.Combine(dir, "defterler.xls")
+        Ui.WithDialogs(Sub() Ui.Invoke(h, "toolExportToExcel_Click", Nothing, EventArgs.Empty), saveAs:=xls)
+        Dim sheet = Infragistics.Documents.Excel.Workbook.Load(xls).Worksheets(0)
+        Assert.Equal(before + 2, sheet.Rows.Count)
+        Assert.Equal("Tekil No'su", CStr(sheet.Rows(0).Cells(0).Value))
 
         ' The book through the journal XSLT, in the viewer, then as PDF.
         GetType(frmDefterViewer).Assembly.GetType("Link.Genel.eDefter.UI.modMain").GetMethod("ShowXslt").Invoke(Nothing, {book, parent})

@@ -83,6 +83,15 @@ Public Class JournalScreenTests
                               End Sub, Function(t) DialogResult.Yes)
     End Function
 
+    ' The tab's Excel export as the user runs it (its save dialog given a file), the workbook read back.
+    Private Shared Function Exported(f As frmJournalLedger, key As String) As Infragistics.Documents.Excel.Worksheet
+        Dim tabs = Ui.Member(f, "tabMain")
+        tabs.SelectedTab = tabs.Tabs(key)
+        Dim file = IO.Path.Combine(ScreenSetup.Archive, key & ".xls")
+        Ui.WithDialogs(Sub() Ui.Invoke(f, "toolExportToExcel_Click", Nothing, EventArgs.Empty), saveAs:=file)
+        Return Infragistics.Documents.Excel.Workbook.Load(file).Worksheets(0)
+    End Function
+
     Private Shared Function Status(book As Defter) As Integer()
         Dim h As New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False))
         h.Parameters("n") = IO.Path.GetFileName(book.FileName)
@@ -90,7 +99,8 @@ Public Class JournalScreenTests
     End Function
 
     ' The month's tool actions in the menu's order, as far as they run here: approve, save (the books
-    ' written and signed), berat create, report berat create, berat delete and book delete (the approval undone).
+    ' written and signed, each tab exported), berat create (shown as HTML), report berat create, berat
+    ' delete and book delete (the approval undone).
     <Fact>
     Public Sub The_tool_actions_approve_save_make_and_delete_the_berats_and_the_books_of_a_fresh_month()
         ' The card's PIN remembered, as frmSmartCardPin keeps it, so the signing asks for none.
@@ -109,15 +119,31 @@ Public Class JournalScreenTests
         Dim row = New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False)).ExecuteDataTable("SELECT * FROM entityInformation").Rows(0)
         jo.Entity_Information.Load(row)
         lo.Entity_Information.Load(row)
+        ' and no book of it made yet, by this screen or the panel
+        jo.Document_Info.CreatedVia = Defter.DefterCreatedVia.None : lo.Document_Info.CreatedVia = Defter.DefterCreatedVia.None
         Dim f = Opened()
         Assert.Contains("Yevmiye onaylandı!", Click(f, "mnuToolDefterOnayla"))
         Assert.Contains("Yevmiye ve Kebir Defterleri kaydedildi!", Click(f, "mnuToolDefterKaydet"))
         Assert.True(IO.File.Exists(jo.FileName) AndAlso IO.File.Exists(lo.FileName))
         Assert.Equal({CInt(Defter.DefterStatus.Signed)}, Status(jo))
+        ' Each tab's Excel export (after a refresh, which fills the trial balance of the signed books)
+        ' reopens with the grid's rows: a block per journal entry and per ledger account, a line per account.
+        Ui.Invoke(f, "toolRefresh_Click", Nothing, EventArgs.Empty)
+        Dim grid = Function(name As String) CType(Ui.Member(f, name), LinkGrid).Rows.Count
+        Dim lines = Function(key As Defter.DefterType, first As String) Exported(f, key.ToString).Rows.Select(Function(r) r.Cells.Select(Function(c) c.Value).FirstOrDefault(Function(v) v IsNot Nothing)).Count(Function(v) v IsNot Nothing AndAlso (first Is Nothing OrElse CStr(v) = first))
+        Assert.Equal(grid("grdListeJournal"), lines(Defter.DefterType.Yevmiye, "Yevmiye Tarihi"))
+        Assert.Equal(grid("grdListeLedger"), lines(Defter.DefterType.Kebir, "Ana Hesap Kodu"))
+        Assert.Equal(grid("grdListeTrialBalance") + 1, lines(Defter.DefterType.MizanOzeti, Nothing))
 
         Assert.Contains("Yevmiye ve Kebir Defterleri için Berat dosyaları oluşturuldu!", Click(f, "mnuToolBeratKaydet"))
         Assert.True(IO.File.Exists(jo.BeratName) AndAlso IO.File.Exists(lo.BeratName))
         Assert.Equal({CInt(Defter.DefterStatus.BeratCreated)}, Status(lo))
+        ' The berat in the viewer (modMain.ShowXslt, as the history opens it): its HTML names the company.
+        GetType(frmDefterViewer).Assembly.GetType("Link.Genel.eDefter.UI.modMain").GetMethod("ShowXslt").Invoke(Nothing, {jo.BeratName, f.MdiParent})
+        Dim viewer = f.MdiParent.MdiChildren.OfType(Of frmDefterViewer).Single()
+        Assert.Contains(StandIns.Vkn, IO.File.ReadAllText(viewer.Text))
+        Assert.Contains(IO.Path.GetFileNameWithoutExtension(jo.BeratName), viewer.Text)
+        viewer.Close()
 
         ' With the berats made (a 2024 month), the report berat: the period's trial balance signed.
         Assert.Contains("Yevmiye Dönemi'ne ait Defter Rapor Beratı oluşturuldu!", Click(f, "mnuToolDefterRaporBeratiKaydet"))
@@ -131,7 +157,11 @@ Public Class JournalScreenTests
         Dim book = jo.FileName
         Assert.Contains("başarıyla silinerek", CStr(Click(f, "mnuToolDefterSil").Last()))
         Assert.False(IO.File.Exists(book))
-        Assert.False(Status(jo).Any(), book)
+        ' The month's approval undone: no row of it left, the company back at the month before.
+        Dim left As New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False))
+        left.Parameters("s") = jo.Document_Info.PeriodCoveredStart.ToJulian
+        Assert.Equal(0, CInt(left.ExecuteScalar("SELECT COUNT(*) FROM documentInformation WHERE periodCoveredStart>=@s")))
+        Assert.True(jo.Entity_Information.LastJournalPeriodEnd.ToJulian < jo.Document_Info.PeriodCoveredStart.ToJulian)
         f.MdiParent.Close()
     End Sub
 End Class

@@ -136,8 +136,9 @@ Friend Module Ui
     End Function
 
     ' Runs the action; each modal dialog it opens is read (a result grid's table, else the message
-    ' text) and answered with answer(text) (OK by default).
-    Public Function WithDialogs(action As Action, Optional answer As Func(Of String, DialogResult) = Nothing) As List(Of Object)
+    ' text) and answered with answer(text) (OK by default); a file dialog (Mono's form) is given saveAs
+    ' as its file name and its Save button pressed.
+    Public Function WithDialogs(action As Action, Optional answer As Func(Of String, DialogResult) = Nothing, Optional saveAs As String = Nothing) As List(Of Object)
         Dim seen As New List(Of Object)
         Dim done As New HashSet(Of Form)
         Dim t As New Timer With {.Interval = 150}
@@ -145,6 +146,12 @@ Friend Module Ui
                                For Each f In Application.OpenForms.Cast(Of Form).ToList()
                                    If Not f.Modal OrElse done.Contains(f) Then Continue For
                                    done.Add(f)
+                                   If saveAs IsNot Nothing AndAlso f.GetType().Name = "DialogForm" Then
+                                       seen.Add(f.Text)
+                                       f.Controls.OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = saveAs
+                                       f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+                                       Continue For
+                                   End If
                                    Dim text As String
                                    If TypeOf f Is Link.Genel.eDefter.UI.frmSchematronResult Then
                                        seen.Add(CType(Member(f, "grdListe"), Control).GetType().GetProperty("DataSource").GetValue(Member(f, "grdListe")))
