@@ -70,8 +70,8 @@ Public Class JournalScreenTests
     End Sub
 
     ' A tool action as the user clicks it: the menu item's handler, its worker run to its end, each
-    ' dialog answered Yes; returns the messages shown.
-    Private Shared Function Click(f As frmJournalLedger, item As String) As List(Of Object)
+    ' dialog answered Yes (or answer); returns the messages shown.
+    Private Shared Function Click(f As frmJournalLedger, item As String, Optional answer As DialogResult = DialogResult.Yes) As List(Of Object)
         Dim worker = CType(Ui.Member(f, "bgWorker"), System.ComponentModel.BackgroundWorker)
         Return Ui.WithDialogs(Sub()
                                   MizanTests.Run(f, item & "_Click", Ui.Member(f, item), EventArgs.Empty)
@@ -80,7 +80,7 @@ Public Class JournalScreenTests
                                       Application.DoEvents()
                                       Threading.Thread.Sleep(20)
                                   Loop
-                              End Sub, Function(t) DialogResult.Yes)
+                              End Sub, Function(t) answer)
     End Function
 
     ' The tab's Excel export as the user runs it (its save dialog given a file), the workbook read back.
@@ -122,7 +122,14 @@ Public Class JournalScreenTests
         ' and no book of it made yet, by this screen or the panel
         jo.Document_Info.CreatedVia = Defter.DefterCreatedVia.None : lo.Document_Info.CreatedVia = Defter.DefterCreatedVia.None
         Dim f = Opened()
-        Assert.Contains("Yevmiye onaylandı!", Click(f, "mnuToolDefterOnayla"))
+        ' The month's tax detail is shown first (frmVergiDetayi, the company is liable for KDV): refused,
+        ' nothing is approved; accepted, the month is.
+        Dim before = jo.Entity_Information.LastJournalPeriodEnd.ToJulian
+        Assert.Equal({"Vergi Detayı Onay Ekranı"}, Click(f, "mnuToolDefterOnayla", DialogResult.No))
+        Assert.Equal(before, jo.Entity_Information.LastJournalPeriodEnd.ToJulian)
+        Dim approved = Click(f, "mnuToolDefterOnayla")
+        Assert.Equal("Vergi Detayı Onay Ekranı", approved(0))
+        Assert.Contains("Yevmiye onaylandı!", approved)
         Assert.Contains("Yevmiye ve Kebir Defterleri kaydedildi!", Click(f, "mnuToolDefterKaydet"))
         Assert.True(IO.File.Exists(jo.FileName) AndAlso IO.File.Exists(lo.FileName))
         Assert.Equal({CInt(Defter.DefterStatus.Signed)}, Status(jo))
