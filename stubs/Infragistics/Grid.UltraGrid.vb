@@ -385,7 +385,7 @@ Namespace Infragistics.Win.UltraWinGrid
             _syncingColumns = True
             Try
                 If _columnsDirty Then SyncColumns()
-                _display = _rows.List.Where(Function(r) Not r.HiddenResolved).ToList()
+                _display = Shown(_rows.List)
                 If _view.RowCount <> _display.Count Then
                     Dim keep = _active
                     _view.RowCount = 0
@@ -503,6 +503,20 @@ Namespace Infragistics.Win.UltraWinGrid
         Private Function ColumnOf(index As Integer) As UltraGridColumn
             If index < 0 OrElse index >= _view.Columns.Count Then Return Nothing
             Return TryCast(_view.Columns(index).Tag, UltraGridColumn)
+        End Function
+
+        ' The visible rows, each expanded one followed by its child bands' rows.
+        Private Function Shown(rows As List(Of UltraGridRow)) As List(Of UltraGridRow)
+            Dim list As New List(Of UltraGridRow)
+            For Each r In rows.Where(Function(x) Not x.HiddenResolved)
+                list.Add(r)
+                If r.Expanded AndAlso r.ChildBands IsNot Nothing Then
+                    For Each cb In r.ChildBands
+                        list.AddRange(Shown(cb.Rows.List))
+                    Next
+                End If
+            Next
+            Return list
         End Function
 
         Private Function DisplayRow(index As Integer) As UltraGridRow
@@ -623,6 +637,20 @@ Namespace Infragistics.Win.UltraWinGrid
         Private Sub View_RowHeaderMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _view.RowHeaderMouseDoubleClick
             Dim r = DisplayRow(e.RowIndex)
             If r IsNot Nothing Then RaiseEvent DoubleClickRow(Me, New DoubleClickRowEventArgs(r, RowArea.RowSelector))
+        End Sub
+
+        ' A row with child rows shows + (collapsed) or - in its row selector; a click there expands or collapses it.
+        Private Sub View_RowHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _view.RowHeaderMouseClick
+            Dim r = DisplayRow(e.RowIndex)
+            If r Is Nothing OrElse r.ChildBands Is Nothing Then Return
+            r.Expanded = Not r.Expanded
+            RowsVisibilityChanged()
+        End Sub
+
+        Private Sub View_RowPostPaint(sender As Object, e As DataGridViewRowPostPaintEventArgs) Handles _view.RowPostPaint
+            Dim r = DisplayRow(e.RowIndex)
+            If r Is Nothing OrElse r.ChildBands Is Nothing OrElse Not _view.RowHeadersVisible Then Return
+            TextRenderer.DrawText(e.Graphics, If(r.Expanded, "-", "+"), Font, New Point(e.RowBounds.Left + _view.RowHeadersWidth - 14, e.RowBounds.Top + 2), _view.RowHeadersDefaultCellStyle.ForeColor)
         End Sub
 
         Private Sub View_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _view.ColumnHeaderMouseClick
