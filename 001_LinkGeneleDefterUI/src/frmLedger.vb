@@ -170,6 +170,8 @@ Public Class frmLedger
         With Me.grdListe.DisplayLayout
 
             .Bands(0).Override.SummaryFooterCaptionVisible = DefaultableBoolean.False
+            ' A reload keeps the layout: the footer of the previous DataSource goes first.
+            .Bands(0).Summaries.Clear()
 
             ' The Count summary only places the "Genel Toplam" label. Its display format has no
             ' {0}, so the count itself is never shown.
@@ -698,15 +700,15 @@ Public Class frmLedger
                 If grdListe.DisplayLayout.Bands(0).Columns(totalColIndex).Hidden Then Continue For
 
                 If grdListe.DisplayLayout.Bands(0).Columns(totalColIndex).Key = "accountMainDescription" Then
-                    worksheet.Rows(rowIndex).Cells(totalColIndex).Value = "Genel Toplam"
+                    worksheet.Rows(rowIndex).Cells(colIndex).Value = "Genel Toplam"
                 ElseIf grdListe.DisplayLayout.Bands(0).Columns(totalColIndex).Key = "TotalDebit" Then
                     ' The grand totals come from the grid's summary values, so they match the
                     ' footer produced by SummaryCalculator.
-                    worksheet.Rows(rowIndex).Cells(totalColIndex).Value = grdListe.Rows.SummaryValues("TotalDebit").Value
-                    worksheet.Rows(rowIndex).Cells(totalColIndex).CellFormat.FormatString = "#.00,00"
+                    worksheet.Rows(rowIndex).Cells(colIndex).Value = grdListe.Rows.SummaryValues("TotalDebit").Value
+                    worksheet.Rows(rowIndex).Cells(colIndex).CellFormat.FormatString = "#.00,00"
                 ElseIf grdListe.DisplayLayout.Bands(0).Columns(totalColIndex).Key = "TotalCredit" Then
-                    worksheet.Rows(rowIndex).Cells(totalColIndex).Value = grdListe.Rows.SummaryValues("TotalCredit").Value
-                    worksheet.Rows(rowIndex).Cells(totalColIndex).CellFormat.FormatString = "#.00,00"
+                    worksheet.Rows(rowIndex).Cells(colIndex).Value = grdListe.Rows.SummaryValues("TotalCredit").Value
+                    worksheet.Rows(rowIndex).Cells(colIndex).CellFormat.FormatString = "#.00,00"
                 End If
 
                 colIndex += 1

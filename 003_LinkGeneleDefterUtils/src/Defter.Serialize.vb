@@ -345,14 +345,15 @@ Partial Public MustInherit Class Defter
 #End Region
 
 #Region "Reading a book"
-    ' Fills the loaded tables (the adapter's empty DataSource, or plain ones) and the document's
-    ' period from an XBRL GL book: journal entries as Header rows with their lines, ledger lines
-    ' under their sub-account's Header row.
+    ' Fills the loaded tables (the adapter's empty DataSource, or plain ones), the document's period
+    ' and its file (the document's base URI) from an XBRL GL book: journal entries as Header rows
+    ' with their lines, ledger lines under their sub-account's Header row.
     Public Overridable Sub DeSerialize(ByVal xbrlDocument As XmlDocument)
         Dim ns As New XmlNamespaceManager(xbrlDocument.NameTable)
         ns.AddNamespace("c", XG_GL_COR)
         ns.AddNamespace("b", XG_GL_BUS)
         Dim info = xbrlDocument.SelectSingleNode("//c:accountingEntries/c:documentInfo", ns)
+        If xbrlDocument.BaseURI <> "" Then _fileName = New Uri(xbrlDocument.BaseURI).LocalPath
         If info IsNot Nothing Then
             Document_Info.EntriesComment = Text(info, "c:entriesComment", ns)
             Dim d As Date

@@ -495,10 +495,10 @@ Public Module Generics
 
     ' Reads XML with DTDs and external entities switched off: from a file path, or from the text
     ' itself when isFile is False.
-    Private Function SafeLoad(ByVal reader As TextReader, ByVal preserveWhitespace As Boolean) As XmlDocument
+    Private Function SafeLoad(ByVal reader As TextReader, ByVal preserveWhitespace As Boolean, Optional ByVal baseUri As String = "") As XmlDocument
         Dim settings As New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}
         Dim doc As New XmlDocument With {.XmlResolver = Nothing, .PreserveWhitespace = preserveWhitespace}
-        Using x = XmlReader.Create(reader, settings)
+        Using x = XmlReader.Create(reader, settings, baseUri)
             doc.Load(x)
         End Using
         Return doc
@@ -507,7 +507,7 @@ Public Module Generics
     ' Reads an XML file with DTDs and external entities switched off.
     Public Function XEEInjectionPrevention(ByVal fileName As String, Optional ByVal preserveWhitespace As Boolean = False) As XmlDocument
         Using r As New StreamReader(fileName, True)
-            Return SafeLoad(r, preserveWhitespace)
+            Return SafeLoad(r, preserveWhitespace, New Uri(Path.GetFullPath(fileName)).AbsoluteUri)
         End Using
     End Function
 
