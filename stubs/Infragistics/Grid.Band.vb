@@ -66,6 +66,10 @@ Namespace Infragistics.Win.UltraWinGrid
                 For Each dc As DataColumn In table.Columns
                     Columns.AddBound(dc)
                 Next
+                ' each child band has its chaptered column in the parent band, always hidden
+                For Each rel As DataRelation In table.ChildRelations
+                    Columns.Insert(Columns.Count, rel.RelationName).IsChaptered = True
+                Next
                 AddHandler table.Columns.CollectionChanged, AddressOf TableColumnsChanged
             End If
         End Sub
@@ -312,12 +316,13 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Public Property Hidden As Boolean
             Get
-                Return _hidden
+                Return _hidden OrElse IsChaptered
             End Get
             Set(value As Boolean)
                 _hidden = value : Changed()
             End Set
         End Property
+        Public Property IsChaptered As Boolean
         Public Property Width As Integer
             Get
                 Return _width

@@ -159,13 +159,15 @@ Public Class LedgerScreenTests
             Assert.Equal(g.Rows(i).Cells("AccountMainID").Text, text(accounts(i), 0))
             Assert.Equal(g.Rows(i).Cells("accountMainDescription").Text, text(accounts(i), 1))
             Assert.Equal(CDec(g.Rows(i).Cells("TotalDebit").Value), CDec(accounts(i).Cells(2).Value))
+            Assert.Equal(CDec(g.Rows(i).Cells("TotalCredit").Value), CDec(accounts(i).Cells(3).Value))
         Next
         Dim lines = rows.Where(Function(r) text(r, 0) = "" AndAlso text(r, 1) <> "" AndAlso text(r, 1) <> "Yevmiye Sıra No" AndAlso text(r, 1) <> "Genel Toplam")
         Assert.Equal(Generics.LedgerObject.DataSource.Tables("Detail").Rows.Count, lines.Count())
-        ' The footer row under the account columns: the SummaryCalculator's debit total.
+        ' The footer row under the account columns: the SummaryCalculator's totals.
         Dim footer = rows.Last()
         Assert.Equal("Genel Toplam", text(footer, 1))
         Assert.Equal(Sum(Generics.LedgerObject, "D"), CDec(footer.Cells(2).Value))
+        Assert.Equal(Sum(Generics.LedgerObject, "C"), CDec(footer.Cells(3).Value))
     End Sub
 
     ' A book of the archive (modMain.ShowDefter, as the history opens it): the journal in frmJournal, the
