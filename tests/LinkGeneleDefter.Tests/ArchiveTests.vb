@@ -121,8 +121,8 @@ Public Class ArchiveTests
         Ui.SetField(panel, "_periodYear", 2019)
         Ui.SetField(panel, "_periodMonth", 12)
         Dim work As New DoWorkEventArgs(Defter.DefterSteps.SaveDocument)
-        MizanTests.Run(panel, "bgWorker_DoWork", panel, work)
-        Ui.WithDialogs(Sub() MizanTests.Run(panel, "bgWorker_RunWorkerCompleted", panel, New RunWorkerCompletedEventArgs(work.Result, Nothing, False)))
+        Ui.Invoke(panel, "bgWorker_DoWork", panel, work)
+        Ui.WithDialogs(Sub() Ui.Invoke(panel, "bgWorker_RunWorkerCompleted", panel, New RunWorkerCompletedEventArgs(work.Result, Nothing, False)))
         Assert.Equal(1, archived)
         For Each name In {journal, ledger}
             Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(Row(name)("documentStatus")))
@@ -146,12 +146,12 @@ Public Class ArchiveTests
         Dim form As New frmDefterArsiv
         form.Show()
         Dim drop As New DataObject(DataFormats.FileDrop, {chosen})
-        MizanTests.Run(form, "txtBerat_DragDrop", form, New DragEventArgs(drop, 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
+        Ui.Invoke(form, "txtBerat_DragDrop", form, New DragEventArgs(drop, 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
         Ui.Member(form, "chkSignWithArchive").Checked = True
         Dim sin = Generics.MuhasebeDal_Helper
         sin.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterWorkFlow'")
         sin.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES ('EDefterWorkFlow', 'LastActivityStep', '9')")
-        Dim said = Ui.WithDialogs(Sub() MizanTests.Run(form, "toolOk_Click", form, EventArgs.Empty))
+        Dim said = Ui.WithDialogs(Sub() Ui.Invoke(form, "toolOk_Click", form, EventArgs.Empty))
         Assert.True(said.Any(Function(m) CStr(m).Contains("Başarıyla arşivlendi")), String.Join(" | ", said))
         Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(Row(other)("documentStatus")))
         Assert.Equal(0, CInt(sin.ExecuteScalar("SELECT COUNT(*) FROM SIN WHERE SSection='EDefterWorkFlow'")))
@@ -173,7 +173,7 @@ Public Class ArchiveTests
         Dim gridRow = grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) r.Cells("documentName").Value.ToString = other & ".xml")
         Assert.Equal(1, CInt(gridRow.Cells("sentToCloud").Value))
         File.Delete(Path.Combine(_folder, other & ".xml"))
-        Dim result = MizanTests.Run(history, "DownloadEBookDocumentsFromCloud", gridRow)
+        Dim result = Ui.Invoke(history, "DownloadEBookDocumentsFromCloud", gridRow)
         Assert.True(CBool(Ui.Member(result, "Result")), CStr(Ui.Member(result, "Message")))
         Assert.True(File.Exists(Path.Combine(_folder, other & ".xml")))
         main.Close()
@@ -186,7 +186,7 @@ Public Class ArchiveTests
         Dim form As New frmDefterArsiv
         form.Show()
         Dim ok As Boolean
-        Dim said = Ui.WithDialogs(Sub() ok = CBool(MizanTests.Run(form, "ValidateBerat", notBerat)))
+        Dim said = Ui.WithDialogs(Sub() ok = CBool(Ui.Invoke(form, "ValidateBerat", notBerat)))
         Assert.False(ok)
         Assert.Contains(said, Function(m) CStr(m).Contains("Berat dosyası doğrulanamadı!") AndAlso CStr(m).Contains("Geçersiz berat dosyası!"))
         form.Close()

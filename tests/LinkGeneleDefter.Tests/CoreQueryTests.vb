@@ -39,7 +39,7 @@ Public Class CoreQueryTests
         accounts.Rows.Add(acc)
         list.DataSource = accounts
         list.ActiveRow = list.Rows(0)
-        MizanTests.Run(f, "OpenSelectedHesap")
+        Ui.Invoke(f, "OpenSelectedHesap")
 
         Dim trans = CType(CType(Ui.Member(f, "grdIslem"), Link.Common.Controls.LinkGrid).DataSource, DataSet).Tables("Trans")
         Assert.Equal(own.Length, trans.Rows.Count)
@@ -58,7 +58,7 @@ Public Class CoreQueryTests
                                Next
                            End Sub
         t.Start()
-        MizanTests.Run(f, "grdTrans_DoubleClickRow", grid, Nothing)
+        Ui.Invoke(f, "grdTrans_DoubleClickRow", grid, Nothing)
         t.Stop()
         f.Close()
 

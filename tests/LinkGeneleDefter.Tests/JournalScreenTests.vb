@@ -13,14 +13,6 @@ Public Class JournalScreenTests
         ScreenSetup.Join(s.Work)
     End Sub
 
-    Private Shared Function Opened() As frmJournalLedger
-        Dim host As New Form With {.IsMdiContainer = True}
-        host.Show()
-        Dim f As New frmJournalLedger With {.MdiParent = host}
-        f.Show()
-        Return f
-    End Function
-
     ' Runs body with the company at the start of the fiscal year begun in year, no journal approved yet
     ' (other tests approve months), as frmEntityInformation keeps it; the company is restored after.
     Private Shared Sub AtFiscalYearStart(year As Integer, body As Action)
@@ -42,7 +34,7 @@ Public Class JournalScreenTests
     End Sub
 
     Private Shared Sub ShowsTheNextPeriod()
-        Dim f = Opened()
+        Dim f = Ui.Opened(New frmJournalLedger())
         Dim journal = CType(Ui.Member(f, "grdListeJournal"), LinkGrid)
         Dim header = Generics.JournalObject.DataSource.Tables("Header")
         Assert.Equal(New Date(2024, 1, 1), Generics.JournalObject.Document_Info.PeriodCoveredStart.ToDate)
@@ -63,7 +55,7 @@ Public Class JournalScreenTests
     <Fact>
     Public Sub A_period_without_entries_opens_with_an_empty_journal()
         AtFiscalYearStart(2026, Sub()
-                                    Dim f = Opened()
+                                    Dim f = Ui.Opened(New frmJournalLedger())
                                     Assert.Equal(0, CType(Ui.Member(f, "grdListeJournal"), LinkGrid).Rows.Count)
                                     f.MdiParent.Close()
                                 End Sub)
@@ -74,7 +66,7 @@ Public Class JournalScreenTests
     Private Shared Function Click(f As frmJournalLedger, item As String, Optional answer As DialogResult = DialogResult.Yes) As List(Of Object)
         Dim worker = CType(Ui.Member(f, "bgWorker"), System.ComponentModel.BackgroundWorker)
         Return Ui.WithDialogs(Sub()
-                                  MizanTests.Run(f, item & "_Click", Ui.Member(f, item), EventArgs.Empty)
+                                  Ui.Invoke(f, item & "_Click", Ui.Member(f, item), EventArgs.Empty)
                                   Dim until = Date.Now.AddSeconds(60)
                                   Do While (worker.IsBusy OrElse Application.OpenForms.Cast(Of Form).Any(Function(w) w.Modal)) AndAlso Date.Now < until
                                       Application.DoEvents()
@@ -121,7 +113,7 @@ Public Class JournalScreenTests
         lo.Entity_Information.Load(row)
         ' and no book of it made yet, by this screen or the panel
         jo.Document_Info.CreatedVia = Defter.DefterCreatedVia.None : lo.Document_Info.CreatedVia = Defter.DefterCreatedVia.None
-        Dim f = Opened()
+        Dim f = Ui.Opened(New frmJournalLedger())
         ' The month's tax detail is shown first (frmVergiDetayi, the company is liable for KDV): refused,
         ' nothing is approved; accepted, the month is.
         Dim before = jo.Entity_Information.LastJournalPeriodEnd.ToJulian

@@ -17,16 +17,6 @@ Public Class LedgerScreenTests
         _s = s
     End Sub
 
-    Private Shared Function Opened(Of T As Form)(f As T, Optional host As Form = Nothing) As T
-        If host Is Nothing Then
-            host = New Form With {.IsMdiContainer = True}
-            host.Show()
-        End If
-        f.MdiParent = host
-        f.Show()
-        Return f
-    End Function
-
     ' A handler run as the user clicks its item, each dialog answered Yes; returns the messages shown.
     Private Shared Function Click(f As Form, handler As String, Optional item As String = Nothing) As List(Of Object)
         Return Ui.WithDialogs(Sub() Ui.Invoke(f, handler, If(item Is Nothing, Nothing, Ui.Member(f, item)), EventArgs.Empty), Function(t) DialogResult.Yes)
@@ -46,7 +36,7 @@ Public Class LedgerScreenTests
         Dim was = Generics.JournalObject.Entity_Information.LastJournalPeriodEnd.ToJulian
         Dim settings = Link.Common.Utils.Generics.Config.AppSettings.Settings
         settings.Add("SCData" & StandIns.Vkn, Link.Common.Admin.Tools.EncryptText(StandIns.Pin).ToString())
-        Dim journal = Opened(New frmJournal())
+        Dim journal = Ui.Opened(New frmJournal())
         Try
             Assert.Contains("Yevmiye onaylandı!", Click(journal, "mnuToolDefterOnayla_Click"))
             body(journal)
@@ -75,7 +65,7 @@ Public Class LedgerScreenTests
 
     Private Sub PeriodList(j As frmJournal)
         Dim month = Generics.JournalObject.Document_Info.PeriodCoveredEnd.ToDate
-        Dim f = Opened(New frmLedger(), j.MdiParent)
+        Dim f = Ui.Opened(New frmLedger(), j.MdiParent)
         Dim cbo = Ui.Member(f, "cboDefterDonem")
         Assert.StartsWith(month.ToString("yyyy MMMM - "), CStr(cbo.SelectedItem.DisplayText))
         Dim lo = Generics.LedgerObject
@@ -103,7 +93,7 @@ Public Class LedgerScreenTests
     End Sub
 
     Private Sub ToolActions(j As frmJournal)
-        Dim f = Opened(New frmLedger(), j.MdiParent)
+        Dim f = Ui.Opened(New frmLedger(), j.MdiParent)
         Dim lo = Generics.LedgerObject
         Assert.Contains($"""{IO.Path.GetFileName(lo.FileName)}"" Kebir Defteri kaydedildi!", Click(f, "mnuToolDefterKaydet_Click"))
         Dim book = lo.FileName
@@ -146,7 +136,7 @@ Public Class LedgerScreenTests
     End Sub
 
     Private Sub ExcelExport(j As frmJournal)
-        Dim f = Opened(New frmLedger(), j.MdiParent)
+        Dim f = Ui.Opened(New frmLedger(), j.MdiParent)
         Dim file = IO.Path.Combine(ScreenSetup.Archive, "kebir.xls")
         Ui.WithDialogs(Sub() Ui.Invoke(f, "toolExportToExcel_Click", Nothing, EventArgs.Empty), saveAs:=file)
         Dim rows = Workbook.Load(file).Worksheets(0).Rows.ToList()
@@ -190,7 +180,7 @@ Public Class LedgerScreenTests
         Assert.Equal(CDec(header.Compute("SUM(TotalDebit)", "")), CDec(Grid(view).Rows.SummaryValues(1).Value))
         Assert.Equal(CDec(header.Compute("SUM(TotalCredit)", "")), CDec(Grid(view).Rows.SummaryValues(2).Value))
 
-        Dim f = Opened(New frmLedger(), host)
+        Dim f = Ui.Opened(New frmLedger(), host)
         Dim lo = Generics.LedgerObject
         Click(f, "mnuToolDefterKaydet_Click")
         show(lo.FileName)

@@ -16,14 +16,6 @@ Public Class LogAndSearchTests
         ScreenSetup.Join(s.Work)
     End Sub
 
-    Private Shared Function Opened(f As Form) As Form
-        Dim host As New Form With {.IsMdiContainer = True}
-        host.Show()
-        f.MdiParent = host
-        f.Show()
-        Return f
-    End Function
-
     Private Shared Function Rows(f As Form) As DataTable
         Return CType(CType(Ui.Member(f, "grdListe"), LinkGrid).DataSource, DataTable)
     End Function
@@ -32,7 +24,7 @@ Public Class LogAndSearchTests
     Public Sub The_log_shows_the_cores_operations_newest_first_and_refresh_adds_one_made_while_it_is_open()
         ' The trial balance of a month the suite reads (command line M), filled by the core, which logs it.
         Assert.True(Generics.JournalObject.FillBalanceTableFromJournalPeriod(2024, 3))
-        Dim f = Opened(New frmDefterLog())
+        Dim f = Ui.Opened(New frmDefterLog())
         Dim top = Rows(f).Rows(0)
         Assert.StartsWith("03.2024 dönemi mizanı", CStr(top("message")))
         Assert.Equal(Defter.DefterType.MizanOzeti.ToString, CStr(top("entriesType")))
@@ -78,7 +70,7 @@ Public Class LogAndSearchTests
 
         ' Opened as frmMain opens it: the fiscal year, the archive root of its tree.
         Dim e = Generics.JournalObject.Entity_Information
-        Dim f = CType(Opened(New frmBelgeArama With {.PeriodCoveredStart = e.FiscalYearStart.ToDate, .PeriodCoveredEnd = e.FiscalYearEnd.ToDate, .ExternalArchivePath = archive}), frmBelgeArama)
+        Dim f = Ui.Opened(New frmBelgeArama With {.PeriodCoveredStart = e.FiscalYearStart.ToDate, .PeriodCoveredEnd = e.FiscalYearEnd.ToDate, .ExternalArchivePath = archive})
         For Each lines In {march, april}
             Dim number = CStr(lines.Rows(lines.Rows.Count - 1)("DocumentReference"))
             Assert.Empty(Search(f, number))

@@ -15,10 +15,6 @@ Public Class MizanTests
         ScreenSetup.Join(s.Work)
     End Sub
 
-    Friend Shared Function Run(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
-    End Function
-
     Private Shared Function Opened(nType As Integer) As frmMizan
         Dim f As New frmMizan(nType)
         f.Show()
@@ -44,7 +40,7 @@ Public Class MizanTests
         Dim combo = CType(Ui.Member(f, "cboDefterDonem"), Infragistics.Win.UltraWinGrid.UltraCombo)
         combo.SelectedRow = combo.Rows(2)
         Dim grd = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
-        Run(f, "FillGrid2", grd, True)
+        Ui.Invoke(f, "FillGrid2", grd, True)
         Dim expected = JournalTotals(2024, 3)
         Assert.True(grd.Rows.Count > 0)
         Assert.Equal(expected(0), CDec(Ui.Member(f, "_debitTotal")))
@@ -52,7 +48,7 @@ Public Class MizanTests
 
         ' The Excel export writes the grid's rows below its five title rows.
         Dim xls = Path.Combine(_s.Work, "Mizan.xls")
-        Run(f, "ExportExcel", grd, New Workbook, xls)
+        Ui.Invoke(f, "ExportExcel", grd, New Workbook, xls)
         Dim sheet = Workbook.Load(xls).Worksheets(0)
         Assert.Equal(grd.Rows(0).Cells("AccountID").Value.ToString, sheet.Rows(6).Cells(0).Value.ToString)
         Assert.Equal(grd.Rows(grd.Rows.Count - 1).Cells("AccountID").Value.ToString, sheet.Rows(5 + grd.Rows.Count).Cells(0).Value.ToString)
@@ -74,7 +70,7 @@ Public Class MizanTests
                           Return Windows.Forms.DialogResult.OK
                       End Function
         Try
-            Ui.WithDialogs(Sub() Run(f, "toolPrint_Click", f, EventArgs.Empty), printer)
+            Ui.WithDialogs(Sub() Ui.Invoke(f, "toolPrint_Click", f, EventArgs.Empty), printer)
         Finally
             CType(cups.GetField("installed_printers", flags).GetValue(Nothing), Hashtable).Remove("preview")
             cups.GetField("cups_installed", flags).SetValue(Nothing, hadCups)
@@ -91,7 +87,7 @@ Public Class MizanTests
         CType(Ui.Member(f, "dteBasTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 1)
         CType(Ui.Member(f, "dteBitTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 31)
         Dim grd = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
-        Run(f, "FillGrid2", grd, True)
+        Ui.Invoke(f, "FillGrid2", grd, True)
         Assert.Equal(0, grd.Rows.Count)
         f.Close()
     End Sub

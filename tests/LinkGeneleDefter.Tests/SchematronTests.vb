@@ -123,6 +123,17 @@ Friend Module Ui
         Return If(p IsNot Nothing, p.GetValue(o), o.GetType().GetField(name, Any).GetValue(o))
     End Function
 
+    ' The form shown as frmMain shows its screens: an MDI child, of a new host unless one is given.
+    Public Function Opened(Of T As Form)(f As T, Optional host As Form = Nothing) As T
+        If host Is Nothing Then
+            host = New Form With {.IsMdiContainer = True}
+            host.Show()
+        End If
+        f.MdiParent = host
+        f.Show()
+        Return f
+    End Function
+
     Public Sub SetField(o As Object, name As String, value As Object)
         o.GetType().GetField(name, Any).SetValue(o, value)
     End Sub
