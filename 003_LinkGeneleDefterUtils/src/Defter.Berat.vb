@@ -122,6 +122,13 @@ Partial Public MustInherit Class Defter
             Next
         Next
         SignAndSave(doc, target, useTimeStamp)
+        ' Books made on the journal screen are then ready to send (the screen offers sending at
+        ' BeratGonderimeHazir); the panel's upload takes its own books as they are, berat made.
+        For Each type In {DefterType.YevmiyeDefteri, DefterType.KebirDefteri}
+            For Each r As DataRow In PeriodDocumentRows(type, start.Year, start.Month).Rows
+                If CInt(r("documentStatus")) = DefterStatus.BeratCreated AndAlso Val(r("createdVia").ToString) <> DefterCreatedVia.eDefterPanel Then SetGibStatus(r, DefterStatus.BeratGonderimeHazir)
+            Next
+        Next
         LogDocument("0", DefterType.MizanOzeti, DefterSteps.CreateBerat, MessageType.Info, 0, Path.GetFileName(target) & " defter rapor beratı oluşturuldu.")
     End Sub
 

@@ -66,7 +66,8 @@ Partial Public MustInherit Class Defter
     ' (signed) by GİB, its berat downloaded: the rows the archive step takes (Imzalandi) and frmDefterHistory shows approved, 3 archived
     ' (as frmDefterHistory's stage flags read them), 22 partly approved; the rest apart.
     ' frmJournalLedger's download check names the steps "eDefter_XBRL_olusturuldu >> eBerat_Gönderiliyor":
-    ' eDefter_XBRL_olusturuldu is the berat made (5), where the screen offers the report berat.
+    ' eDefter_XBRL_olusturuldu is the berat made (5), where the screen offers the report berat. Its archive
+    ' step takes books at UpdatedApproved with GİB's berats beside them: GİB's berat downloaded (8).
     Public Enum DefterStatus
         Empty = 0
         eEmpty = 0
@@ -78,7 +79,6 @@ Partial Public MustInherit Class Defter
         Created = 2
         CheckErrors = 2
         Onaylandi = 2
-        UpdatedApproved = 2
         Recalculate = 2
         PartialApproved = 22
         Signed = 4
@@ -124,6 +124,7 @@ Partial Public MustInherit Class Defter
         OnaylanmasiIstendi = 6
         eBeratGonderildi_BeratDosyaYuklenmemis = 7
         GibApproved = 8
+        UpdatedApproved = 8
         ApprovedWithTS = 8
         GIBOnaylandi = 8
         BeratOnaylandi = 8

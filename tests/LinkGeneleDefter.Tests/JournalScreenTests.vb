@@ -63,7 +63,7 @@ Public Class JournalScreenTests
 
     ' A tool action as the user clicks it: the menu item's handler, its worker run to its end, each
     ' dialog answered Yes (or answer); returns the messages shown.
-    Private Shared Function Click(f As frmJournalLedger, item As String, Optional answer As DialogResult = DialogResult.Yes) As List(Of Object)
+    Private Shared Function Click(f As Form, item As String, Optional answer As DialogResult = DialogResult.Yes) As List(Of Object)
         Dim worker = CType(Ui.Member(f, "bgWorker"), System.ComponentModel.BackgroundWorker)
         Return Ui.WithDialogs(Sub()
                                   Ui.Invoke(f, item & "_Click", Ui.Member(f, item), EventArgs.Empty)
@@ -95,25 +95,34 @@ Public Class JournalScreenTests
     ' delete and book delete (the approval undone).
     <Fact>
     Public Sub The_tool_actions_approve_save_make_and_delete_the_berats_and_the_books_of_a_fresh_month()
-        ' The card's PIN remembered, as frmSmartCardPin keeps it, so the signing asks for none.
+        WithPin(AddressOf Actions)
+    End Sub
+
+    ' The card's PIN remembered, as frmSmartCardPin keeps it, so the signing asks for none.
+    Private Shared Sub WithPin(body As Action)
         Dim settings = Link.Common.Utils.Generics.Config.AppSettings.Settings
         settings.Add("SCData" & StandIns.Vkn, Link.Common.Admin.Tools.EncryptText(StandIns.Pin).ToString())
         Try
-            Actions()
+            body()
         Finally
             settings.Remove("SCData" & StandIns.Vkn)
         End Try
     End Sub
 
+    ' The screen on the company as a fresh start reads it: its next month is the fresh one (panel tests
+    ' approve months), no book of it made yet, by this screen or the panel.
+    Private Shared Function OnAFreshMonth() As frmJournalLedger
+        Dim row = New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False)).ExecuteDataTable("SELECT * FROM entityInformation").Rows(0)
+        For Each book As Defter In {Generics.JournalObject, Generics.LedgerObject}
+            book.Entity_Information.Load(row)
+            book.Document_Info.CreatedVia = Defter.DefterCreatedVia.None
+        Next
+        Return Ui.Opened(New frmJournalLedger())
+    End Function
+
     Private Shared Sub Actions()
         Dim jo = Generics.JournalObject, lo = Generics.LedgerObject
-        ' The company as a fresh start reads it: its next month is the fresh one (panel tests approve months).
-        Dim row = New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False)).ExecuteDataTable("SELECT * FROM entityInformation").Rows(0)
-        jo.Entity_Information.Load(row)
-        lo.Entity_Information.Load(row)
-        ' and no book of it made yet, by this screen or the panel
-        jo.Document_Info.CreatedVia = Defter.DefterCreatedVia.None : lo.Document_Info.CreatedVia = Defter.DefterCreatedVia.None
-        Dim f = Ui.Opened(New frmJournalLedger())
+        Dim f = OnAFreshMonth()
         ' The month's tax detail is shown first (frmVergiDetayi, the company is liable for KDV): refused,
         ' nothing is approved; accepted, the month is.
         Dim before = jo.Entity_Information.LastJournalPeriodEnd.ToJulian
@@ -161,6 +170,55 @@ Public Class JournalScreenTests
         left.Parameters("s") = jo.Document_Info.PeriodCoveredStart.ToJulian
         Assert.Equal(0, CInt(left.ExecuteScalar("SELECT COUNT(*) FROM documentInformation WHERE periodCoveredStart>=@s")))
         Assert.True(jo.Entity_Information.LastJournalPeriodEnd.ToJulian < jo.Document_Info.PeriodCoveredStart.ToJulian)
+        f.MdiParent.Close()
+    End Sub
+
+    ' The month carried on from this screen to the archive: the report berat (the berats then ready to
+    ' send), the berats and the report berat sent, GİB's answer asked from the history's menu, GİB's
+    ' berats downloaded, the month archived under the folder levels frmDefinitions saves.
+    <Fact>
+    Public Sub Send_download_and_archive_carry_a_fresh_month_with_its_report_berat_to_the_archive()
+        Dim master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
+        For Each section In {"EDefterPath_journal", "EDefterPath_ledger"}
+            master.Parameters("s") = section
+            For Each level In {"1@entityIdentifier", "2@fiscalYear", "3@journalPeriodMonth"}
+                master.Parameters("e") = "kirilim" & level(0)
+                master.Parameters("v") = level.Substring(1)
+                master.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES (@s, @e, @v)")
+            Next
+        Next
+        Try
+            WithPin(AddressOf Archived)
+        Finally
+            master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection LIKE 'EDefterPath_%' AND SEntry LIKE 'kirilim%'")
+        End Try
+    End Sub
+
+    Private Shared Sub Archived()
+        Dim jo = Generics.JournalObject, lo = Generics.LedgerObject
+        Dim f = OnAFreshMonth()
+        For Each item In {"mnuToolDefterOnayla", "mnuToolDefterKaydet", "mnuToolBeratKaydet", "mnuToolDefterRaporBeratiKaydet"}
+            Click(f, item)
+        Next
+        Assert.Equal({CInt(Defter.DefterStatus.BeratGonderimeHazir)}, Status(lo))
+        Assert.True(CType(Ui.Member(f, "mnuToolBeratGonder"), ToolStripMenuItem).Enabled)
+
+        Assert.Contains("Yevmiye ve Kebir Defter Beratları başarıyla GİB'e gönderildi!", Click(f, "mnuToolBeratGonder"))
+        Assert.Equal({CInt(Defter.DefterStatus.BeratGonderildi)}, Status(jo))
+        Assert.Contains("Yevmiye Dönemi'ne ait Defter Rapor Beratı başarıyla GİB'e gönderildi!", Click(f, "mnuToolDefterRaporBeratiGonder"))
+
+        Dim h = Ui.Opened(New frmDefterHistory(), f.MdiParent)
+        Dim grid = CType(Ui.Member(h, "grdListe"), LinkGrid)
+        For Each book In {jo.FileName, lo.FileName}
+            grid.DisplayLayout.ActiveRow = grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).First(Function(r) r.Cells("documentName").Value.ToString() = IO.Path.GetFileName(book))
+            Click(h, "toolBeratDurumSorgulaGIB")
+        Next
+        Assert.Equal({CInt(Defter.DefterStatus.GIBOnaylandi)}, Status(lo))
+
+        Ui.Invoke(f, "toolRefresh_Click", Nothing, EventArgs.Empty)
+        Assert.Contains("GİB onaylı Yevmiye ve Kebir Defter Beratları indirildi, arşivleme yapabilirsiniz.", Click(f, "mnuToolBeratIndir"))
+        Assert.Contains("Arşivleme işlemi başarılı!", Click(f, "mnuToolArsivle"))
+        Assert.Equal({CInt(Defter.DefterStatus.Archived)}, Status(jo))
         f.MdiParent.Close()
     End Sub
 End Class
