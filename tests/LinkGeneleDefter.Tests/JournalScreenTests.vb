@@ -52,6 +52,30 @@ Public Class JournalScreenTests
         f.MdiParent.Close()
     End Sub
 
+    ' An entry whose debit and credit differ in the ERP: its row is marked red with the core's message,
+    ' and the invalid-rows filter is offered.
+    <Fact>
+    Public Sub An_unbalanced_entry_is_marked_red_with_its_message()
+        Dim erp As New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False))
+        erp.Parameters("s") = CLng(New Date(2024, 1, 1).ToOADate)
+        Dim line = erp.ExecuteDataTable("SELECT TOP 1 MHS004_Row_ID, MHS004_MaddeNo FROM MHS004 WHERE MHS004_IslemTarihi>=@s AND MHS004_BorcAlacak=0 ORDER BY MHS004_Row_ID").Rows(0)
+        erp.Parameters("id") = line(0)
+        erp.ExecuteNonQuery("UPDATE MHS004 SET MHS004_Tutar=MHS004_Tutar+1 WHERE MHS004_Row_ID=@id")
+        Try
+            AtFiscalYearStart(2024, Sub()
+                                        Dim f = Ui.Opened(New frmJournalLedger())
+                                        Dim rows = CType(Ui.Member(f, "grdListeJournal"), LinkGrid).Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow)
+                                        Dim bad = rows.Single(Function(r) r.Appearance.BackColor = Drawing.Color.Red)
+                                        Assert.Equal(CInt(line(1)), CInt(bad.Cells("EntryNumberCounter").Value))
+                                        Assert.Contains("borç ve alacak toplamları eşit değil", bad.ToolTipText)
+                                        Assert.True(CType(Ui.Member(f, "chkShowInvalidrowsOnly"), Control).Visible)
+                                        f.MdiParent.Close()
+                                    End Sub)
+        Finally
+            erp.ExecuteNonQuery("UPDATE MHS004 SET MHS004_Tutar=MHS004_Tutar-1 WHERE MHS004_Row_ID=@id")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub A_period_without_entries_opens_with_an_empty_journal()
         AtFiscalYearStart(2026, Sub()
