@@ -505,6 +505,14 @@ Namespace Infragistics.Win.UltraWinGrid
             Return TryCast(_view.Columns(index).Tag, UltraGridColumn)
         End Function
 
+        ' A child row's cells are its own band's visible columns, in their order, under the grid's columns.
+        Private Function ColumnOf(r As UltraGridRow, index As Integer) As UltraGridColumn
+            Dim c = ColumnOf(index)
+            If r Is Nothing OrElse c Is Nothing OrElse r.Band Is c.Band Then Return c
+            Dim own = r.Band.Columns.Where(Function(x) Not x.Hidden).OrderBy(Function(x) x.Header.VisiblePosition).ThenBy(Function(x) x.Index).ToList()
+            Return If(index < own.Count, own(index), Nothing)
+        End Function
+
         ' The visible rows, each expanded one followed by its child bands' rows.
         Private Function Shown(rows As List(Of UltraGridRow)) As List(Of UltraGridRow)
             Dim list As New List(Of UltraGridRow)
@@ -532,7 +540,7 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Private Sub View_CellValueNeeded(sender As Object, e As DataGridViewCellValueEventArgs) Handles _view.CellValueNeeded
             Dim r = DisplayRow(e.RowIndex)
-            Dim c = ColumnOf(e.ColumnIndex)
+            Dim c = ColumnOf(r, e.ColumnIndex)
             If r Is Nothing OrElse c Is Nothing Then Return
             Dim v = r.Cells(c).Value
             If TypeOf _view.Columns(e.ColumnIndex) Is DataGridViewCheckBoxColumn Then
@@ -553,7 +561,7 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Private Sub View_CellValuePushed(sender As Object, e As DataGridViewCellValueEventArgs) Handles _view.CellValuePushed
             Dim r = DisplayRow(e.RowIndex)
-            Dim c = ColumnOf(e.ColumnIndex)
+            Dim c = ColumnOf(r, e.ColumnIndex)
             If r Is Nothing OrElse c Is Nothing Then Return
             Dim cell = r.Cells(c)
             Dim v = e.Value
@@ -576,7 +584,7 @@ Namespace Infragistics.Win.UltraWinGrid
         ' Appearances: row override, alternate rows, column cell appearance, row, cell.
         Private Sub View_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles _view.CellFormatting
             Dim r = DisplayRow(e.RowIndex)
-            Dim c = ColumnOf(e.ColumnIndex)
+            Dim c = ColumnOf(r, e.ColumnIndex)
             If r Is Nothing OrElse c Is Nothing Then Return
             Dim band = r.Band
             For Each appName As String In {"Row", If(e.RowIndex Mod 2 = 1, "RowAlternate", Nothing), "Cell"}
@@ -591,18 +599,23 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim cell = r.Cells.IfCreated(c)
             If cell IsNot Nothing AndAlso cell.AppearanceIfSet IsNot Nothing Then cell.AppearanceIfSet.ApplyTo(e.CellStyle, Font)
             If cell IsNot Nothing AndAlso cell.ToolTipText IsNot Nothing Then _view(e.ColumnIndex, e.RowIndex).ToolTipText = cell.ToolTipText
+            ' a child row, shaded, names its own column
+            If band IsNot _rows.Band Then
+                If e.CellStyle.BackColor = _view.DefaultCellStyle.BackColor Then e.CellStyle.BackColor = Color.FromArgb(240, 240, 228)
+                If cell Is Nothing OrElse cell.ToolTipText Is Nothing Then _view(e.ColumnIndex, e.RowIndex).ToolTipText = c.Header.Caption
+            End If
         End Sub
 
         Private Sub View_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles _view.CellBeginEdit
             Dim r = DisplayRow(e.RowIndex)
-            Dim c = ColumnOf(e.ColumnIndex)
+            Dim c = ColumnOf(r, e.ColumnIndex)
             If r IsNot Nothing AndAlso c IsNot Nothing AndAlso r.Cells(c).Activation <> Activation.AllowEdit Then e.Cancel = True
         End Sub
 
         ' The cell's (or its column's) cursor over the cell.
         Private Sub View_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles _view.CellMouseEnter
             Dim r = DisplayRow(e.RowIndex)
-            Dim c = ColumnOf(e.ColumnIndex)
+            Dim c = ColumnOf(r, e.ColumnIndex)
             Dim cur As Cursor = Nothing
             If r IsNot Nothing AndAlso c IsNot Nothing Then
                 Dim cell = r.Cells.IfCreated(c)
@@ -619,7 +632,7 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Private Sub View_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles _view.CellClick
             Dim r = DisplayRow(e.RowIndex)
-            Dim c = ColumnOf(e.ColumnIndex)
+            Dim c = ColumnOf(r, e.ColumnIndex)
             If r Is Nothing OrElse c Is Nothing Then Return
             Dim cell = r.Cells(c)
             If c.Style = ColumnStyle.Button OrElse c.Style = ColumnStyle.EditButton Then RaiseEvent ClickCellButton(Me, New CellEventArgs(cell))
@@ -629,7 +642,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Private Sub View_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles _view.CellDoubleClick
             Dim r = DisplayRow(e.RowIndex)
             If r Is Nothing Then Return
-            Dim c = ColumnOf(e.ColumnIndex)
+            Dim c = ColumnOf(r, e.ColumnIndex)
             If c IsNot Nothing Then RaiseEvent DoubleClickCell(Me, New DoubleClickCellEventArgs(r.Cells(c)))
             RaiseEvent DoubleClickRow(Me, New DoubleClickRowEventArgs(r, If(c Is Nothing, RowArea.RowSelector, RowArea.Cells)))
         End Sub
@@ -810,7 +823,7 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim hit = _view.HitTest(pt.X - _view.Left, pt.Y - _view.Top)
             If hit.Type <> DataGridViewHitTestType.Cell Then Return Nothing
             Dim r = DisplayRow(hit.RowIndex)
-            Dim c = ColumnOf(hit.ColumnIndex)
+            Dim c = ColumnOf(r, hit.ColumnIndex)
             If r Is Nothing OrElse c Is Nothing Then Return Nothing
             Return r.Cells(c)
         End Function
