@@ -482,63 +482,48 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
 
     Public Class SummarySettingsCollection
-        Implements IEnumerable(Of SummarySettings)
+        Inherits KeyedItems(Of SummarySettings)
         Private ReadOnly _band As UltraGridBand
-        Private ReadOnly _list As New List(Of SummarySettings)
         Friend Sub New(band As UltraGridBand)
             _band = band
         End Sub
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(index As Integer) As SummarySettings
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(key As String) As SummarySettings
-            Get
-                Return _list.First(Function(s) String.Equals(s.Key, key, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
-        Public Function Exists(key As String) As Boolean
-            Return _list.Any(Function(s) String.Equals(s.Key, key, StringComparison.OrdinalIgnoreCase))
+        Protected Overrides Function KeyOf(item As SummarySettings) As String
+            Return item.Key
         End Function
-        Public Function Add(type As SummaryType, column As UltraGridColumn) As SummarySettings
+        Public Overloads Function Add(type As SummaryType, column As UltraGridColumn) As SummarySettings
             Return Add(Nothing, type, Nothing, column, SummaryPosition.UseSummaryPositionColumn, column)
         End Function
-        Public Function Add(type As SummaryType, column As UltraGridColumn, position As SummaryPosition) As SummarySettings
+        Public Overloads Function Add(type As SummaryType, column As UltraGridColumn, position As SummaryPosition) As SummarySettings
             Return Add(Nothing, type, Nothing, column, position, column)
         End Function
-        Public Function Add(key As String, type As SummaryType, column As UltraGridColumn, position As SummaryPosition) As SummarySettings
+        Public Overloads Function Add(key As String, type As SummaryType, column As UltraGridColumn, position As SummaryPosition) As SummarySettings
             Return Add(key, type, Nothing, column, position, column)
         End Function
-        Public Function Add(key As String, type As SummaryType, calculator As ICustomSummaryCalculator, column As UltraGridColumn, position As SummaryPosition, positionColumn As UltraGridColumn) As SummarySettings
+        Public Overloads Function Add(key As String, type As SummaryType, calculator As ICustomSummaryCalculator, column As UltraGridColumn, position As SummaryPosition, positionColumn As UltraGridColumn) As SummarySettings
             If key Is Nothing Then
                 key = If(column Is Nothing, "Summary", column.Key)
-                If Exists(key) Then key &= _list.Count.ToString()
+                If Exists(key) Then key &= Count.ToString()
             End If
             Dim s As New SummarySettings(_band, key, type, calculator, column, position, positionColumn)
-            _list.Add(s)
-            If _band.Grid IsNot Nothing Then _band.Grid.RefreshSummaries()
+            Add(s)
             Return s
         End Function
-        Public Sub Clear()
-            _list.Clear()
+        ' Each change of the summaries redraws the grid's footer.
+        Protected Overrides Sub InsertItem(index As Integer, item As SummarySettings)
+            MyBase.InsertItem(index, item)
+            Refresh()
+        End Sub
+        Protected Overrides Sub RemoveItem(index As Integer)
+            MyBase.RemoveItem(index)
+            Refresh()
+        End Sub
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            Refresh()
+        End Sub
+        Private Sub Refresh()
             If _band.Grid IsNot Nothing Then _band.Grid.RefreshSummaries()
         End Sub
-        Public Sub Remove(s As SummarySettings)
-            _list.Remove(s)
-            If _band.Grid IsNot Nothing Then _band.Grid.RefreshSummaries()
-        End Sub
-        Public Function GetEnumerator() As IEnumerator(Of SummarySettings) Implements IEnumerable(Of SummarySettings).GetEnumerator
-            Return _list.GetEnumerator()
-        End Function
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.GetEnumerator()
-        End Function
     End Class
 
     Public Class SummaryValue
@@ -580,35 +565,16 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
 
     Public Class SummaryValuesCollection
-        Implements IEnumerable(Of SummaryValue)
-        Private ReadOnly _list As New List(Of SummaryValue)
+        Inherits KeyedItems(Of SummaryValue)
         Friend Sub New(rows As RowsCollection)
             If rows.Band IsNot Nothing Then
                 For Each s In rows.Band.Summaries
-                    _list.Add(New SummaryValue(s, rows))
+                    Add(New SummaryValue(s, rows))
                 Next
             End If
         End Sub
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(index As Integer) As SummaryValue
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(key As String) As SummaryValue
-            Get
-                Return _list.First(Function(s) String.Equals(s.Key, key, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
-        Public Function GetEnumerator() As IEnumerator(Of SummaryValue) Implements IEnumerable(Of SummaryValue).GetEnumerator
-            Return _list.GetEnumerator()
-        End Function
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.GetEnumerator()
+        Protected Overrides Function KeyOf(item As SummaryValue) As String
+            Return item.Key
         End Function
     End Class
 

@@ -1,5 +1,5 @@
 ' Stand-in support for the Infragistics controls: the keyed collections they share (editor buttons,
-' explorer bar groups and items, status panels, tabs, toolbars), looked up by key without case.
+' explorer bar groups and items, status panels, tabs, toolbars, grid summaries), looked up by key without case.
 Namespace Infragistics.Win
 
     Public MustInherit Class KeyedItems(Of T)
