@@ -94,8 +94,10 @@ Partial Public MustInherit Class Defter
         Dim start = New Date(Document_Info.PeriodCoveredStart.Year, Document_Info.PeriodCoveredStart.Month, 1)
         Dim doc = NewXbrlDocument("defterRaporu", DefterType.MizanOzeti.ToString, "DR" & start.ToString("yyyyMM"), start, Date.FromOADate(DefterBitTarih(CLng(start.ToOADate) - 1)))
         Dim parts = doc.DocumentElement.AppendChild(doc.CreateElement("edefter:defterler", NS_EDEFTER))
+        Dim listed As New List(Of DataRow)
         For Each type In {DefterType.YevmiyeDefteri, DefterType.KebirDefteri}
             For Each r As DataRow In PeriodDocumentRows(type, start.Year, start.Month).Rows
+                listed.Add(r)
                 Dim book = BookPathOf(r)
                 Dim berat = If(book = "", "", BeratPathOf(book))
                 If book = "" OrElse Not File.Exists(book) OrElse Not File.Exists(berat) Then
@@ -124,10 +126,8 @@ Partial Public MustInherit Class Defter
         SignAndSave(doc, target, useTimeStamp)
         ' Books made on the journal screen are then ready to send (the screen offers sending at
         ' BeratGonderimeHazir); the panel's upload takes its own books as they are, berat made.
-        For Each type In {DefterType.YevmiyeDefteri, DefterType.KebirDefteri}
-            For Each r As DataRow In PeriodDocumentRows(type, start.Year, start.Month).Rows
-                If CInt(r("documentStatus")) = DefterStatus.BeratCreated AndAlso Val(r("createdVia").ToString) <> DefterCreatedVia.eDefterPanel Then SetGibStatus(r, DefterStatus.BeratGonderimeHazir)
-            Next
+        For Each r In listed
+            If CInt(r("documentStatus")) = DefterStatus.BeratCreated AndAlso Val(r("createdVia").ToString) <> DefterCreatedVia.eDefterPanel Then SetGibStatus(r, DefterStatus.BeratGonderimeHazir)
         Next
         LogDocument("0", DefterType.MizanOzeti, DefterSteps.CreateBerat, MessageType.Info, 0, Path.GetFileName(target) & " defter rapor beratı oluşturuldu.")
     End Sub
