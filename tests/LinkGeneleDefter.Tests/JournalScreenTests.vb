@@ -119,28 +119,12 @@ Public Class JournalScreenTests
     ' delete and book delete (the approval undone).
     <Fact>
     Public Sub The_tool_actions_approve_save_make_and_delete_the_berats_and_the_books_of_a_fresh_month()
-        WithPin(AddressOf Actions)
+        ScreenSetup.WithPin(AddressOf Actions)
     End Sub
 
-    ' The card's PIN remembered, as frmSmartCardPin keeps it, so the signing asks for none.
-    Private Shared Sub WithPin(body As Action)
-        Dim settings = Link.Common.Utils.Generics.Config.AppSettings.Settings
-        settings.Add("SCData" & StandIns.Vkn, Link.Common.Admin.Tools.EncryptText(StandIns.Pin).ToString())
-        Try
-            body()
-        Finally
-            settings.Remove("SCData" & StandIns.Vkn)
-        End Try
-    End Sub
-
-    ' The screen on the company as a fresh start reads it: its next month is the fresh one (panel tests
-    ' approve months), no book of it made yet, by this screen or the panel.
+    ' The screen on the company's next month as a fresh start reads it.
     Private Shared Function OnAFreshMonth() As frmJournalLedger
-        Dim row = New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False)).ExecuteDataTable("SELECT * FROM entityInformation").Rows(0)
-        For Each book As Defter In {Generics.JournalObject, Generics.LedgerObject}
-            book.Entity_Information.Load(row)
-            book.Document_Info.CreatedVia = Defter.DefterCreatedVia.None
-        Next
+        ScreenSetup.FreshStart()
         Return Ui.Opened(New frmJournalLedger())
     End Function
 
@@ -212,7 +196,7 @@ Public Class JournalScreenTests
             Next
         Next
         Try
-            WithPin(AddressOf Archived)
+            ScreenSetup.WithPin(AddressOf Archived)
         Finally
             master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection LIKE 'EDefterPath_%' AND SEntry LIKE 'kirilim%'")
         End Try

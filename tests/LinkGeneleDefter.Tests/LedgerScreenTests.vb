@@ -26,22 +26,17 @@ Public Class LedgerScreenTests
     ' books as a fresh start has them (no earlier book's origin kept) and the card's PIN remembered as
     ' frmSmartCardPin keeps it; the approval is taken back through the same screen's delete afterwards.
     Private Shared Sub OnAFreshMonth(body As Action(Of frmJournal))
-        Dim row = New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False)).ExecuteDataTable("SELECT * FROM entityInformation").Rows(0)
         Dim books = {Generics.JournalObject, Generics.LedgerObject}
         Dim via = books.Select(Function(b) b.Document_Info.CreatedVia).ToArray()
-        For Each b In books
-            b.Entity_Information.Load(row)
-            b.Document_Info.CreatedVia = Defter.DefterCreatedVia.None
-        Next
+        ScreenSetup.FreshStart()
         Dim was = Generics.JournalObject.Entity_Information.LastJournalPeriodEnd.ToJulian
-        Dim settings = Link.Common.Utils.Generics.Config.AppSettings.Settings
-        settings.Add("SCData" & StandIns.Vkn, Link.Common.Admin.Tools.EncryptText(StandIns.Pin).ToString())
         Dim journal = Ui.Opened(New frmJournal())
         Try
-            Assert.Contains("Yevmiye onaylandı!", Click(journal, "mnuToolDefterOnayla_Click"))
-            body(journal)
+            ScreenSetup.WithPin(Sub()
+                                    Assert.Contains("Yevmiye onaylandı!", Click(journal, "mnuToolDefterOnayla_Click"))
+                                    body(journal)
+                                End Sub)
         Finally
-            settings.Remove("SCData" & StandIns.Vkn)
             Click(journal, "mnuToolDefterSil_Click")
             journal.MdiParent.Close()
             books(0).Document_Info.CreatedVia = via(0)

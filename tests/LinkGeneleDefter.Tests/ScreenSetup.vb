@@ -10,6 +10,27 @@ Imports CG = Link.Common.Utils.Generics
 Public Module ScreenSetup
     Public Archive As String
 
+    ' The company and both books as a fresh start reads them: the next month is the fresh one (panel
+    ' tests approve months), no earlier book's origin (screen or panel) kept.
+    Public Sub FreshStart()
+        Dim row = New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False)).ExecuteDataTable("SELECT * FROM entityInformation").Rows(0)
+        For Each book As Defter In {Generics.JournalObject, Generics.LedgerObject}
+            book.Entity_Information.Load(row)
+            book.Document_Info.CreatedVia = Defter.DefterCreatedVia.None
+        Next
+    End Sub
+
+    ' Runs body with the card's PIN remembered, as frmSmartCardPin keeps it, so the signing asks for none.
+    Public Sub WithPin(body As Action)
+        Dim settings = CG.Config.AppSettings.Settings
+        settings.Add("SCData" & StandIns.Vkn, Link.Common.Admin.Tools.EncryptText(StandIns.Pin).ToString())
+        Try
+            body()
+        Finally
+            settings.Remove("SCData" & StandIns.Vkn)
+        End Try
+    End Sub
+
     Public Sub Join(work As String)
         If Archive IsNot Nothing Then Return
         Generics.InitializeApplication()
