@@ -22,11 +22,7 @@ Public Class BookTests
         master.Parameters("v") = ScreenSetup.Archive
         master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection=@s")
         master.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES (@s, 'root', @v)")
-        For Each k In {"kirilim1|@entityIdentifier", "kirilim2|@fiscalYear", "kirilim3|@journalPeriodMonth"}
-            master.Parameters("e") = k.Split("|"c)(0)
-            master.Parameters("k") = k.Split("|"c)(1)
-            master.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES (@s, @e, @k)")
-        Next
+        ScreenSetup.SetFolderLevels(Defter.DefterType.Kebir.ToString)
     End Sub
 
     ' Approves the company's next period as the panel's Approve does; returns its first day.

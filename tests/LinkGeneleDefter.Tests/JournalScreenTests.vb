@@ -186,19 +186,11 @@ Public Class JournalScreenTests
     ' berats downloaded, the month archived under the folder levels frmDefinitions saves.
     <Fact>
     Public Sub Send_download_and_archive_carry_a_fresh_month_with_its_report_berat_to_the_archive()
-        Dim master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
-        For Each section In {"EDefterPath_journal", "EDefterPath_ledger"}
-            master.Parameters("s") = section
-            For Each level In {"1@entityIdentifier", "2@fiscalYear", "3@journalPeriodMonth"}
-                master.Parameters("e") = "kirilim" & level(0)
-                master.Parameters("v") = level.Substring(1)
-                master.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES (@s, @e, @v)")
-            Next
-        Next
+        ScreenSetup.SetFolderLevels("journal", "ledger")
         Try
             ScreenSetup.WithPin(AddressOf Archived)
         Finally
-            master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection LIKE 'EDefterPath_%' AND SEntry LIKE 'kirilim%'")
+            ScreenSetup.ClearFolderLevels()
         End Try
     End Sub
 

@@ -12,7 +12,6 @@ Imports Xunit
 Public Class RollbackTests
     Implements IDisposable
     Private ReadOnly _db As New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False))
-    Private ReadOnly _master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
 
     Private ReadOnly _s As StandIns
 
@@ -20,20 +19,11 @@ Public Class RollbackTests
         _s = s
         ' the ledger's archive folder and the card's PIN, as GibTests sets them
         Call New GibTests(s).GetHashCode()
-        ' the folder levels frmDefinitions saves with the archive folder (VKN\year\month)
-        For Each k In {"kirilim1|@entityIdentifier", "kirilim2|@fiscalYear", "kirilim3|@journalPeriodMonth"}
-            For Each tip In {"journal", "ledger"}
-                _master.Parameters("s") = "EDefterPath_" & tip
-                _master.Parameters("e") = k.Split("|"c)(0)
-                _master.Parameters("k") = k.Split("|"c)(1)
-                _master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection=@s AND SEntry=@e")
-                _master.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES (@s, @e, @k)")
-            Next
-        Next
+        ScreenSetup.SetFolderLevels("journal", "ledger")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        _master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection IN ('EDefterPath_journal', 'EDefterPath_ledger') AND SEntry LIKE 'kirilim%'")
+        ScreenSetup.ClearFolderLevels()
     End Sub
 
     ' A month approved, its books made and signed and its berats made (with the month's trial balance).

@@ -31,6 +31,25 @@ Public Module ScreenSetup
         End Try
     End Sub
 
+    ' The folder levels frmDefinitions saves under an archive root (VKN\year\month), for the given
+    ' books ("journal", "ledger"); ClearFolderLevels takes them away again.
+    Public Sub SetFolderLevels(ParamArray books As String())
+        Dim master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
+        For Each book In books
+            master.Parameters("s") = "EDefterPath_" & book
+            For Each level In {"kirilim1|@entityIdentifier", "kirilim2|@fiscalYear", "kirilim3|@journalPeriodMonth"}
+                master.Parameters("e") = level.Split("|"c)(0)
+                master.Parameters("v") = level.Split("|"c)(1)
+                master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection=@s AND SEntry=@e")
+                master.ExecuteNonQuery("INSERT INTO SIN (SSection, SEntry, SValue) VALUES (@s, @e, @v)")
+            Next
+        Next
+    End Sub
+
+    Public Sub ClearFolderLevels()
+        Call New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False)).ExecuteNonQuery("DELETE FROM SIN WHERE SSection IN ('EDefterPath_journal', 'EDefterPath_ledger') AND SEntry LIKE 'kirilim%'")
+    End Sub
+
     Public Sub Join(work As String)
         If Archive IsNot Nothing Then Return
         Generics.InitializeApplication()
