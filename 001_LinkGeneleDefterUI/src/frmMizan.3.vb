@@ -198,8 +198,8 @@ Partial Public Class frmMizan
     Private Sub LoadDonemCombo()
 
         Dim _firstMonth As Integer
-        ' The Kebir ledger gets no period list.
-        If _nType = Defter.DefterType.Kebir Then Exit Sub
+        ' The daily report (type 0) takes dates and gets no period list.
+        If _nType = 0 Then Exit Sub
 
 
         _firstMonth = CType(Generics.JournalObject, Defter).Entity_Information.FiscalYearStart.Month

@@ -2,7 +2,7 @@ Imports System.IO
 
 ' The trial balance (mizan) table of the company database: BalanceSheet, filled per month from the
 ' journal the adapter reads (total rows accountType 0 per main account, detail rows accountType 1 per
-' sub account, dated the first of the month), and the checks of the book steps against it.
+' sub account, one row per account and posting day), and the checks of the book steps against it.
 Partial Public Class Journal
 
     ' Fills BalanceSheet for the month (by default the period's) from its journal lines, replacing the
@@ -26,8 +26,9 @@ Partial Public Class Journal
                 h.ExecuteNonQuery("DELETE FROM BalanceSheet WHERE balanceDate>=@balanceDate AND balanceDate<=@balanceDateEnd AND ISNULL(batchID,'')=@batchID")
                 For Each level In {"AccountMain", "AccountSub"}
                     h.Parameters("accountType") = If(level = "AccountMain", 0, 1)
-                    For Each g In lines.GroupBy(Function(r) r(level & "ID").ToString).OrderBy(Function(x) x.Key, StringComparer.Ordinal)
-                        h.Parameters("accountID") = g.Key
+                    For Each g In lines.GroupBy(Function(r) New With {Key .ID = r(level & "ID").ToString, Key .Day = CDate(r("PostingDate")).Date}).OrderBy(Function(x) x.Key.ID, StringComparer.Ordinal).ThenBy(Function(x) x.Key.Day)
+                        h.Parameters("accountID") = g.Key.ID
+                        h.Parameters("balanceDate") = g.Key.Day
                         h.Parameters("accountDescription") = g.First()(level & "Description").ToString
                         h.Parameters("debit") = g.Where(Function(r) r("DebitCreditCode").ToString = "D").Sum(Function(r) CDec(r("amount")))
                         h.Parameters("credit") = g.Where(Function(r) r("DebitCreditCode").ToString <> "D").Sum(Function(r) CDec(r("amount")))

@@ -21,14 +21,20 @@ Public Class MizanTests
         Return f
     End Function
 
-    ' The month's debit and credit in the journal the adapter reads.
-    Private Shared Function JournalTotals(year As Integer, month As Integer) As Decimal()
+    ' The debit and credit of the days from first to last in the journal the adapter reads.
+    Private Shared Function JournalTotals(first As Date, last As Date) As Decimal()
         Dim jo = Generics.JournalObject
-        jo.Document_Info.PeriodCoveredStart = New Defter.glDate(New Date(year, month, 1))
-        jo.Document_Info.PeriodCoveredEnd = New Defter.glDate(New Date(year, month, Date.DaysInMonth(year, month)))
+        jo.Document_Info.PeriodCoveredStart = New Defter.glDate(first)
+        jo.Document_Info.PeriodCoveredEnd = New Defter.glDate(last)
         jo.Load()
         Dim d = jo.DataSource.Tables(1)
         Return {CDec(d.Compute("SUM(amount)", "DebitCreditCode='D'")), CDec(d.Compute("SUM(amount)", "DebitCreditCode='C'"))}
+    End Function
+
+    ' The report's totals after its own "Listeyi yenile".
+    Private Shared Function Refreshed(f As frmMizan) As Decimal()
+        Ui.Invoke(f, "btnRefresh_Click", f, EventArgs.Empty)
+        Return {CDec(Ui.Member(f, "_debitTotal")), CDec(Ui.Member(f, "_creditTotal"))}
     End Function
 
     <Fact>
@@ -41,7 +47,7 @@ Public Class MizanTests
         combo.SelectedRow = combo.Rows(2)
         Dim grd = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
         Ui.Invoke(f, "FillGrid2", grd, True)
-        Dim expected = JournalTotals(2024, 3)
+        Dim expected = JournalTotals(New Date(2024, 3, 1), New Date(2024, 3, 31))
         Assert.True(grd.Rows.Count > 0)
         Assert.Equal(expected(0), CDec(Ui.Member(f, "_debitTotal")))
         Assert.Equal(expected(1), CDec(Ui.Member(f, "_creditTotal")))
@@ -82,13 +88,35 @@ Public Class MizanTests
     End Sub
 
     <Fact>
-    Public Sub A_date_range_with_no_balance_rows_gives_an_empty_list()
+    Public Sub The_cumulative_report_sums_the_months_up_to_the_chosen_one()
+        Dim sync As New frmMizan
+        sync.SyncBalanceTable_ForTheLastMonth("", 2024, 1)
+        sync.SyncBalanceTable_ForTheLastMonth("", 2024, 2)
+        Dim f = Opened(2)
+        Dim combo = CType(Ui.Member(f, "cboDefterDonem"), Infragistics.Win.UltraWinGrid.UltraCombo)
+        Assert.Equal(12, combo.Rows.Count)
+        combo.SelectedRow = combo.Rows(1)
+        Assert.Equal(JournalTotals(New Date(2024, 1, 1), New Date(2024, 2, 29)), Refreshed(f))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub The_daily_report_takes_the_days_of_its_date_range()
+        Call New frmMizan().SyncBalanceTable_ForTheLastMonth("", 2024, 1)
         Dim f = Opened(0)
-        CType(Ui.Member(f, "dteBasTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 1)
-        CType(Ui.Member(f, "dteBitTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 31)
-        Dim grd = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
-        Ui.Invoke(f, "FillGrid2", grd, True)
-        Assert.Equal(0, grd.Rows.Count)
+        Dim first = CType(Ui.Member(f, "dteBasTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor)
+        Dim last = CType(Ui.Member(f, "dteBitTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor)
+        first.DateTime = New Date(2024, 1, 10)
+        last.DateTime = New Date(2024, 1, 20)
+        Dim days = JournalTotals(first.DateTime, last.DateTime)
+        Assert.NotEqual(JournalTotals(New Date(2024, 1, 1), New Date(2024, 1, 31)), days)
+        Assert.Equal(days, Refreshed(f))
+
+        ' A range with no balance rows gives an empty list.
+        first.DateTime = New Date(2030, 1, 1)
+        last.DateTime = New Date(2030, 1, 31)
+        Refreshed(f)
+        Assert.Equal(0, CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid).Rows.Count)
         f.Close()
     End Sub
 End Class
