@@ -240,6 +240,9 @@ Partial Public Class frmMain
 #Region " Product Version Selection "
 
     Private Sub Change_YNSProductID(ByVal bByPass As Boolean)
+        ' With bByPass a product id already set in the configuration is kept as it is.
+        If bByPass AndAlso Not String.IsNullOrEmpty(GetProductId()) Then Return
+        Change_YNSProductID()
     End Sub
     Private Sub Change_YNSProductID()
         Dim frmProductVersion As New frmUygulamaSurumu
@@ -312,7 +315,7 @@ Partial Public Class frmMain
         Dim xdoc As XmlDocument = GetProductIDs_XML()
         ' Every child of the root element needs ID and Name attributes, or this line throws.
         For Each prdct As XmlNode In xdoc.DocumentElement.ChildNodes
-            cmbPrdctId.Items.Add(New ValueListItem(prdct.Attributes.Item("ID").InnerText, prdct.Attributes.Item("Name").InnerText))
+            cmbPrdctId.Items.Add(New ValueListItem(prdct.Attributes.ItemOf("ID").InnerText, prdct.Attributes.ItemOf("Name").InnerText))
         Next
     End Sub
 
