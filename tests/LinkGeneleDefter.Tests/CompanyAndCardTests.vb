@@ -22,7 +22,7 @@ Public Class CompanyAndCardTests
     End Function
 
     ' The exe configuration file the screens write (My.Application.Info's folder and name).
-    Private Shared Function ExeConfig() As Configuration
+    Friend Shared Function ExeConfig() As Configuration
         Dim info As New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(If(Assembly.GetEntryAssembly(), GetType(frmMain).Assembly))
         Return ConfigurationManager.OpenExeConfiguration(info.DirectoryPath & "\" & info.AssemblyName & ".exe")
     End Function

@@ -8,7 +8,8 @@ Imports Link.Genel.eDefter.Utils
 Imports Xunit
 
 ' The main window (frmMain): the command-line runs its ExecuteBatchOperations makes (the exe run
-' as a scheduler runs it, with this test's configuration), the archive tree and the tab view key.
+' as a scheduler runs it, with this test's configuration), the product version choice of the start,
+' the archive tree and the tab view key.
 <Collection("StandIns")>
 Public Class MainWindowTests
     Private Const BF = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
@@ -115,6 +116,40 @@ Public Class MainWindowTests
             Assert.True(folder.Nodes.Exists(book))
         Finally
             File.Delete(book)
+            f.Dispose()
+        End Try
+    End Sub
+
+    ' The YNS start's product version (Change_YNSProductID(True) in frmMain's constructor): a set id
+    ' is kept; with none the adapter's versions are offered and the chosen one written.
+    <Fact>
+    Public Sub Start_without_a_product_id_offers_the_adapters_versions_writes_the_chosen_one_and_asks_for_a_restart()
+        Dim f = MainWindow(), config = CompanyAndCardTests.ExeConfig()
+        Dim start As Action = Sub() GetType(frmMain).GetMethod("Change_YNSProductID", BF, Nothing, {GetType(Boolean)}, Nothing).Invoke(f, {True})
+        Dim files = {config.FilePath, AppDomain.CurrentDomain.SetupInformation.ConfigurationFile}, kept = files.Select(AddressOf File.ReadAllText).ToList()
+        Try
+            Assert.Empty(Ui.WithDialogs(start, Function(t) DialogResult.Cancel))
+            config.AppSettings.Settings.Remove("ProductSeries")
+            config.Save()
+            Dim versions As IEnumerable(Of String) = Nothing
+            Dim shown = Ui.WithDialogs(start,
+                                       Function(t)
+                                           Dim d = Application.OpenForms.OfType(Of frmUygulamaSurumu)().FirstOrDefault()
+                                           If d Is Nothing Then Return DialogResult.OK
+                                           Dim cbo = CType(Ui.Member(d, "cboUygulamaSurumu"), Infragistics.Win.UltraWinEditors.UltraComboEditor)
+                                           versions = cbo.Items.Cast(Of Infragistics.Win.ValueListItem).Select(Function(i) i.DisplayText).ToList()
+                                           cbo.Value = "YNMASTER730"
+                                           Ui.Invoke(d, "toolOk_Click", Nothing, EventArgs.Empty)
+                                           Return d.DialogResult
+                                       End Function)
+            Application.DoEvents() ' takes Application.Exit's quit message, which would end the next dialog
+            Assert.Equal({"6.30", "7.00", "7.10", "7.20", "7.30"}, versions)
+            Assert.Equal("0730", CompanyAndCardTests.ExeConfig().AppSettings.Settings("ProductSeries").Value)
+            Assert.Contains("Uygulama sürümü değiştirildi. Lütfen e-Defter uygulamasını yeniden başlatın!", shown)
+        Finally
+            For i = 0 To 1
+                File.WriteAllText(files(i), kept(i))
+            Next
             f.Dispose()
         End Try
     End Sub
