@@ -117,14 +117,18 @@ Namespace Infragistics.Win.UltraWinGrid
             MyBase.OnPrintPage(e)
             PageNumber += 1
             Dim g = e.Graphics
-            Dim b = e.MarginBounds
+            ' Mono's printer graphics (not a preview's) place text in points whatever the page unit, while
+            ' lines and clips follow the unit, so a printer page is drawn in points.
+            Dim unit = 1.0F
+            If Not PrintController.IsPreview Then g.PageUnit = GraphicsUnit.Point : unit = 0.72F
+            Dim b As New RectangleF(e.MarginBounds.X * unit, e.MarginBounds.Y * unit, e.MarginBounds.Width * unit, e.MarginBounds.Height * unit)
             Dim font = If(Grid.Font, SystemFonts.DefaultFont)
             Dim bold As New Font(font, FontStyle.Bold)
             Dim y As Single = b.Top
             y += Header.Draw(g, font, b.Left, y, b.Width, PageNumber)
-            Dim footerH As Single = If(String.IsNullOrEmpty(_info.PageFooter), 0, Math.Max(_info.PageFooterHeight, font.Height + 4))
+            Dim footerH As Single = If(String.IsNullOrEmpty(_info.PageFooter), 0, Math.Max(_info.PageFooterHeight, font.Height + 4) * unit)
             Dim total = _cols.Sum(Function(c) Math.Max(c.Width, 20))
-            Dim scale = If(total > b.Width OrElse _info.FitWidthToPages > 0, CSng(b.Width) / Math.Max(total, 1), 1.0F)
+            Dim scale = If(total * unit > b.Width OrElse _info.FitWidthToPages > 0, b.Width / Math.Max(total, 1), unit)
             Dim rowH = font.GetHeight(g) + 4
             Dim drawRow = Sub(texts As IList(Of String), f As Font)
                               Dim x As Single = b.Left
