@@ -425,7 +425,9 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim wrap = Ov(Function(o) o.WrapHeaderText, Function(v) v <> DefaultableBoolean.Default)
             Dim selType = Ov(Function(o) o.SelectTypeRow, Function(v) v <> SelectType.Default)
             Dim click = Ov(Function(o) o.CellClickAction, Function(v) v <> CellClickAction.Default)
-            _view.RowHeadersVisible = rowSelectors <> DefaultableBoolean.False
+            ' With row selectors off, a band with child bands keeps a narrow column for the expansion indicators (41 is the view's own width).
+            _view.RowHeadersVisible = rowSelectors <> DefaultableBoolean.False OrElse _layout.Bands.Any(Function(b) b.ParentBand Is band)
+            _view.RowHeadersWidth = If(rowSelectors = DefaultableBoolean.False, 28, 41)
             _view.MultiSelect = selType <> SelectType.Single AndAlso selType <> SelectType.None AndAlso selType <> SelectType.SingleAutoDrag
             _view.ReadOnly = allowUpdate = DefaultableBoolean.False OrElse click = CellClickAction.RowSelect
             _view.EnableHeadersVisualStyles = False
@@ -653,8 +655,10 @@ Namespace Infragistics.Win.UltraWinGrid
         End Sub
 
         ' A row with child rows shows + (collapsed) or - in its row selector; a click there expands or collapses it.
-        Private Sub View_RowHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _view.RowHeaderMouseClick
-            Dim r = DisplayRow(e.RowIndex)
+        ' The click is hit-tested here: Mono's DataGridView raises no RowHeaderMouseClick.
+        Private Sub View_RowHeaderClick(sender As Object, e As MouseEventArgs) Handles _view.MouseClick
+            Dim hit = _view.HitTest(e.X, e.Y)
+            Dim r = If(hit.Type = DataGridViewHitTestType.RowHeader, DisplayRow(hit.RowIndex), Nothing)
             If r Is Nothing OrElse r.ChildBands Is Nothing Then Return
             r.Expanded = Not r.Expanded
             RowsVisibilityChanged()

@@ -82,6 +82,30 @@ Public Class MizanTests
     End Sub
 
     <Fact>
+    Public Sub A_click_on_a_main_accounts_expansion_indicator_in_the_tree_view_shows_its_sub_accounts()
+        Call New frmMizan().SyncBalanceTable_ForTheLastMonth("", 2024, 3)
+        Dim f = Opened(1)
+        Dim combo = CType(Ui.Member(f, "cboDefterDonem"), Infragistics.Win.UltraWinGrid.UltraCombo)
+        combo.SelectedRow = combo.Rows(2)
+        Dim grd = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
+        Ui.Invoke(f, "FillGrid2", grd, True)
+        Windows.Forms.Application.DoEvents()
+
+        ' The tree hides its row selectors; the mouse pressed and released left of the first row's cells.
+        Dim view = grd.Controls.OfType(Of Windows.Forms.DataGridView)().First()
+        Dim box = view.GetRowDisplayRectangle(0, False)
+        Dim at As New Windows.Forms.MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, view.RowHeadersWidth \ 2, box.Y + box.Height \ 2, 0)
+        For Each stage In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            Ui.Invoke(view, stage, at)
+        Next
+        Windows.Forms.Application.DoEvents()
+        Dim subs = grd.Rows(0).ChildBands(0).Rows
+        Assert.Equal(grd.Rows.Count + subs.Count, view.RowCount)
+        Assert.Contains(subs(0).Cells("AccountID").Value.ToString, view.Rows(1).Cells.Cast(Of Windows.Forms.DataGridViewCell).Select(Function(c) CStr(c.Value)))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub A_date_range_with_no_balance_rows_gives_an_empty_list()
         Dim f = Opened(0)
         CType(Ui.Member(f, "dteBasTar"), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).DateTime = New Date(2030, 1, 1)
