@@ -74,6 +74,14 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
             End Set
         End Property
 
+        ' A click past what was typed puts the caret right after it, where the next character goes; Mono's
+        ' box leaves it where clicked, and takes nothing typed beyond the end.
+        Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+            MyBase.OnMouseUp(e)
+            Dim typed = MaskedTextProvider.LastAssignedPosition + 1
+            If SelectionLength = 0 AndAlso SelectionStart > typed Then SelectionStart = typed
+        End Sub
+
         Public Function GetText(mode As MaskMode) As String
             Dim old = TextMaskFormat
             TextMaskFormat = If(mode = MaskMode.Raw, MaskFormat.ExcludePromptAndLiterals,
