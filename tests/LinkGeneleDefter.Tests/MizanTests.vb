@@ -31,6 +31,16 @@ Public Class MizanTests
         Return {CDec(d.Compute("SUM(amount)", "DebitCreditCode='D'")), CDec(d.Compute("SUM(amount)", "DebitCreditCode='C'"))}
     End Function
 
+    ' The monthly report of the month (2024) listed, the month first filled as command-line M fills it.
+    Private Shared Function MonthListed(month As Integer) As frmMizan
+        Call New frmMizan().SyncBalanceTable_ForTheLastMonth("", 2024, month)
+        Dim f = Opened(1)
+        Dim combo = CType(Ui.Member(f, "cboDefterDonem"), Infragistics.Win.UltraWinGrid.UltraCombo)
+        combo.SelectedRow = combo.Rows(month - 1)
+        Ui.Invoke(f, "FillGrid2", Ui.Member(f, "grdListe"), True)
+        Return f
+    End Function
+
     ' The report's totals after its own "Listeyi yenile".
     Private Shared Function Refreshed(f As frmMizan) As Decimal()
         Ui.Invoke(f, "btnRefresh_Click", f, EventArgs.Empty)
@@ -39,14 +49,8 @@ Public Class MizanTests
 
     <Fact>
     Public Sub Command_line_M_fills_the_month_and_the_monthly_trial_balance_totals_equal_the_journals()
-        Dim sync As New frmMizan
-        sync.SyncBalanceTable_ForTheLastMonth("", 2024, 3)
-
-        Dim f = Opened(1)
-        Dim combo = CType(Ui.Member(f, "cboDefterDonem"), Infragistics.Win.UltraWinGrid.UltraCombo)
-        combo.SelectedRow = combo.Rows(2)
+        Dim f = MonthListed(3)
         Dim grd = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
-        Ui.Invoke(f, "FillGrid2", grd, True)
         Dim expected = JournalTotals(New Date(2024, 3, 1), New Date(2024, 3, 31))
         Assert.True(grd.Rows.Count > 0)
         Assert.Equal(expected(0), CDec(Ui.Member(f, "_debitTotal")))
@@ -102,12 +106,8 @@ Public Class MizanTests
 
     <Fact>
     Public Sub A_click_on_a_main_accounts_expansion_indicator_in_the_tree_view_shows_its_sub_accounts()
-        Call New frmMizan().SyncBalanceTable_ForTheLastMonth("", 2024, 3)
-        Dim f = Opened(1)
-        Dim combo = CType(Ui.Member(f, "cboDefterDonem"), Infragistics.Win.UltraWinGrid.UltraCombo)
-        combo.SelectedRow = combo.Rows(2)
+        Dim f = MonthListed(3)
         Dim grd = CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid)
-        Ui.Invoke(f, "FillGrid2", grd, True)
         Windows.Forms.Application.DoEvents()
 
         ' The tree hides its row selectors; the mouse pressed and released left of the first row's cells.
