@@ -214,11 +214,15 @@ Public MustInherit Class Journal
     End Sub
 
     ' Sets the period to work on: the month after the last approved one (before any, the chosen or
-    ' the first month of the fiscal year). Throws when the company data is missing (7), the fiscal
-    ' year has no period left (34) or the period has not begun (33).
+    ' the first month of the fiscal year). Throws when the company data is missing (7), the last
+    ' approved month's flow is unfinished (1), the fiscal year has no period left (34) or the period
+    ' has not begun (33).
     Public Sub ValidateJournalPeriod()
         If Entity_Information.FiscalYearStart.ToJulian = 0 Then
             Throw New DefterException(DefterException.ErrorType.EntityError, "İşletme bilgileri (mali yıl başlangıcı) tanımlanmamış, yevmiye dönemi belirlenemiyor!")
+        End If
+        If Entity_Information.LastJournalPeriodEnd.ToJulian > 0 AndAlso LastPeriodFlowUnfinished() Then
+            Throw New DefterException(DefterException.ErrorType.General, Entity_Information.LastJournalPeriodStart.ToDate.ToString("MM.yyyy") & " dönemine ait e-Defter süreci tamamlanmadı, sonraki döneme geçilemiyor.")
         End If
         Dim lastEnd = Entity_Information.LastJournalPeriodEnd.ToJulian
         ' Before any approval the first period is the month the caller chose inside the fiscal year
@@ -236,6 +240,20 @@ Public MustInherit Class Journal
         Document_Info.PeriodCoveredStart = New glDate(start)
         Document_Info.PeriodCoveredEnd = New glDate(DefterBitTarih(lastEnd))
     End Sub
+
+    ' The workflow panel's flow (SIN EDefterWorkFlow, cleared by its archive step) is the last
+    ' approved month's and unfinished while its saved step lies past the approval, or was saved with
+    ' that month as its period.
+    Private Function LastPeriodFlowUnfinished() As Boolean
+        Dim h As New DALHelper(Dal)
+        h.Parameters("SSection") = "EDefterWorkFlow"
+        Dim stp As Long = DefterSteps.None, period As Long = 0
+        For Each r As DataRow In h.ExecuteDataTable("SELECT SEntry, SValue FROM SIN WHERE SSection=@SSection").Rows
+            If r("SEntry").ToString = "LastActivityStep" Then stp = CLng(r("SValue"))
+            If r("SEntry").ToString = "LastActivityPeriod" Then period = CLng(r("SValue"))
+        Next
+        Return stp > DefterSteps.ApproveBook OrElse (stp <> DefterSteps.None AndAlso period > 0 AndAlso DefterBitTarih(period - 1) = Entity_Information.LastJournalPeriodEnd.ToJulian)
+    End Function
 
     ' The period's last entry number, for the period being worked on.
     Public Function GetLastLineNumberCounterOfPeriod() As Integer

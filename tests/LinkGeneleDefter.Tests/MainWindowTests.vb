@@ -64,11 +64,14 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Command_line_R_makes_the_next_months_signed_books_and_berats_and_stops_before_the_upload()
+    Public Sub Command_line_R_makes_the_next_months_signed_books_and_berats_and_a_new_G_run_sends_them_and_archives_the_month()
         ' the sign server of the definitions (a local address), holding the card's PIN
         Dim master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
+        Dim detail As New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False))
         Dim up = Link.Common.Utils.Generics.Config.AppSettings.Settings("GIBServiceAddress").Value
         Dim dir = Environment.GetEnvironmentVariable(Link.Genel.Signature.SignService.FOLDER_ENVIRONMENT_VARIABLE)
+        ' the books in the archive's folder levels, which the start's archive check reads them back by
+        ScreenSetup.SetFolderLevels("journal", "ledger")
         Try
             Environment.SetEnvironmentVariable(Link.Genel.Signature.SignService.FOLDER_ENVIRONMENT_VARIABLE, Path.Combine(_s.Work, "imzasunucu"))
             master.Parameters("v") = up
@@ -79,15 +82,28 @@ Public Class MainWindowTests
 
             Assert.Equal(106, Batch("R", "YNS00001", "YNS00001", "ADMIN", "sifre1"))
             ' the month's journal and ledger: signed, each with its berat beside it
-            Dim rows = New DALHelper(New DAL(ConnectionTypes.Detail, False, False, False)).ExecuteDataTable("SELECT * FROM documentInformation WHERE periodCoveredStart=(SELECT MAX(periodCoveredStart) FROM documentInformation)").Select()
+            Const Month = "SELECT * FROM documentInformation WHERE periodCoveredStart=(SELECT MAX(periodCoveredStart) FROM documentInformation)"
+            Dim rows = detail.ExecuteDataTable(Month).Select()
             Assert.Equal(2, rows.Length)
             For Each r In rows
                 Dim book = Path.Combine(r("documentPath").ToString, r("documentName").ToString)
                 Assert.Contains("SignatureValue", File.ReadAllText(book))
                 Assert.Contains("SignatureValue", File.ReadAllText(Defter.BeratPathOf(book)))
             Next
+
+            ' G takes that month up again: GİB gets its berats (journal, ledger, report), the month is
+            ' archived, and the next run is on the month after
+            Dim first = Date.FromOADate(CLng(rows(0)("periodCoveredStart")))
+            Assert.Equal(100, Batch("G", "YNS00001", "YNS00001", "ADMIN", "sifre1"))
+            Assert.Equal(3, Directory.GetFiles(_s.GibData, StandIns.Vkn & "-" & first.ToString("yyyyMM") & "-*.zip", SearchOption.AllDirectories).Length)
+            Assert.All(detail.ExecuteDataTable(Month).Select(), Sub(r) Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(r("documentStatus"))))
+            ScreenSetup.FreshStart()
+            Generics.JournalObject.ValidateJournalPeriod()
+            Assert.Equal(first.AddMonths(1), Generics.JournalObject.Document_Info.PeriodCoveredStart.ToDate)
         Finally
+            detail.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterWorkFlow'")
             master.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterServices'")
+            ScreenSetup.ClearFolderLevels()
             Environment.SetEnvironmentVariable(Link.Genel.Signature.SignService.FOLDER_ENVIRONMENT_VARIABLE, dir)
         End Try
     End Sub

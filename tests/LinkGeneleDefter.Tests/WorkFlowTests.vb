@@ -6,8 +6,8 @@ Imports Link.Genel.eDefter.Utils
 Imports Xunit
 
 ' The e-Defter panel (menu DEFTER_PANEL, frmDefterWorkFlow) on the first seeded company's next
-' period: its "Doğrula" and "Onayla" buttons, clicked as a user does (who pauses the flow, which
-' would else go on to the next step), the tax detail dialog answered with its OK button.
+' period: its step buttons, clicked as a user does (who pauses the flow, which would else go on to
+' the next step, up to the berats), the tax detail dialog answered with its OK button.
 <Collection("StandIns")>
 Public Class WorkFlowTests
     Implements IDisposable
@@ -28,6 +28,7 @@ Public Class WorkFlowTests
         ' the panel's books are marked as its own; other screens' tests start unmarked
         Generics.JournalObject.Document_Info.CreatedVia = Defter.DefterCreatedVia.None
         _db.ExecuteNonQuery("DELETE FROM SIN WHERE SSection='EDefterWorkFlow' OR (SSection='General' AND SEntry='MaxDefterKayitSayisi')")
+        ScreenSetup.ClearFolderLevels()
     End Sub
 
     Private Shared Function Ctl(Of T)(panel As Form, name As String) As T
@@ -44,11 +45,12 @@ Public Class WorkFlowTests
         Return panel
     End Function
 
-    ' Clicks a step button, pauses the flow and waits for the step; the dialogs it opens are
-    ' answered: the tax detail's with OK, any other is noted and closed.
-    Private Sub RunStep(panel As frmDefterWorkFlow, button As String)
-        Dim done = False
-        AddHandler Ctl(Of System.ComponentModel.BackgroundWorker)(panel, "bgWorker").RunWorkerCompleted, Sub() done = True
+    ' Clicks a step button, pauses the flow (unless told not to) and waits for the steps it runs;
+    ' the dialogs they open are answered: the tax detail's with OK, any other is noted and closed
+    ' (or given the answer).
+    Private Sub RunStep(panel As frmDefterWorkFlow, button As String, Optional pause As Boolean = True, Optional answer As DialogResult = DialogResult.Cancel)
+        Dim done = False, worker = Ctl(Of System.ComponentModel.BackgroundWorker)(panel, "bgWorker")
+        AddHandler worker.RunWorkerCompleted, Sub() done = Not worker.IsBusy
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
@@ -56,13 +58,13 @@ Public Class WorkFlowTests
                                        Ctl(Of ToolStripButton)(f, "toolOk").PerformClick()
                                    ElseIf f IsNot panel AndAlso f.Modal Then
                                        _dialogs.Add(String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
-                                       f.Close()
+                                       f.DialogResult = answer
                                    End If
                                Next
                            End Sub
         t.Start()
         Ctl(Of Button)(panel, button).PerformClick()
-        If Ctl(Of System.ComponentModel.BackgroundWorker)(panel, "bgWorker").IsBusy Then Ctl(Of ToolStripButton)(panel, "toolPauseResume").PerformClick()
+        If pause AndAlso worker.IsBusy Then Ctl(Of ToolStripButton)(panel, "toolPauseResume").PerformClick()
         Dim until = Now.AddSeconds(90)
         Do Until done OrElse Now > until
             Application.DoEvents()
@@ -79,7 +81,7 @@ Public Class WorkFlowTests
     End Function
 
     <Fact>
-    Public Sub Panel_validates_and_approves_the_next_month_in_parts_and_moves_the_company_on_to_the_month_after()
+    Public Sub Panel_validates_and_approves_the_next_month_in_parts_and_opened_again_takes_the_month_up_again_to_its_berat_upload()
         Generics.MaxDefterKayitSayisi = 6
         Dim panel = OpenPanel()
         Dim before = Generics.JournalObject.Entity_Information
@@ -122,11 +124,22 @@ Public Class WorkFlowTests
         Assert.Equal(CInt(erp.Last()("m")), CInt(entity("lastJournalLineNumberCounter")))
         Assert.Equal(Generics.JournalObject.Entity_Information.LastJournalPeriodEnd, Generics.LedgerObject.Entity_Information.LastJournalPeriodEnd)
 
-        ' the step went on to "Defter Oluştur": the panel opened again shows both steps done
+        ' the step went on to "Defter Oluştur": the panel opened again takes the month up again
+        ' with both steps done, and runs on to "Berat Oluştur"
         panel.Close()
         panel = OpenPanel()
         Assert.Equal(Drawing.Color.SpringGreen, Ctl(Of Button)(panel, "btnApprove").BackColor)
-        Assert.Equal(first.AddMonths(1).ToString("MMMM yyyy"), Ctl(Of Control)(panel, "lblJournalPeriod").Text)
+        Assert.Equal(first.ToString("MMMM yyyy"), Ctl(Of Control)(panel, "lblJournalPeriod").Text)
+        ScreenSetup.SetFolderLevels("journal", "ledger") ' the books where a later start's archive check looks for them
+        RunStep(panel, "btnCreateBook", pause:=False)
+        Assert.StartsWith("Berat dosyaları başarıyla oluşturuldu!", Ctl(Of Control)(panel, "lblFlowStatus").Text)
+        ' opened again it is still on the month, the steps up to the berats done, and "Berat Yükle" sends them
+        panel.Close()
+        panel = OpenPanel()
+        Assert.Equal(first.ToString("MMMM yyyy"), Ctl(Of Control)(panel, "lblJournalPeriod").Text)
+        Assert.Equal(Drawing.Color.SpringGreen, Ctl(Of Button)(panel, "btnCreateBerat").BackColor)
+        RunStep(panel, "btnUploadBerat", answer:=DialogResult.Yes)
+        Assert.All(Documents(first), Sub(r) Assert.Equal(CInt(Defter.DefterStatus.BeratGonderildi), CInt(r("documentStatus"))))
         panel.Close()
     End Sub
 
