@@ -242,7 +242,7 @@ Public Class frmFormerBooks
     Private _fiscalYear_FromPreviousYear As Integer = 0
     Private _monthToBeRaised As Integer = 0
     ''' <summary>
-    ''' Two-digit month used in folder and file names, e.g. 3 becomes "03" and 11 stays "11". Throws
+    ''' Two-digit month used in file names, e.g. 3 becomes "03" and 11 stays "11". Throws
     ''' until SearchAndTransferXML has set the fiscal year.
     ''' </summary>
     Private ReadOnly Property MonthToBeRaised As String
@@ -347,7 +347,7 @@ Public Class frmFormerBooks
         For monthToBeRaisedInt = monthStart To monthEnd
 
             ' _monthToBeRaised is advanced at the end of each pass and wrapped here, so in the
-            ' example above folder names run 07 to 12, then 01 to 06.
+            ' example above folder names run 7 to 12, then 1 to 6.
             If _monthToBeRaised > 12 Then
                 _monthToBeRaised = _monthToBeRaised - 12
             End If
@@ -359,7 +359,7 @@ Public Class frmFormerBooks
             End If
 
             ' Check the _balanceMonth Directory *********************************
-            Dim monthFolder As String = yearFolder & "\" & MonthToBeRaised
+            Dim monthFolder As String = yearFolder & "\" & _monthToBeRaised.ToString
 
             ' A missing folder for the first month is fatal. A missing folder later ends the scan,
             ' and no later month is looked at.

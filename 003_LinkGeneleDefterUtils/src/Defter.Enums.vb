@@ -260,13 +260,15 @@ Partial Public MustInherit Class Defter
         Defter_Iletildi = 108
     End Enum
 
+    ' A former book's stage as its files prove it (frmFormerBooks), stored as documentStatus: each
+    ' name takes the DefterStatus number of its meaning. GİB's berat beside it: sent and approved.
     Public Enum TransferStatusType
-        NewComposed = 0
-        Composed = 1
-        ApprovedByCFO = 2
-        ApprovedToSend = 3
-        Signed = 4
-        Transmitted = 5
+        NewComposed = DefterStatus.Created
+        Composed = DefterStatus.Olusturuldu
+        Signed = DefterStatus.Signed
+        ApprovedByCFO = DefterStatus.BeratCreated
+        ApprovedToSend = DefterStatus.Ready_To_Send_TO_GIB
+        Transmitted = DefterStatus.GIBOnaylandi
     End Enum
 
     ' BeratDurumGIB.DurumKodu as the rollback reads it: the GİB client's -1 (no such package), 0 (GİB

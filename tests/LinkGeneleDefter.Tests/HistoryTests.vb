@@ -110,35 +110,58 @@ Public Class HistoryTests
         ChooseCompany("YNS00002")
         Dim root = Path.Combine(_fx.Work, "archive")
         SetArchiveRoot(root)
+        ScreenSetup.SetFolderLevels("journal")
+        Dim info = Generics.JournalObject.Document_Info, periodEnd = info.PeriodCoveredEnd
         Try
             Exec("INSERT INTO entityInformation (entityIdentifier,batchID,fiscalYearStart,fiscalYearEnd,lastJournalLineNumber,lastJournalLineNumberCounter) VALUES ('" & StandIns.Vkn & "',''," & Oa(#2024-01-01#) & "," & Oa(#2024-12-31#) & ",0,0)")
             ChooseCompany("YNS00002")
-            ' The first company's books of January and February, each kept as xml and zip.
+            ' The first company's books of January and February in the folders the archive makes for them,
+            ' each kept as xml and zip, with their berats: January's with GİB's too, February's not sent.
+            Dim book = Function(m As Integer, firstLine As Integer)
+                           info.PeriodCoveredEnd = New Defter.glDate(New Date(2024, m, Date.DaysInMonth(2024, m)))
+                           Dim file = Books.MakeSigned(Path.Combine(CStr(Ui.Invoke(Generics.JournalObject, "ArchiveFolder")), $"{StandIns.Vkn}-2024{m:00}-Y-{m:000000}.xml"), 2024, m, firstLine)
+                           Using zip As New Ionic.Zip.ZipFile()
+                               zip.AddFile(file, "")
+                               zip.Save(Path.ChangeExtension(file, ".zip"))
+                           End Using
+                           Return file
+                       End Function
             For Each m In {1, 2}
-                Dim folder = Path.Combine(root, StandIns.Vkn, "2024", m.ToString("00"))
-                Directory.CreateDirectory(folder)
-                Dim file = Books.MakeSigned(Path.Combine(folder, $"{StandIns.Vkn}-2024{m:00}-Y-{m:000000}.xml"), 2024, m, 1 + (m - 1) * 4)
-                Using zip As New Ionic.Zip.ZipFile()
-                    zip.AddFile(file, "")
-                    zip.Save(Path.ChangeExtension(file, ".zip"))
-                End Using
+                Dim file = book(m, 1 + (m - 1) * 4)
+                For Each berat In {file.Replace("-Y-", "-YB-"), file.Replace("-Y-", "-KB-")}
+                    IO.File.Copy(file, berat)
+                    If m = 1 Then IO.File.Copy(file, Path.Combine(Path.GetDirectoryName(berat), "GIB-" & Path.GetFileName(berat)))
+                Next
             Next
-            Import()
+            ' A March whose first line does not follow February's last is refused: nothing to import.
+            Dim march = book(3, 20)
+            Dim frm As New frmFormerBooks()
+            frm.Show()
+            Check(frm)
+            Assert.Contains("ardışık", CStr(CType(Ui.Member(frm, "_dtError"), DataTable).Rows(0)("Mesaj")))
+            Assert.False(CType(Ui.Member(frm, "toolLoadBooks"), ToolStripItem).Enabled)
+            Directory.Delete(Path.GetDirectoryName(march), True)
+            Import(frm)
         Finally
+            info.PeriodCoveredEnd = periodEnd
+            ScreenSetup.ClearFolderLevels()
             SetArchiveRoot(ScreenSetup.Archive)
             ChooseCompany("YNS00001")
         End Try
     End Sub
 
-    Private Sub Import()
-        Dim frm As New frmFormerBooks()
-        frm.Show()
+    ' "Defterleri Kontrol Et" run to its end.
+    Private Shared Sub Check(frm As frmFormerBooks)
         Ui.Invoke(frm, "toolCheckBooks_Click", Nothing, EventArgs.Empty)
         Dim worker = CType(Ui.Member(frm, "bgCheckBooks"), System.ComponentModel.BackgroundWorker)
         Dim until = Now.AddSeconds(60)
         While (worker.IsBusy OrElse CType(Ui.Member(frm, "toolSpin"), ToolStripItem).Visible) AndAlso Now < until
             Application.DoEvents()
         End While
+    End Sub
+
+    Private Sub Import(frm As frmFormerBooks)
+        Check(frm)
         Assert.Empty(CType(Ui.Member(frm, "_dtError"), DataTable).Rows)
         Assert.Equal(4, CType(Ui.Member(frm, "_dtSuccession"), DataTable).Rows.Count)
 
@@ -152,6 +175,11 @@ Public Class HistoryTests
         parent.Show()
         Dim grid = History(parent)
         Assert.Equal({"KEB2024000001", "KEB2024000005", "YEV2024000001", "YEV2024000005"}, grid.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("uniqueID"))).OrderBy(Function(s) s, StringComparer.Ordinal))
+        ' The stages the files prove: January's berats made, sent and approved by GİB, February's made.
+        For Each r As DataRow In grid.Rows
+            Dim sent = If(CStr(r("uniqueID")).EndsWith("1"), 1, 0)
+            Assert.Equal({1, 1, sent, sent}, {"created", "beratCreated", "beratPackaged", "beratApproved"}.Select(Function(c) CInt(r(c))))
+        Next
         Dim entity = Sql("SELECT lastJournalLineNumber, lastJournalUniqueId FROM entityInformation").Rows(0)
         Assert.Equal({8L, 5L}, {CLng(entity(0)), CLng(entity(1))})
         parent.Close()
