@@ -284,8 +284,9 @@ Partial Public MustInherit Class Defter
         PasswordExpired = 7
     End Enum
 
+    ' documentInformation.sentToCloud: -1 not in the cloud (as frmDefterHistory and the rollback read it).
     Public Enum EntityCloudStatus
-        NotSent = 0
+        NotSent = -1
         Sent = 1
     End Enum
 

@@ -64,7 +64,7 @@ Public Class ArchiveTests
         Throw New InvalidOperationException(exe & " did not start")
     End Function
 
-    ' A signed part: book, berat and GİB berat (zipped when asked) and its row in status Imzalandi.
+    ' A signed part: book, berat and GİB berat (zipped when asked) and its row in status Imzalandi, not in the cloud as a new row starts.
     Private Function Book(kind As String, no As Integer, Optional gibZipped As Boolean = False) As String
         Dim name = $"{StandIns.Vkn}-201912-{kind}-{no:000000}"
         Dim beratName = name.Replace($"-{kind}-", $"-{kind}B-")
@@ -91,8 +91,8 @@ Public Class ArchiveTests
         _db.Parameters("n") = name & ".xml"
         _db.Parameters("b") = beratName & ".xml"
         _db.Parameters("id") = Guid.NewGuid
-        _db.ExecuteNonQuery("INSERT INTO documentInformation (batchID, uniqueID, entityIdentifier, entriesType, periodCoveredStart, periodCoveredEnd, documentId, documentPath, documentName, beratName, documentStatus, createdVia, sentToCloud, UUID) " &
-                            "VALUES ('', @u, '1234567890', @t, @s, @e, @no, @p, @n, @b, " & CInt(Defter.DefterStatus.Imzalandi) & ", 2, -1, @id)")
+        _db.ExecuteNonQuery("INSERT INTO documentInformation (batchID, uniqueID, entityIdentifier, entriesType, periodCoveredStart, periodCoveredEnd, documentId, documentPath, documentName, beratName, documentStatus, createdVia, UUID) " &
+                            "VALUES ('', @u, '1234567890', @t, @s, @e, @no, @p, @n, @b, " & CInt(Defter.DefterStatus.Imzalandi) & ", 2, @id)")
         Return name
     End Function
 
@@ -106,7 +106,7 @@ Public Class ArchiveTests
     End Function
 
     <Fact>
-    Public Sub Panel_archives_the_signed_period_and_frmDefterArsiv_one_more_book_with_time_stamps_and_the_cloud_copy_comes_back()
+    Public Sub Panel_archives_the_signed_period_the_history_sends_it_to_the_cloud_and_frmDefterArsiv_one_more_book_with_time_stamps_whose_cloud_copy_comes_back()
         Dim journal = Book("Y", 1, gibZipped:=True), ledger = Book("K", 1)
         Dim archived = 0
         AddHandler Generics.JournalObject.EDefterArsivlendi, Sub() archived += 1
@@ -121,9 +121,18 @@ Public Class ArchiveTests
         Ui.SetField(panel, "_periodYear", 2019)
         Ui.SetField(panel, "_periodMonth", 12)
         Dim work As New DoWorkEventArgs(Defter.DefterSteps.SaveDocument)
+        ' archived before the backup account was set up: nothing goes to the cloud yet
+        Cloud.CloudType(True) = 0
         Ui.Invoke(panel, "bgWorker_DoWork", panel, work)
         Ui.WithDialogs(Sub() Ui.Invoke(panel, "bgWorker_RunWorkerCompleted", panel, New RunWorkerCompletedEventArgs(work.Result, Nothing, False)))
+        Cloud.CloudType(True) = 5
         Assert.Equal(1, archived)
+        ' frmDefterHistory's "Buluta Yükle" sends every archived book not sent yet and marks it sent;
+        ' pressed again, it has none left.
+        Dim main As New Form With {.IsMdiContainer = True}
+        main.Show()
+        Dim history = Ui.Opened(New frmDefterHistory, main)
+        Assert.Contains("e-Defter döküman(lar)ınız yedekleme hesabınıza başarıyla yüklendi.", CStr(JournalScreenTests.Click(history, "toolLateSendToCloud").Last()))
         For Each name In {journal, ledger}
             Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(Row(name)("documentStatus")))
             Assert.Equal(1, CInt(Row(name)("sentToCloud")))
@@ -135,6 +144,7 @@ Public Class ArchiveTests
         Next
         Assert.False(File.Exists(Path.Combine(_folder, "GIB-" & journal.Replace("-Y-", "-YB-") & ".xml")))
         Assert.True(InCloud(Path.GetFileName(report) & ".zip") AndAlso InCloud("GIB-" & Path.GetFileName(report) & ".zip"))
+        Assert.Equal("e-Defter döküman(lar)ınızın tamamı yedekleme hesabınıza yüklenmiş.", CStr(Assert.Single(JournalScreenTests.Click(history, "toolLateSendToCloud"))))
 
         ' one more book through frmDefterArsiv, its GİB berat dropped as a zip from elsewhere, time-stamped
         Dim other = Book("Y", 2)
@@ -164,11 +174,7 @@ Public Class ArchiveTests
         Assert.True(InCloud(other & ".zip"))
 
         ' frmDefterHistory shows it sent and downloads it back
-        Dim main As New Form With {.IsMdiContainer = True}
-        main.Show()
-        Dim history As New frmDefterHistory With {.MdiParent = main}
-        history.Show()
-        Application.DoEvents()
+        Ui.Invoke(history, "LoadDefterHistory")
         Dim grid = CType(Ui.Member(history, "grdListe"), Infragistics.Win.UltraWinGrid.UltraGrid)
         Dim gridRow = grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) r.Cells("documentName").Value.ToString = other & ".xml")
         Assert.Equal(1, CInt(gridRow.Cells("sentToCloud").Value))

@@ -62,8 +62,9 @@ Public Class HistoryTests
         Dim dir = Path.Combine(_fx.Work, "history")
         Directory.CreateDirectory(dir)
         Dim book = Books.MakeSigned(Path.Combine(dir, StandIns.Vkn & "-202401-Y-000001.xml"), 2024, 1, 1)
+        ' Rows of files partly there only, marked in the cloud (the cloud test's "Buluta Yükle" sends every archived row not sent).
         Dim insert = "INSERT INTO documentInformation (batchID,uniqueID,entityIdentifier,entriesType,periodCoveredStart,periodCoveredEnd,lastJournalLineNumber,lastJournalLineNumberCounter,documentId,documentPath,documentName,beratName,documentStatus,sentToCloud,creator,creationDate,createdVia) VALUES ('','{0}','" & StandIns.Vkn & "','{1}'," &
-                     Oa(#2024-01-01#) & "," & Oa(#2024-01-31#) & ",4,2,0,'" & dir & "','{2}','{3}',{4},-1,'Test'," & Oa(#2024-02-01#) & ",2)"
+                     Oa(#2024-01-01#) & "," & Oa(#2024-01-31#) & ",4,2,0,'" & dir & "','{2}','{3}',{4},1,'Test'," & Oa(#2024-02-01#) & ",2)"
         Exec(String.Format(insert, "YEV2023000001", Defter.DefterType.Yevmiye, Path.GetFileName(book), StandIns.Vkn & "-202401-YB-000001.xml", 3))
         Exec(String.Format(insert, "KEB2023000001", Defter.DefterType.Kebir, StandIns.Vkn & "-202401-K-000001.xml", StandIns.Vkn & "-202401-KB-000001.xml", 5))
 

@@ -87,7 +87,7 @@ Public Class JournalScreenTests
 
     ' A tool action as the user clicks it: the menu item's handler, its worker run to its end, each
     ' dialog answered Yes (or answer); returns the messages shown.
-    Private Shared Function Click(f As Form, item As String, Optional answer As DialogResult = DialogResult.Yes) As List(Of Object)
+    Friend Shared Function Click(f As Form, item As String, Optional answer As DialogResult = DialogResult.Yes) As List(Of Object)
         Dim worker = CType(Ui.Member(f, "bgWorker"), System.ComponentModel.BackgroundWorker)
         Return Ui.WithDialogs(Sub()
                                   Ui.Invoke(f, item & "_Click", Ui.Member(f, item), EventArgs.Empty)
