@@ -156,7 +156,7 @@ Partial Public Class frmMain
         ArchiveBaseChanged = ArchiveFolderNeedsToBeChanged(MuhasebeDal, NewArchiveFolder, OldArchiveFolder, NewArchiveFolderForYear, OldArchiveFolderForYear)
         If ArchiveBaseChanged Then
             archiveFoldersChanging = True
-            ' This runs against the old year folder before any period's archive is changed.
+            ' This backs up the tax number's folder (all its years) before any period's archive is changed.
             Link.Genel.eDefter.Utils.Generics.GirilenVKNyeAitTumYillariYedekle(OldArchiveFolderForYear.FullName)
             Dim res As List(Of ChangeExistingDefterArsivResult) = ChangeExistingDefterArsivForAllPeriods()
             Dim ArchiveBaseChangeError As Boolean

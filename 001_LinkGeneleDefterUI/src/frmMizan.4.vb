@@ -157,8 +157,7 @@ Partial Public Class frmMizan
         dsTrans = LoadIslemler(dr)
 
         grdIslem.DataSource = dsTrans
-        ' The count is one less than the selected rows, so 10 matching rows give 9.
-        _transCount = dr.Length - 1
+        _transCount = dr.Length
     End Sub
 
     Private Sub FormatIslemGrid()

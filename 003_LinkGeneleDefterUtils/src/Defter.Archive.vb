@@ -131,12 +131,12 @@ Partial Public MustInherit Class Defter
         Return True
     End Function
 
-    ' Fetches the zips from the cloud into their folder and opens them there.
+    ' Fetches the zips missing from their folder and opens them there; nothing that exists is overwritten.
     Public Function DownloadEBookFilesFromCloud(ByVal beratFile As String) As Boolean
         For Each z In CloudFiles(beratFile, True)
             Directory.CreateDirectory(Path.GetDirectoryName(z))
-            Cloud.Download(z)
-            Generics.UnCompressFile(z, Nothing, True)
+            If Not File.Exists(z) Then Cloud.Download(z)
+            Generics.UnCompressFile(z, Nothing, False)
         Next
         LogDocument(Document_Info.DocumentIdStr, BookType, DefterSteps.DownloadEBookFilesFromCloud, MessageType.Info, 0, Path.GetFileName(FileName) & " yedekleme hesabından indirildi.")
         Return True

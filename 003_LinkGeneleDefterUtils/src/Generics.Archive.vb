@@ -6,8 +6,8 @@ Partial Public Module Generics
     ' Before the archive folders move, keeps a zip of the tax number's folder (all its years) beside
     ' it: <VKN folder>-Yedek-yyyyMMddHHmmss.zip.
     Public Sub GirilenVKNyeAitTumYillariYedekle(ByVal archiveFolder As String)
-        Dim vknFolder = Directory.GetParent(archiveFolder.TrimEnd(Path.DirectorySeparatorChar, "\"c))
-        If vknFolder Is Nothing OrElse Not vknFolder.Exists Then Return
+        Dim vknFolder As New DirectoryInfo(archiveFolder.TrimEnd(Path.DirectorySeparatorChar, "\"c))
+        If Not vknFolder.Exists Then Return
         Using zip As New ZipFile
             zip.AddDirectory(vknFolder.FullName, vknFolder.Name)
             zip.Save(vknFolder.FullName & "-Yedek-" & Now.ToString("yyyyMMddHHmmss") & ".zip")

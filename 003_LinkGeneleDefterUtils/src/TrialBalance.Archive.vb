@@ -32,15 +32,15 @@ Partial Public MustInherit Class TrialBalance
         Return True
     End Function
 
-    ' Fetches what the cloud keeps of the two; fails when it keeps neither.
+    ' Fetches the missing ones of the two from the cloud and opens them, overwriting nothing; fails when neither can be had.
     Public Function DownloadDefterRaporBeratiFromCloud() As Boolean
         Dim errors As New List(Of String)
         Dim files = ReportFiles()
         For Each f In files
             Dim z = Path.ChangeExtension(f, ".zip")
             Try
-                Cloud.Download(z)
-                Generics.UnCompressFile(z, Nothing, True)
+                If Not File.Exists(z) Then Cloud.Download(z)
+                Generics.UnCompressFile(z, Nothing, False)
             Catch ex As Exception
                 errors.Add(ex.Message)
             End Try

@@ -178,10 +178,14 @@ Public Class ArchiveTests
         Dim grid = CType(Ui.Member(history, "grdListe"), Infragistics.Win.UltraWinGrid.UltraGrid)
         Dim gridRow = grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) r.Cells("documentName").Value.ToString = other & ".xml")
         Assert.Equal(1, CInt(gridRow.Cells("sentToCloud").Value))
+        ' what is missing comes back, what is there is not written over
+        Dim beratZip = Path.Combine(_folder, other.Replace("-Y-", "-YB-") & ".zip"), kept = File.GetLastWriteTimeUtc(Path.Combine(_folder, other & ".zip"))
         File.Delete(Path.Combine(_folder, other & ".xml"))
+        File.Delete(beratZip)
         Dim result = Ui.Invoke(history, "DownloadEBookDocumentsFromCloud", gridRow)
         Assert.True(CBool(Ui.Member(result, "Result")), CStr(Ui.Member(result, "Message")))
-        Assert.True(File.Exists(Path.Combine(_folder, other & ".xml")))
+        Assert.True(File.Exists(Path.Combine(_folder, other & ".xml")) AndAlso File.Exists(beratZip))
+        Assert.Equal(kept, File.GetLastWriteTimeUtc(Path.Combine(_folder, other & ".zip")))
         main.Close()
     End Sub
 

@@ -43,6 +43,7 @@ Public Class CoreQueryTests
 
         Dim trans = CType(CType(Ui.Member(f, "grdIslem"), Link.Common.Controls.LinkGrid).DataSource, DataSet).Tables("Trans")
         Assert.Equal(own.Length, trans.Rows.Count)
+        Assert.Equal(own.Length, CInt(Ui.Member(f, "_transCount")))
         Assert.Equal(own.Where(Function(r) r("DebitCreditCode").ToString = "D").Sum(Function(r) CDec(r("amount"))), trans.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("Debit"))))
         Assert.Equal(own.Where(Function(r) r("DebitCreditCode").ToString <> "D").Sum(Function(r) CDec(r("amount"))), trans.Rows.Cast(Of DataRow).Sum(Function(r) CDec(r("Credit"))))
 

@@ -98,6 +98,8 @@ Public Class MainWindowTests
             Assert.Equal(100, Batch("G", "YNS00001", "YNS00001", "ADMIN", "sifre1"))
             Assert.Equal(3, Directory.GetFiles(_s.GibData, StandIns.Vkn & "-" & first.ToString("yyyyMM") & "-*.zip", SearchOption.AllDirectories).Length)
             Assert.All(detail.ExecuteDataTable(Month).Select(), Sub(r) Assert.Equal(CInt(Defter.DefterStatus.Archived), CInt(r("documentStatus"))))
+            ' its start moved the year folder, keeping a backup of the tax number's folder beside it
+            Assert.NotEmpty(Directory.GetFiles(ScreenSetup.Archive, StandIns.Vkn & "-Yedek-*.zip"))
             ScreenSetup.FreshStart()
             Generics.JournalObject.ValidateJournalPeriod()
             Assert.Equal(first.AddMonths(1), Generics.JournalObject.Document_Info.PeriodCoveredStart.ToDate)
