@@ -19,15 +19,20 @@ Public Class frmFavoriteCompanies
 
     Private Sub toolOk_Click(sender As Object, e As EventArgs) Handles toolOk.Click
 
-        ' The checked list replaces the stored favourites, so unchecked companies drop out here.
-        ClearFavorites()
+        Try
+            ' The checked list replaces the stored favourites, so unchecked companies drop out here.
+            ClearFavorites()
 
 
-        For Each item As Infragistics.Win.UltraWinListView.UltraListViewItem In Me.lvFavoriteCompanies.Items
-            If item.CheckState = CheckState.Checked Then
-                AddToFavorites(item.Key.ToString)
-            End If
-        Next
+            For Each item As Infragistics.Win.UltraWinListView.UltraListViewItem In Me.lvFavoriteCompanies.Items
+                If item.CheckState = CheckState.Checked Then
+                    AddToFavorites(item.Key.ToString)
+                End If
+            Next
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
+        End Try
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
@@ -107,6 +112,7 @@ Public Class frmFavoriteCompanies
             MasterDal_Helper.Parameters("SSection") = "FavoriteCompanies"
             MasterDal_Helper.ExecuteNonQuery("DELETE FROM SIN WHERE SSection=@SSection")
         Catch
+            Throw
         End Try
     End Sub
 
@@ -128,6 +134,7 @@ Public Class frmFavoriteCompanies
             End If
 
         Catch
+            Throw
         End Try
     End Sub
 
