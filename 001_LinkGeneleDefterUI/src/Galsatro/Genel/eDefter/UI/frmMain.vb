@@ -136,7 +136,7 @@ Partial Public Class frmMain
           Throw ex
         End Try
 
-        If Dizi.StartsWith("Server", StringComparison.OrdinalIgnoreCase) Then
+        If Dizi IsNot Nothing AndAlso Dizi.StartsWith("Server", StringComparison.OrdinalIgnoreCase) Then
           Return Dizi.Split("=")(1)
         End If
 
@@ -191,10 +191,13 @@ Partial Public Class frmMain
       ' The tables are created before entityInformation is read, so the select below also works on
       ' a new database. The SIN table is created only for YeniNesil.
       CreateTable("DBSCRIPTS/DETAIL_TABLES/documentInformation")
+      If isFormClosingOnStart Then Exit Sub
       CreateTable("DBSCRIPTS/DETAIL_TABLES/entityInformation")
+      If isFormClosingOnStart Then Exit Sub
       If Generics.EBookApplication = Enums.EBookApplicationType.YeniNesil Then
         CreateTable("DBSCRIPTS/DETAIL_TABLES/SIN")
       End If
+      If isFormClosingOnStart Then Exit Sub
 
       entityInfo = tempDal.GetDataTable("SELECT * FROM entityInformation", "entityInformation", DAL.OpenTableOptions.OpenSimple Or DAL.OpenTableOptions.CloseOnFinish)
 
