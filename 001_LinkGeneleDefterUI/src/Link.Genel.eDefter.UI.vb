@@ -23,10 +23,9 @@ Public Class Language
     <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)> _
     Public Shared Property Culture() As System.Globalization.CultureInfo
         Get
-            ' This compares by reference, so a culture given through the setter is replaced by the
-            ' thread's current culture on the next read unless it is that same object.
-            If resourceCulture Is Nothing OrElse (Not resourceCulture Is System.Threading.Thread.CurrentThread.CurrentCulture) Then
-                resourceCulture = System.Threading.Thread.CurrentThread.CurrentCulture
+            ' A culture given through the setter is kept; otherwise the thread's current culture is used.
+            If resourceCulture Is Nothing Then
+                Return System.Threading.Thread.CurrentThread.CurrentCulture
             End If
             Return resourceCulture
         End Get
