@@ -41,6 +41,8 @@ Public Class SignController
     Private _runSilent As Boolean = False
     Private _MissingPIN As Boolean = False
     Private _DocumentInformation_UpdatingDB As Boolean = False
+    Private ReadOnly _queueLock As New Object
+    Private ReadOnly _documentInformationLock As New Object
 
     Private _elektronikDefter As Journal = Nothing
     Private Sub InitializeList()
@@ -48,11 +50,19 @@ Public Class SignController
         lstDefterDocumentsSigned = New List(Of DefterDocument)
     End Sub
 
+    Private Sub CloseServices()
+        If IsNothing(_services) Then Exit Sub
+        For Each _signService As AsyncSignService In _services
+            _signService.CloseConnection()
+        Next
+    End Sub
+
     ''' <summary>
     ''' Rebuilds the service list from scratch on each call, so servers added to settings are picked
     ''' up by the next run.
     ''' </summary>
     Private Sub GetServices()
+        CloseServices()
         _services = New List(Of AsyncSignService)
 
         masterDal_Helper.Parameters("SSection") = "EDefterServices"
@@ -124,11 +134,13 @@ Public Class SignController
                 ' document, or StopSignatureProcess may have cleared the queue.
                 If (lstDefterDocumentsToBeSigned.Count > 0) Then
                     Try
-                        oSignedDoc = lstDefterDocumentsToBeSigned.Item(0)
-                        ' The document leaves the queue before signing starts, so no other service
-                        ' can pick it up. A failed attempt comes back through the callback into
-                        ' lstDeftersUnSigned.
-                        lstDefterDocumentsToBeSigned.Remove(lstDefterDocumentsToBeSigned.Item(0))
+                        SyncLock _queueLock
+                            oSignedDoc = lstDefterDocumentsToBeSigned.Item(0)
+                            ' The document leaves the queue before signing starts, so no other service
+                            ' can pick it up. A failed attempt comes back through the callback into
+                            ' lstDeftersUnSigned.
+                            lstDefterDocumentsToBeSigned.Remove(lstDefterDocumentsToBeSigned.Item(0))
+                        End SyncLock
                     Catch ex As Exception
                         Generics.JournalObject.LogDocument(oSignedDoc.DocumentID.ToString, oSignedDoc.EntriesType, DefterSteps.SignDocuments, MessageType.Information, 0, "FileName: " & oSignedDoc.DefterUnSignedFullPath & vbNewLine & "SignerHost: " & _services(i).EndPointAddress & vbNewLine & "Defter başka servis tarafından işleme alınmış." & vbNewLine & ex.ToString)
                         Continue For
@@ -164,6 +176,8 @@ Public Class SignController
             If Not String.IsNullOrEmpty(sender.FileNameOnService) Then
 
             Else
+                sender.Busy = False
+                SignFilesAsync()
                 Exit Sub
             End If
 
@@ -216,11 +230,16 @@ Public Class SignController
                 Dim counter As Integer = 0
                 ' Waits up to 300 × 1 s = 5 minutes for another update to finish, then proceeds
                 ' whether or not the flag has cleared.
-                Do While _DocumentInformation_UpdatingDB AndAlso counter < 300
+                Do
+                    SyncLock _documentInformationLock
+                        If Not _DocumentInformation_UpdatingDB OrElse counter >= 300 Then
+                            _DocumentInformation_UpdatingDB = True
+                            Exit Do
+                        End If
+                    End SyncLock
                     counter += 1
                     Threading.Thread.Sleep(1000)
                 Loop
-                _DocumentInformation_UpdatingDB = True
 
                 userHelper.ExecuteNonQuery(sSQL)
 
@@ -251,6 +270,7 @@ Public Class SignController
                 _MissingPIN = True
                 sender.Quarantined = False
                 sender.Busy = False
+                oDefterOnQueue.FileName = sender.FileNameOnService
                 sender.FileNameOnService = String.Empty
                 Try
                     ' Any failure while building or writing this log entry is swallowed so the PIN
@@ -274,6 +294,8 @@ Public Class SignController
                     oDefterOnQueue.FileName = sender.FileNameOnService
                 Else
                     ' Without a file name there is nothing to queue for a retry.
+                    sender.Busy = False
+                    SignFilesAsync()
                     Exit Sub
                 End If
 
@@ -464,6 +486,7 @@ Public Class SignController
                         returnValue = "[" & _services(i).EndPointAddress & "] adresi üzerindeki mali mührünüzün sertifika geçerlilik süresi dolmuştur! Lütfen defter oluşturmadan önce KamuSM'den yeni sertifika talebinde bulununuz." & vbNewLine & "(Sertifika geçerlilik tarihi: {0} - {1})"
                         returnValue = String.Format(returnValue, verInfo.EffectiveDate.ToShortDateString, verInfo.ExpirationDate.ToShortDateString)
                         Generics.JournalObject.LogDocument("0", DefterType.None, DefterSteps.SignDocuments, MessageType.Error, 0, "[" & _services(i).EndPointAddress & "] servisinde tanımlı bulunan mali mühür için Sertifika Geçerlilik süresi dolmuştur!" & vbNewLine & "Sertifika Detayı : " & returnValue)
+                        CloseServices()
                         Return returnValue
                     ElseIf verInfo.isValidityExpiresIn30DaysByDate Then
                         returnValue = "[" & _services(i).EndPointAddress & "] adresi üzerindeki mali mührünüzün sertifika geçerlilik süresinin sona ermesine 30 günden az ({2} gün) kalmıştır. Bir sonraki ay e-Defter ve Berat dosyalarınızı bu sertifika ile imzalayamayacaksınız! Gecikme nedeniyle cezai duruma düşmemek için acil olarak KamuSM'den yeni sertifika talebinde bulununuz!" & vbNewLine & "(Sertifika geçerlilik tarihi: {0} - {1})"
@@ -491,6 +514,7 @@ Public Class SignController
         Else
             CertificateValidityControl = "Kayıtlı İmza sunucusu bulunamadığından Sertifika Geçerlilik süresi bilgisi alınamadı!"
         End If
+        CloseServices()
     End Function
 
     ''' <summary>
@@ -525,6 +549,7 @@ Public Class SignController
                 'Tüm servisler susturona alınmış!
                 lstDefterDocumentsToBeSigned.Clear()
                 Generics.JournalObject.LogDocument("0", DefterType.None, DefterSteps.SignDocuments, MessageType.Error, 0, "İmzalama işlemi gerçekleştirilemediğinden işlem sonlandırıldı.")
+                CloseServices()
                 Throw New DefterException(DefterException.ErrorCodes.FileNotFound, "İmzalama işlemi gerçekleştirilemediğinden işlem sonlandırıldı.")
             End If
 
@@ -535,6 +560,7 @@ Public Class SignController
             _MissingPIN = False
             lstDefterDocumentsToBeSigned.Clear()
             Generics.JournalObject.LogDocument("0", DefterType.None, DefterSteps.SignDocuments, MessageType.Error, 0, "PIN bilgisi Web.Config'den alınamadı. Lütfen Tanımlardan PIN girişinizi tamamlayıp imzalama işlemini başlatınız.")
+            CloseServices()
             Throw New DefterException(DefterException.ErrorCodes.FileNotFound, "PIN bilgisi Web.Config'den alınamadı. Lütfen Tanımlardan PIN girişinizi tamamlayıp imzalama işlemini başlatınız.")
         End If
 
