@@ -50,7 +50,15 @@ Partial Public Class frmDefinitions
                 _eDefterService = New eBookService.DefterSoapClient(basicBind, endPoint)
 
                 ' A client that failed to log in is closed and dropped, never cached.
-                If Not WebService_AuthenticateUser(_eDefterService) Then
+                Dim loggedIn As Boolean
+                Try
+                    loggedIn = WebService_AuthenticateUser(_eDefterService)
+                Catch
+                    _eDefterService.Abort()
+                    _eDefterService = Nothing
+                    Throw
+                End Try
+                If Not loggedIn Then
                     _eDefterService.Close()
                     _eDefterService = Nothing
                     Return Nothing
@@ -209,6 +217,7 @@ Partial Public Class frmDefinitions
             If _isFormClosingOnRuntime Then Return
         Catch ex As Exception
             LinkMessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.DialogResult = Windows.Forms.DialogResult.None
             Return
         End Try
         Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -420,6 +429,7 @@ Partial Public Class frmDefinitions
         Dim row() As DataRow = dtSIN.Select("SEntry='root'")
         If row.Length > 0 AndAlso Not String.IsNullOrWhiteSpace(row(0)("SValue").ToString) Then
             txtEBookArchieve.Text = row(0)("SValue").ToString
+            _rootPath(defterTip) = row(0)("SValue").ToString
 
             row = dtSIN.Select("SEntry='kirilim1'")
             If row.Length > 0 AndAlso Not String.IsNullOrWhiteSpace(row(0)("SValue").ToString) Then
