@@ -224,18 +224,17 @@ Partial Public Class frmDefinitions
                 JournalBeratZip = Path.Combine(lEskiDefterCanceledInvalidFolderPath, dr("beratName").ToString)
 
                 SecureCopy(oldEntityFolder, newEntityFolder)
-                ' Each companion file's target is derived from the main target by text
-                ' replacement, e.g. a target ending in "defter.xml" becomes "defter.zip" here and
+                ' Each companion file's target is built from the main target's file name, e.g. a
+                ' target ending in "defter.xml" becomes "defter.zip" here and
                 ' "defter.xml.unsigned" for the unsigned file.
-                SecureCopy(newZipEntityFolder, Replace(newEntityFolder, "xml", "zip"))
+                SecureCopy(newZipEntityFolder, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(newEntityFolder) & ".zip"))
                 SecureCopy(journalBeratFile, JournalBeratZip)
-                SecureCopy(newZipJournalBeratFile, Replace(JournalBeratZip, "xml", "zip"))
+                SecureCopy(newZipJournalBeratFile, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(JournalBeratZip) & ".zip"))
                 SecureCopy(journalBeratZip_GIBSigned, Path.Combine(lEskiDefterCanceledInvalidFolderPath, "GIB-" & Path.GetFileName(JournalBeratZip)))
                 SecureCopy(newZipJournalBeratFile_GIBSigned, Path.Combine(lEskiDefterCanceledInvalidFolderPath, "GIB-" & Path.GetFileNameWithoutExtension(JournalBeratZip) & ".zip"))
-                SecureCopy(newZipJournalFile, Replace(newEntityFolder, "xml", "xml.unsigned"))
+                SecureCopy(newZipJournalFile, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(newEntityFolder) & ".xml.unsigned"))
 
-                ' A failed lookup is swallowed. That month then gets no entry in either dictionary
-                ' and is skipped by both follow-up loops.
+                ' A failed lookup is passed on and stops the copy run.
                 Try
 
                     ' Months are the key, so only the first row of each month looks up the latest
@@ -258,6 +257,7 @@ Partial Public Class frmDefinitions
                     End If
 
                 Catch
+                    Throw
                 End Try
 
                 'Monthly iptal klasörü kontrolleri varsa
@@ -294,9 +294,9 @@ Partial Public Class frmDefinitions
                 ' three zip variants.
                 If o.Status = Utils.Defter.DefterStatus.IptalEdildi Then
 
-                    o.MoveEBookFilesOnCloud(newZipEntityFolder, Replace(newEntityFolder, "xml", "zip"), False)
+                    o.MoveEBookFilesOnCloud(newZipEntityFolder, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(newEntityFolder) & ".zip"), False)
 
-                    o.MoveEBookFilesOnCloud(newZipJournalBeratFile, Replace(JournalBeratZip, "xml", "zip"), False)
+                    o.MoveEBookFilesOnCloud(newZipJournalBeratFile, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(JournalBeratZip) & ".zip"), False)
 
                     o.MoveEBookFilesOnCloud(newZipJournalBeratFile_GIBSigned, Path.Combine(lEskiDefterCanceledInvalidFolderPath, "GIB-" & Path.GetFileNameWithoutExtension(JournalBeratZip) & ".zip"), False)
                 End If
@@ -344,12 +344,12 @@ Partial Public Class frmDefinitions
                 ledgerBeratZip = Path.Combine(lEskiDefterCanceledInvalidFolderPath, dr("beratName").ToString)
 
                 SecureCopy(oldEntityFolder, newEntityFolder)
-                SecureCopy(newZipEntityFolder, Replace(newEntityFolder, "xml", "zip"))
+                SecureCopy(newZipEntityFolder, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(newEntityFolder) & ".zip"))
                 SecureCopy(ledgerBeratFile, ledgerBeratZip)
-                SecureCopy(newZipLedgerBeratFile, Replace(ledgerBeratZip, "xml", "zip"))
+                SecureCopy(newZipLedgerBeratFile, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(ledgerBeratZip) & ".zip"))
                 SecureCopy(ledger_BeratZip_GIBSigned, Path.Combine(lEskiDefterCanceledInvalidFolderPath, "GIB-" & Path.GetFileName(ledgerBeratZip)))
                 SecureCopy(newZipLedgerBeratFile_GIBSigned, Path.Combine(lEskiDefterCanceledInvalidFolderPath, "GIB-" & Path.GetFileNameWithoutExtension(ledgerBeratZip) & ".zip"))
-                SecureCopy(newZipLedgerFile, Replace(newEntityFolder, "xml", "xml.unsigned"))
+                SecureCopy(newZipLedgerFile, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(newEntityFolder) & ".xml.unsigned"))
 
                 Generics.MuhasebeDal_Helper.Parameters("documentPath") = lEskiDefterCanceledInvalidFolderPath
                 Generics.MuhasebeDal_Helper.Parameters("uniqueID") = dr("uniqueID").ToString
@@ -360,9 +360,9 @@ Partial Public Class frmDefinitions
 
                 If o.Status = Utils.Defter.DefterStatus.IptalEdildi Then
 
-                    o.MoveEBookFilesOnCloud(newZipEntityFolder, Replace(newEntityFolder, "xml", "zip"), False)
+                    o.MoveEBookFilesOnCloud(newZipEntityFolder, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(newEntityFolder) & ".zip"), False)
 
-                    o.MoveEBookFilesOnCloud(newZipLedgerBeratFile, Replace(ledgerBeratZip, "xml", "zip"), False)
+                    o.MoveEBookFilesOnCloud(newZipLedgerBeratFile, Path.Combine(lEskiDefterCanceledInvalidFolderPath, Path.GetFileNameWithoutExtension(ledgerBeratZip) & ".zip"), False)
 
                     o.MoveEBookFilesOnCloud(newZipLedgerBeratFile_GIBSigned, Path.Combine(lEskiDefterCanceledInvalidFolderPath, "GIB-" & Path.GetFileNameWithoutExtension(ledgerBeratZip) & ".zip"), False)
 
@@ -397,9 +397,8 @@ Partial Public Class frmDefinitions
                         Directory.CreateDirectory(dicNewFolderPaths(key))
                     End If
 
-                    ' Files from all subfolders are copied flat into one folder by file name.
-                    ' Equal names from different subfolders collide and raise the overwrite
-                    ' prompt.
+                    ' Files from all subfolders are copied with their relative subfolder path kept
+                    ' under the new cancelled-files folder.
                     files = Directory.GetFiles(dicCanceledFolders(key), "*.*", System.IO.SearchOption.AllDirectories)
 
                     If Not IsNothing(files) AndAlso files.Length <> 0 Then
@@ -414,7 +413,13 @@ Partial Public Class frmDefinitions
 
                                 End If
 
-                                SecureCopy(canceledFile, Path.Combine(dicNewFolderPaths(key), "iptal edilen-silinenler", Path.GetFileName(canceledFile)))
+                                Dim canceledTarget As String = Path.Combine(dicNewFolderPaths(key), "iptal edilen-silinenler", canceledFile.Substring(dicCanceledFolders(key).Length).TrimStart(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar))
+
+                                If Not Directory.Exists(Path.GetDirectoryName(canceledTarget)) Then
+                                    Directory.CreateDirectory(Path.GetDirectoryName(canceledTarget))
+                                End If
+
+                                SecureCopy(canceledFile, canceledTarget)
 
                             End If
 
