@@ -47,11 +47,11 @@ Partial Public Class frmDefinitions
             newDefter.LicenceManager = JournalObject.LicenceManager
             newDefter.SmartCardPinProc = JournalObject.SmartCardPinProc
 
-            ' A failed entity load is ignored, and the move continues with whatever the object
-            ' holds.
+            ' A failed entity load ends the move, and the error is logged below.
             Try
                 newDefter.Entity_Information.Load(drEntityInfoRow)
             Catch
+                Throw
             End Try
 
             ' The period columns must hold text that CLng can parse.
@@ -89,10 +89,10 @@ Partial Public Class frmDefinitions
 
             Dim destFullName As String = System.IO.Path.Combine(strNewPathFullName, System.IO.Path.GetFileName(berat.BeratName))
             SecureCopy(soureFullName, destFullName)
-            SecureCopy(soureZipFullName, Replace(destFullName, "xml", "zip"))
+            SecureCopy(soureZipFullName, System.IO.Path.ChangeExtension(destFullName, ".zip"))
 
             'Cloud'daki dosya yollarını değiştirmek için eklendi...
-            newDefter.MoveDefterRaporBeratiOnCloud(soureZipFullName, Replace(destFullName, "xml", "zip"), True)
+            newDefter.MoveDefterRaporBeratiOnCloud(soureZipFullName, System.IO.Path.ChangeExtension(destFullName, ".zip"), True)
 
         Catch ex As Exception
             Try
