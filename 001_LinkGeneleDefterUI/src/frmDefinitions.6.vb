@@ -22,7 +22,14 @@ Partial Public Class frmDefinitions
 
             ' Nothing is assigned unless the test passes. Here the test runs on the calling
             ' thread, with no wait dialog.
+            msgErrorTestCloud = String.Empty
             If Not TestCloud(message) Then
+                If Not String.IsNullOrEmpty(msgErrorTestCloud) Then
+                    DiscardCloudSettings()
+                    Cloud.InitializeCloud(message)
+                    LinkMessageBox.Show(Me, msgErrorTestCloud, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    msgErrorTestCloud = String.Empty
+                End If
                 Exit Sub
             End If
 
@@ -355,7 +362,9 @@ Partial Public Class frmDefinitions
         If _waitingForm Is Nothing Then
             _waitingForm = New frmWaitingWithButton(waitingMsg)
         End If
-        _waitingForm.ShowDialog()
+        Dim waitingForm As frmWaitingWithButton = _waitingForm
+        waitingForm.ShowDialog()
+        waitingForm.Dispose()
     End Sub
 
     Private Sub CloseWaitingForm()
