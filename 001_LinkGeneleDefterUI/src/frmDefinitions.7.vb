@@ -28,6 +28,8 @@ Partial Public Class frmDefinitions
                 ' aborted rather than finished.
                 e.Cancel = True
                 Thread.ResetAbort()    ' You must call this to prevent ThreadAbortException from automatically being thrown again
+            Finally
+                workerThread = Nothing
             End Try
         End Sub
 
