@@ -417,8 +417,9 @@ Public Class frmDefterHistory
             Exit Sub
         End If
 
-        ' The button is hidden and the flag cleared before any row is chosen. They only come back
-        ' when a later load runs InitializeRow over an archived row that has not been sent.
+        ' The button is hidden and the flag cleared before any row is chosen. They come back when
+        ' no row is chosen below, or when a later load runs InitializeRow over an archived row
+        ' that has not been sent.
         toolLateSendToCloud.Visible = False
 
         _needsSendToCloud = False
@@ -476,6 +477,8 @@ Public Class frmDefterHistory
         End Try
 
         If _defterDurumRows.Count = 0 Then
+            toolLateSendToCloud.Visible = True
+            _needsSendToCloud = True
             Exit Sub
         End If
 
@@ -1526,7 +1529,9 @@ FinalizeContextMenu:
             Next
         End If
 After40InserEnded:
-        _waitingForm.ShowDialog()
+        Dim shownForm As frmWaiting = _waitingForm
+        shownForm.ShowDialog()
+        shownForm.Dispose()
     End Sub
 
     ''' <summary>
@@ -1658,11 +1663,10 @@ After40InserEnded:
 
         For i As Integer = 0 To grdListe.Rows.Count - 1
 
-            ' Grid row i and table row i are taken as the same record here.
-            grdListe.Rows(i).ToolTipText = tempDataTable.Rows(i)("entriesComment").ToString
-
-            ' Group-by rows have no Cells and only get the row tooltip.
+            ' The row tooltip is read from the grid row's own comment cell.
+            ' Group-by rows have no Cells and get no tooltips.
             If Not grdListe.Rows(i).Cells Is Nothing Then
+                grdListe.Rows(i).ToolTipText = grdListe.Rows(i).Cells("entriesComment").Value.ToString
                 grdListe.Rows(i).Cells("Defter").ToolTipText = "Elektronik defteri açmak için tıklayın"
                 grdListe.Rows(i).Cells("documentName").ToolTipText = "Dosyayı XSLT ile görüntülemek için tıklayın"
                 grdListe.Rows(i).Cells("beratName").ToolTipText = "Berat dosyasını XSLT ile görüntülemek için tıklayın"
