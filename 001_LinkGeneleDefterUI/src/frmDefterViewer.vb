@@ -64,24 +64,25 @@ Public Class frmDefterViewer
             ' Each click makes a new PDF and replaces the stored name.
             _PDFFileName = Utils.Generics.GetPDF_FromHTML(_HTMLFileName)
 
-            Dim saveFileDialog As New SaveFileDialog()
-            saveFileDialog.Filter = "PDF Dosyaları | *.pdf"
-            saveFileDialog.FileName = Path.GetFileNameWithoutExtension(_PDFFileName)
+            Using saveFileDialog As New SaveFileDialog()
+                saveFileDialog.Filter = "PDF Dosyaları | *.pdf"
+                saveFileDialog.FileName = Path.GetFileNameWithoutExtension(_PDFFileName)
 
-            If saveFileDialog.ShowDialog() = DialogResult.OK Then
-                Dim sFile As String = saveFileDialog.FileName
+                If saveFileDialog.ShowDialog() = DialogResult.OK Then
+                    Dim sFile As String = saveFileDialog.FileName
 
-                ' File.Move throws when the target exists, so an overwrite confirmed in the dialog
-                ' needs this delete first.
-                If File.Exists(sFile) Then
-                    File.Delete(sFile)
+                    ' File.Move throws when the target exists, so an overwrite confirmed in the dialog
+                    ' needs this delete first.
+                    If File.Exists(sFile) Then
+                        File.Delete(sFile)
+                    End If
+
+                    ' Moving, not copying, leaves no temporary PDF after a save. A cancelled dialog
+                    ' leaves it in place.
+                    File.Move(_PDFFileName, sFile)
+
                 End If
-
-                ' Moving, not copying, leaves no temporary PDF after a save. A cancelled dialog
-                ' leaves it in place.
-                File.Move(_PDFFileName, sFile)
-
-            End If
+            End Using
         Catch ex As Exception
             MessageBox.Show(Me, ex.ToString, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
