@@ -227,8 +227,6 @@ Partial Public Class frmDefterWorkFlow
             If IsBookEmpty(Generics.JournalObject.FileName) Then
                 If ShowMessage(String.Format(msg, Generics.JournalObject.Document_Info.PeriodCoveredStart.ToDate.ToString("MMMM yyyy"), Generics.JournalObject.FileName, "yevmiye"), Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
                     Return False
-                Else
-                    Return True
                 End If
             End If
         Next
