@@ -310,6 +310,7 @@ Partial Public Class frmDefterWorkFlow
         Dim dr As DataRow = GetEntityInfo()
         If dr Is Nothing Then
             Me.Close()
+            Exit Sub
         End If
 
         JournalObject.Entity_Information.Load(dr)
