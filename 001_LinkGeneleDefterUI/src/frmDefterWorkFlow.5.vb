@@ -115,8 +115,8 @@ Partial Public Class frmDefterWorkFlow
                 ' if exception resume since successfully get document list before
                 If isExceptionResumed Then
                     Try
-                        ' The re-read count is compared with the count taken before the first
-                        ' attempt, not with the previous attempt. If this re-read itself fails,
+                        ' The re-read count is compared with the count taken before the previous
+                        ' attempt, not with the first attempt. If this re-read itself fails,
                         ' the handler below rethrows the service error rather than the read error.
                         lastDocumentList = GetDefterDocuments(eDefterStep)
                         If Not IsNothing(lastDocumentList) AndAlso lastDocumentList.Count > 0 Then
@@ -172,6 +172,7 @@ Partial Public Class frmDefterWorkFlow
                                 Case Defter.DefterSteps.Signing
                                     '
                             End Select
+                            documentsList = lastDocumentList
                         Else
                             '  exception while get defter documents resume
                             Try
@@ -218,7 +219,7 @@ Partial Public Class frmDefterWorkFlow
                             Case Else
                                 Throw ex
                         End Select
-                    Catch
+                    Catch logEx As Exception When logEx IsNot ex
                         '
                     End Try
 
@@ -243,7 +244,7 @@ Partial Public Class frmDefterWorkFlow
 
         Try
             CreateBeratLocal()
-            JournalObject.LogDocument("0", Defter.DefterType.Journal, DefterSteps.CreateBerat, MessageType.Success, 0, "Tüm defter beratları başarıyla oluşturuldu.")
+            If Not _workFlowPaused Then JournalObject.LogDocument("0", Defter.DefterType.Journal, DefterSteps.CreateBerat, MessageType.Success, 0, "Tüm defter beratları başarıyla oluşturuldu.")
         Catch ex As Exception
             JournalObject.LogDocument("0", Defter.DefterType.Journal, DefterSteps.CreateBerat, MessageType.Error, 0, "Berat Oluşturma Hatası!" & vbNewLine & ex.ToString)
             Throw ex
