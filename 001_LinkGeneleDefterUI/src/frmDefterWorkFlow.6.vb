@@ -181,7 +181,7 @@ Partial Public Class frmDefterWorkFlow
             JournalObject.Document_Info.UniqueID = CInt(dtDocumentYevmiye("uniqueID").ToString.Substring(7))
             JournalObject.Document_Info.DocumentId = CInt(dtDocumentYevmiye("documentId"))
             JournalObject.Document_Info.CreatedVia = CType(dtDocumentYevmiye("createdVia"), DefterCreatedVia)
-            JournalObject.Document_Info.ETTN = CType(If(dtDocumentYevmiye("UUID"), ettn), Guid)
+            JournalObject.Document_Info.ETTN = CType(If(dtDocumentYevmiye("UUID") Is DBNull.Value, ettn, dtDocumentYevmiye("UUID")), Guid)
 
             ' A book made from the journal screen stops the whole loop. Books already handled
             ' earlier in the loop have already been sent.
@@ -205,7 +205,7 @@ Partial Public Class frmDefterWorkFlow
             LedgerObject.Document_Info.UniqueID = CInt(dtDocumentKebir("uniqueID").ToString.Substring(7))
             LedgerObject.Document_Info.DocumentId = CInt(dtDocumentKebir("documentId"))
             LedgerObject.Document_Info.CreatedVia = CType(dtDocumentKebir("createdVia"), DefterCreatedVia)
-            LedgerObject.Document_Info.ETTN = CType(If(dtDocumentKebir("UUID"), ettn), Guid)
+            LedgerObject.Document_Info.ETTN = CType(If(dtDocumentKebir("UUID") Is DBNull.Value, ettn, dtDocumentKebir("UUID")), Guid)
 
             If LedgerObject.Document_Info.CreatedVia = DefterCreatedVia.DefterEkrani Then
                 Throw New Exception("""" & LedgerObject.Document_Info.UniqueIDXbrlStr & """ numaralı defter, daha önce Kebir Defteri ekranından oluşturulduğundan bu işleme """ & Me.Text & """ üzerinden devam edilemez. ""Kebir Defteri"" ekranını kullanmalısınız.")
