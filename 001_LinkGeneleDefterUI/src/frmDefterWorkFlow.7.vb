@@ -147,7 +147,7 @@ Partial Public Class frmDefterWorkFlow
             Dim signedBeratPath As String = Path.Combine(documentInfoRow("documentPath").ToString, "GIB-" & documentInfoRow("beratName").ToString)
             unzipFileNeeded = False
             If Not File.Exists(docProperty) Then
-                JournalObject.LogDocument(JournalObject.Document_Info.UniqueID.ToString, Defter.DefterType.YevmiyeDefteri, Defter.DefterSteps.ArsivleDefter, Defter.MessageType.Exception, 0, docProperty & " e-defteri bulunamadı arşivleme işlemi yapılamıyor!")
+                JournalObject.LogDocument(CInt(documentInfoRow("uniqueID").ToString.Substring(7)).ToString, If(documentInfoRow("entriesType").ToString = Defter.DefterType.YevmiyeDefteri.ToString, Defter.DefterType.YevmiyeDefteri, Defter.DefterType.KebirDefteri), Defter.DefterSteps.ArsivleDefter, Defter.MessageType.Exception, 0, docProperty & " e-defteri bulunamadı arşivleme işlemi yapılamıyor!")
                 ' A missing book is logged and skipped so the remaining books still get archived.
                 ' The exception is raised only after the loop, at the hasXsltErrors check.
                 hasXsltErrors = True
@@ -160,7 +160,7 @@ Partial Public Class frmDefterWorkFlow
                 ' the folder is left as it was.
                 UnCompressFile(Path.Combine(documentInfoRow("documentPath").ToString, Path.GetFileNameWithoutExtension(signedBeratPath) & ".zip"), Nothing, True)
                 If Not File.Exists(signedBeratPath) Then
-                    JournalObject.LogDocument(JournalObject.Document_Info.UniqueID.ToString, Defter.DefterType.YevmiyeDefteri, Defter.DefterSteps.ArsivleDefter, Defter.MessageType.Exception, 0, docProperty & " e-defterine ait GİB onaylı berat bulunamadı, arşivleme işlemi yapılamıyor! GİB onaylı berat dosyası, e-Defter dosyası ile aynı dizin içerisinde bulunmalıdır!")
+                    JournalObject.LogDocument(CInt(documentInfoRow("uniqueID").ToString.Substring(7)).ToString, If(documentInfoRow("entriesType").ToString = Defter.DefterType.YevmiyeDefteri.ToString, Defter.DefterType.YevmiyeDefteri, Defter.DefterType.KebirDefteri), Defter.DefterSteps.ArsivleDefter, Defter.MessageType.Exception, 0, docProperty & " e-defterine ait GİB onaylı berat bulunamadı, arşivleme işlemi yapılamıyor! GİB onaylı berat dosyası, e-Defter dosyası ile aynı dizin içerisinde bulunmalıdır!")
                     hasXsltErrors = True
                     Continue For
                 Else
