@@ -14,6 +14,7 @@ Partial Public Class frmDefterWorkFlow
     ''' </summary>
     Private Function GetEntityInfo() As DataRow
         Dim dt As DataTable = Nothing
+        Dim errMsg As String = String.Empty
 
         Dim DAL As New DAL(ConnectionTypes.Core, False, False, False)
         Try
@@ -24,12 +25,14 @@ Partial Public Class frmDefterWorkFlow
         Catch ex As SqlClient.SqlException
             ' SQL errors are logged with the server's error number. Other errors are logged with
             ' 0.
+            errMsg = ex.Message
             JournalObject.LogDocument(0, DefterType.Yevmiye, DefterSteps.None, MessageType.Error, ex.Number, ex.ToString)
         Catch ex As Exception
+            errMsg = ex.Message
             JournalObject.LogDocument(0, DefterType.Yevmiye, DefterSteps.None, MessageType.Error, 0, ex.ToString)
         End Try
 
-        If Not RunSilent Then LinkMessageBox.Show(Me, "İşletme bilgileri okunamadı! Hata: " & Link.Common.Utils.Generics.ExcelReportFolderPath.ToString)
+        If Not RunSilent Then LinkMessageBox.Show(Me, "İşletme bilgileri okunamadı! Hata: " & errMsg)
         Return Nothing
     End Function
 
@@ -299,9 +302,14 @@ Partial Public Class frmDefterWorkFlow
                         ArchieveDocument(0, 0)
                         _lastActivityStep = DefterSteps.None
 
-                    Case Else
+                    Case DefterSteps.None
                         Generics.EDefterSilentProcessRunning = False
                         JournalObject.LogDocument(0, DefterType.Yevmiye, DefterSteps.UploadBerat, MessageType.Error, 0, "Defter arşivleme işlemi Command Line Interface (CLI) üzerinden başarılı olarak sonlandırıldı.")
+                        Environment.Exit(100)
+
+                    Case Else
+                        Generics.EDefterSilentProcessRunning = False
+                        JournalObject.LogDocument(0, DefterType.Yevmiye, DefterSteps.UploadBerat, MessageType.Error, 0, "Command Line Interface (CLI) üzerine hatalı komut gönderildi.")
                         Environment.Exit(100)
                 End Select
             End If
@@ -475,19 +483,28 @@ Partial Public Class frmDefterWorkFlow
 
     Private Sub tmpArchieveDocument()
         ' The flow buttons and the pause toggle are disabled until archiving returns.
-        grpDefterWorkFlow.Enabled = False
-        toolPauseResume.Enabled = False
+        Me.Invoke(New MethodInvoker(Sub()
+                                        grpDefterWorkFlow.Enabled = False
+                                        toolPauseResume.Enabled = False
 
-        lblFlowStatus.Visible = True
-        spFlowStatus.Visible = True
+                                        lblFlowStatus.Visible = True
+                                        spFlowStatus.Visible = True
+                                    End Sub))
 
-        ArchieveDocument(tmpYear, tmpMonth)
+        Try
+            ArchieveDocument(tmpYear, tmpMonth)
+        Catch ex As Exception
+            Generics.Logger.Debug("Arşivleme işlemi tamamlanamadı! Hata: " & ex.Message)
+            Me.Invoke(New MethodInvoker(Sub() LinkMessageBox.Show(Me, "Arşivleme işlemi tamamlanamadı! Hata: " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)))
+        Finally
+            Me.Invoke(New MethodInvoker(Sub()
+                                            lblFlowStatus.Visible = False
+                                            spFlowStatus.Visible = False
 
-        lblFlowStatus.Visible = False
-        spFlowStatus.Visible = False
-
-        toolPauseResume.Enabled = True
-        grpDefterWorkFlow.Enabled = True
+                                            toolPauseResume.Enabled = True
+                                            grpDefterWorkFlow.Enabled = True
+                                        End Sub))
+        End Try
     End Sub
     Private Sub chkUseTimeStampDefter_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkUseTimeStampDefter.CheckedChanged
         ' Ignored while the form loads, so setting the checkbox's initial state does not overwrite
