@@ -49,7 +49,6 @@ Partial Public Class frmEntityInformation
         Try
             If chkSube.Enabled Then
                 If EntityUsesBatchID() <> chkSube.Checked Then
-                    EntityUsesBatchID = chkSube.Checked
                     entityDiffersFromUniqueId = True
                 End If
             End If
@@ -92,7 +91,7 @@ Partial Public Class frmEntityInformation
 
             Dim batchID As String = String.Empty
 
-            If EntityUsesBatchID() Then
+            If EntityUsesBatchID() Xor entityDiffersFromUniqueId Then
                 batchID = txtSubeKodu.Text
             End If
 
@@ -232,10 +231,12 @@ Partial Public Class frmEntityInformation
                                 Dal_Helper.ExecuteNonQuery(entry)
                             Next
                         Catch
+                            Throw
                         End Try
                     End If
                 End If
             End If
+            If entityDiffersFromUniqueId Then EntityUsesBatchID = chkSube.Checked
             If entityDiffersFromUniqueId AndAlso ExtensionObject.UserProfile = MembershipProfile.ProfileLevels.Muhasebeci Then
                 If Not EntityUsesBatchID() Then
                     ' Update documentInformation to batchID = ""
@@ -352,9 +353,11 @@ Partial Public Class frmEntityInformation
             End If
         ElseIf input.GetType Is GetType(UltraComboEditor) Then
             Dim ucboInput As UltraComboEditor = input
-            If ucboInput.Value Is Nothing Then
+            If ucboInput.Value Is Nothing AndAlso Not nullable Then
                 isValid = False
                 errorControl = ucboInput
+            ElseIf ucboInput.Value Is Nothing Then
+                entityData(fieldName) = String.Empty
             Else
                 If fieldName.Contains("entityIdentifier") Then
                     If ucboInput.Value.ToString.Trim.Length <= 9 Then

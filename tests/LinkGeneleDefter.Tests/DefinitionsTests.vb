@@ -97,9 +97,11 @@ Public Class DefinitionsTests
                 "txtEntityWebSite=www.deneme.com.tr", "txtAccountantName=Ali Veli", "txtAccountantBuildingNumber=2", "txtAccountantStreet=Atatürk Blv.",
                 "txtAccountantCity=Ankara", "txtAccountantCountry=Türkiye", "txtAccountantZipOrPostalCode=06200", "txtAccountantEngagementTypeDescription=-")
         CType(Ui.Member(f, "cboBusinessDescription"), Infragistics.Win.UltraWinEditors.UltraComboEditor).Value = "Ticaret"
-        For Each c In {"cboAccountantTitle=SMMM", "cboPhoneNumberDescription=main", "cboAccountantContactPhoneNumberDescription=bookkeeper"}
+        For Each c In {"cboAccountantTitle=SMMM", "cboPhoneNumberDescription=main"}
             CType(Ui.Member(f, c.Split("="c)(0)), Infragistics.Win.UltraWinEditors.UltraComboEditor).Value = c.Split("="c)(1)
         Next
+        ' The accountant's phone type, which the form takes as optional, left empty.
+        CType(Ui.Member(f, "cboAccountantContactPhoneNumberDescription"), Infragistics.Win.UltraWinEditors.UltraComboEditor).Value = Nothing
         Return f
     End Function
 
