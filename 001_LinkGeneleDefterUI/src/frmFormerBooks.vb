@@ -31,10 +31,11 @@ Public Class frmFormerBooks
         ''' When the stored ID is 15 characters long, two characters at offset 7 are dropped, and
         ''' the offset is 7 for either entriesType. Example: "YEV202403000123" becomes
         ''' "YEV2024000123". Other lengths pass through unchanged. Reading before a value is set
-        ''' raises, since Length is taken on the field.
+        ''' returns Nothing.
         ''' </summary>
         Public Property uniqueIdFromFile As String
             Get
+                If Me._uniqueIdFromFile Is Nothing Then Return Nothing
                 Dim uniqueIdFromFileLocal As String = Me._uniqueIdFromFile
                 Dim uniqueIdFromFileLocalLength As Integer = Me._uniqueIdFromFile.Length
                 Dim journalIDplace = 0
@@ -113,8 +114,8 @@ Public Class frmFormerBooks
 #End Region
 
     ''' <summary>
-    ''' The worker thread adds rows to DataTables bound to the grids; this turns off the WinForms
-    ''' check for such cross-thread calls.
+    ''' The worker thread hands rows for the grid tables to the UI thread through AddGridRow; this
+    ''' turns off the WinForms check for cross-thread calls.
     ''' </summary>
     Public Sub New()
 
@@ -377,8 +378,8 @@ Public Class frmFormerBooks
             Dim monthFolderFileInfo As New List(Of FileInfo)
             Dim monthFolderFileInfoZipped As New List(Of FileInfo)
 
-            ' Both an XML and a ZIP must be present; a folder with only one kind throws.
-            If monthFolderFiles.Length = 0 OrElse monthFolderFilesZipped.Length = 0 Then
+            ' At least one XML or ZIP must be present; a folder with neither kind throws.
+            If monthFolderFiles.Length = 0 AndAlso monthFolderFilesZipped.Length = 0 Then
                 Throw New Exception("Mali döneme ait ay bazındaki arşiv klasörü içindeki arşivlenmiş (XML veya ZIP) e-Defter dosyalarına erişilemiyor veya dosya bulunamıyor!" & Environment.NewLine & Environment.NewLine & "Klasör: " & Environment.NewLine & monthFolder)
             End If
 
@@ -563,22 +564,14 @@ Public Class frmFormerBooks
                         ' The book is listed as usable even if receipt loading appended text to
                         ' its ErrMsg.
                         colEBookContents.Add(bookContent)
-                        Dim rowEbookContent = _dtSuccession.NewRow
-                        rowEbookContent.Item("Value") = bookContent.FullFilePath
-                        _dtSuccession.Rows.Add(rowEbookContent)
+                        AddGridRow(_dtSuccession, bookContent.FullFilePath, Nothing)
                     Else
                         bookContent.ErrMsg = "Yeni defterin SON yevmiye sıra numarası, bir önceki ayın İLK yevmiye sıra numarasından 1 fazla, yani ardışık olmalıdır." & vbNewLine & vbNewLine & "EskiNo=" & lastJournalLineNumberLocal.ToString & vbNewLine & "YeniNo=" & bookContent.firstJournalLineNumber.ToString
 
-                        Dim rowError = _dtError.NewRow
-                        rowError.Item("Value") = bookContent.FullFilePath
-                        rowError.Item("Mesaj") = bookContent.ErrMsg
-                        _dtError.Rows.Add(rowError)
+                        AddGridRow(_dtError, bookContent.FullFilePath, bookContent.ErrMsg)
                     End If
                 Else
-                    Dim rowError = _dtError.NewRow
-                    rowError.Item("Value") = bookContent.FullFilePath
-                    rowError.Item("Mesaj") = bookContent.ErrMsg
-                    _dtError.Rows.Add(rowError)
+                    AddGridRow(_dtError, bookContent.FullFilePath, bookContent.ErrMsg)
                 End If
 
                 '**************************************************************************************************************************************************************************
@@ -589,7 +582,11 @@ Public Class frmFormerBooks
                 ' The ledger entry is not read from its own file. It copies the journal's ID (with
                 ' "YEV" changed to "KEB"), period, line numbers and header fields. It is built for
                 ' every journal file, including one that went to the error list.
-                eBookContentKeb.uniqueIdFromFile = bookContent.uniqueIdFromFile.Replace("YEV", "KEB")
+                If bookContent.uniqueIdFromFile Is Nothing Then
+                    eBookContentKeb.ErrMsg = bookContent.ErrMsg
+                Else
+                    eBookContentKeb.uniqueIdFromFile = bookContent.uniqueIdFromFile.Replace("YEV", "KEB")
+                End If
 
                 eBookContentKeb.periodCoveredStart = bookContent.periodCoveredStart
                 eBookContentKeb.periodCoveredEnd = bookContent.periodCoveredEnd
@@ -659,14 +656,9 @@ Public Class frmFormerBooks
                     End Try
 
                     colEBookContents.Add(eBookContentKeb)
-                    Dim rowEbookContentKeb = _dtSuccession.NewRow
-                    rowEbookContentKeb.Item("Value") = eBookContentKeb.FullFilePath
-                    _dtSuccession.Rows.Add(rowEbookContentKeb)
+                    AddGridRow(_dtSuccession, eBookContentKeb.FullFilePath, Nothing)
                 Else
-                    Dim rowError = _dtError.NewRow
-                    rowError.Item("Value") = eBookContentKeb.FullFilePath
-                    rowError.Item("Mesaj") = eBookContentKeb.ErrMsg
-                    _dtError.Rows.Add(rowError)
+                    AddGridRow(_dtError, eBookContentKeb.FullFilePath, eBookContentKeb.ErrMsg)
                 End If
             Next
 
@@ -676,10 +668,7 @@ Public Class frmFormerBooks
                 ' row and the scan goes on; that row keeps the form open in RunWorkerCompleted.
                 BalanceTableFilling = Link.Genel.eDefter.Utils.Generics.JournalObject.FillBalanceTableFromJournalPeriod(_fiscalYear, _monthToBeRaised)
                 If Not BalanceTableFilling Then
-                    Dim rowError = _dtError.NewRow
-                    rowError.Item("Value") = "[ " & _fiscalYear.ToString & " / " & MonthToBeRaised & " ] Mizan Kayıtları"
-                    rowError.Item("Mesaj") = "[ " & _fiscalYear.ToString & " / " & MonthToBeRaised & " ] Yevmiye Dönemi'ne ait Mizan Aktarım işlemi tamamlanamadı! Lütfen günlük kayıtlarını inceleyin."
-                    _dtError.Rows.Add(rowError)
+                    AddGridRow(_dtError, "[ " & _fiscalYear.ToString & " / " & MonthToBeRaised & " ] Mizan Kayıtları", "[ " & _fiscalYear.ToString & " / " & MonthToBeRaised & " ] Yevmiye Dönemi'ne ait Mizan Aktarım işlemi tamamlanamadı! Lütfen günlük kayıtlarını inceleyin.")
                 End If
             End If
 
@@ -723,6 +712,21 @@ Public Class frmFormerBooks
             .Override.WrapHeaderText = DefaultableBoolean.True
         End With
 
+    End Sub
+
+    ''' <summary>
+    ''' Adds a row to a grid table on the UI thread. The "Mesaj" column is set only when message is
+    ''' not Nothing.
+    ''' </summary>
+    Private Sub AddGridRow(ByVal table As DataTable, ByVal value As String, ByVal message As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of DataTable, String, String)(AddressOf AddGridRow), table, value, message)
+            Return
+        End If
+        Dim row = table.NewRow
+        row.Item("Value") = value
+        If message IsNot Nothing Then row.Item("Mesaj") = message
+        table.Rows.Add(row)
     End Sub
 
     ''' <summary>

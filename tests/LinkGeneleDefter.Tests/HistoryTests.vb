@@ -117,14 +117,17 @@ Public Class HistoryTests
             Exec("INSERT INTO entityInformation (entityIdentifier,batchID,fiscalYearStart,fiscalYearEnd,lastJournalLineNumber,lastJournalLineNumberCounter) VALUES ('" & StandIns.Vkn & "',''," & Oa(#2024-01-01#) & "," & Oa(#2024-12-31#) & ",0,0)")
             ChooseCompany("YNS00002")
             ' The first company's books of January and February in the folders the archive makes for them,
-            ' each kept as xml and zip, with their berats: January's with GİB's too, February's not sent.
+            ' January's kept as xml and zip, February's as xml alone, with their berats: January's with GİB's
+            ' too, February's not sent.
             Dim book = Function(m As Integer, firstLine As Integer)
                            info.PeriodCoveredEnd = New Defter.glDate(New Date(2024, m, Date.DaysInMonth(2024, m)))
                            Dim file = Books.MakeSigned(Path.Combine(CStr(Ui.Invoke(Generics.JournalObject, "ArchiveFolder")), $"{StandIns.Vkn}-2024{m:00}-Y-{m:000000}.xml"), 2024, m, firstLine)
-                           Using zip As New Ionic.Zip.ZipFile()
-                               zip.AddFile(file, "")
-                               zip.Save(Path.ChangeExtension(file, ".zip"))
-                           End Using
+                           If m = 1 Then
+                               Using zip As New Ionic.Zip.ZipFile()
+                                   zip.AddFile(file, "")
+                                   zip.Save(Path.ChangeExtension(file, ".zip"))
+                               End Using
+                           End If
                            Return file
                        End Function
             For Each m In {1, 2}
