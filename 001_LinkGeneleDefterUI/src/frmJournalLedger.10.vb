@@ -15,16 +15,18 @@ Partial Public Class frmJournalLedger
     ''' </summary>
     Private Sub SetWindowCaption()
         If _activeEntriesType = Utils.Defter.DefterType.Journal Then
-            Me.Text = WINDOW_TEXT & " - [" & JournalObject.Document_Info.UniqueIDXbrlStr & "]"
+            Me.Text = WINDOW_TEXT
             If Not IsNothing(JournalObject.Document_Info) Then
+                Me.Text = Me.Text & " - [" & JournalObject.Document_Info.UniqueIDXbrlStr & "]"
                 SetOptionsAvability(JournalObject.Document_Info.CreatedVia, JournalObject.Status)
             End If
             If JournalObject.Status <> Utils.Defter.DefterStatus.Empty Then
                 Me.Text = Me.Text & " - [" & JournalObject.StatusText & "]"
             End If
         Else
-            Me.Text = WINDOW_TEXT & " - [" & LedgerObject.Document_Info.UniqueIDXbrlStr & "]"
+            Me.Text = WINDOW_TEXT
             If Not IsNothing(LedgerObject.Document_Info) Then
+                Me.Text = Me.Text & " - [" & LedgerObject.Document_Info.UniqueIDXbrlStr & "]"
                 ' If the ledger is still Empty while the journal is not, the menu items are left
                 ' as they are. This keeps the steps the journal allows instead of falling back to
                 ' the Empty set.
