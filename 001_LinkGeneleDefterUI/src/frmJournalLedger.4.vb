@@ -177,7 +177,7 @@ Partial Public Class frmJournalLedger
 
                 ' vergiDetayDolu becomes True only when at least one row has Amount > 0. Rows
                 ' that are all zero or negative count as empty.
-                Dim vergiDetayAmountlari = vergiDetayi.Select("Amount>0")
+                Dim vergiDetayAmountlari = If(IsNothing(vergiDetayi), New DataRow() {}, vergiDetayi.Select("Amount>0"))
                 If vergiDetayAmountlari.Length > 0 Then
                     vergiDetayDolu = True
                 End If
