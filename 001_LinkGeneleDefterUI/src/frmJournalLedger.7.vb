@@ -109,6 +109,8 @@ Partial Public Class frmJournalLedger
                 LoadJournal(CInt(txtLineNumberCounterStart.Value), CInt(txtLineNumberCounterEnd.Value))
             End If
 
+            If _journalNeedsReload Then Exit Sub
+
         End If
 
         grdListeJournal.DataSource = Generics.JournalObject.DataSource
@@ -161,6 +163,16 @@ Partial Public Class frmJournalLedger
             LoadLedger()
 
         Else
+            If Not IsNumeric(txtLineNumberCounterStart.Value) Then
+                txtLineNumberCounterStart.Focus()
+                LinkMessageBox.Show(Me, "Başlangıç madde numarası giriniz!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
+            End If
+            If Not IsNumeric(txtLineNumberCounterEnd.Value) Then
+                txtLineNumberCounterEnd.Focus()
+                LinkMessageBox.Show(Me, "Bitiş madde numarası giriniz!", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
+            End If
             'check if the entered linenumbercounters cover whole period or it is a range only
             'if the range covers whole period it is tamisli defter. otherwise it is custom entry numbers selection from a defter which is divided by time
             If RangeCoversWholePeriod(CInt(txtLineNumberCounterStart.Value), CInt(txtLineNumberCounterEnd.Value)) Then
