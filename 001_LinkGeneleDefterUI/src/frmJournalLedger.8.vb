@@ -153,11 +153,11 @@ Partial Public Class frmJournalLedger
 
             'Arşivlemeden önce defterlerimizin bir defa daha denetimden geçmesi gerekiyor...
             Try
-                ' If this check throws, the method returns without raising. The journal and
+                ' If this check throws, the exception is passed on to the caller. The journal and
                 ' ledger stay archived, but the report receipt is not archived.
                 Generics.JournalObject.CheckBookConsistency_For_CreatePackageSendDownload(False, False, False, False, False, True, 0)
             Catch ex As Exception
-                Exit Sub
+                Throw
             End Try
 
             RetVal = ValidateAndArchiveDefterRaporBerati(useTimeStamp)
