@@ -174,7 +174,7 @@ Partial Public Class frmJournalLedger
                 ' Finds the header of a detail line: LineNumberCounter matches EntryNumberCounter
                 ' and documentReference matches entryNumber. FisTip and Tarih are written without
                 ' quotes, so they must stay numeric for the filter to parse.
-                Dim strUniqueKeyDetail As String = "EntryNumberCounter=" & rowdetay("LineNumberCounter").ToString & " AND FisTip=" & rowdetay("FisTip").ToString & " AND entryNumber='" & rowdetay("documentReference").ToString & "' AND Tarih=" & rowdetay("Tarih").ToString
+                Dim strUniqueKeyDetail As String = "EntryNumberCounter=" & rowdetay("LineNumberCounter").ToString & " AND FisTip=" & rowdetay("FisTip").ToString & " AND entryNumber='" & Replace(rowdetay("documentReference").ToString, "'", "''") & "' AND Tarih=" & rowdetay("Tarih").ToString
                 Dim jr As DataRow() = dtDefter.Select(strUniqueKeyDetail)
 
                 ' A detail line whose header cannot be found is skipped and is not counted.
