@@ -17,6 +17,7 @@ Public Class frmKirilimEkle
             ' A company-information choice is stored with a leading "@" so it can be told apart
             ' from fixed text, and GetKirilimText strips that prefix. An item must be selected
             ' first, since Value is Nothing until one is picked.
+            If cboKirilim.Value Is Nothing Then Exit Sub
             Kirilim = "@" & cboKirilim.Value.ToString
             KirilimText = cboKirilim.Text
         End If
