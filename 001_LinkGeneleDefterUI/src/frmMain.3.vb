@@ -125,6 +125,7 @@ Partial Public Class frmMain
 
     Private Sub LoadOperations()
         LinkInitialize()
+        If isFormClosingOnStart Then Exit Sub
         AppImages.SetResource("Link.Genel.eDefter.UI.Resources", GetType(frmMain).Assembly)
         Link.Common.Controls.Dialogs.Generics.WorkMode = CommonDefinitions.myWorkMode
         SysPath("AppPath") = CommonDefinitions.ActivePath
