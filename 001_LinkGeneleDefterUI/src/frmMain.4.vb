@@ -481,6 +481,8 @@ Partial Public Class frmMain
                 sql = "CREATE TABLE [VERSION_INFO] (  [VERSION_ID] [int], [TABLE_NAME] [nvarchar] (50) , " & _
                       "[TARIH] [int] NOT NULL, [ACIKLAMA] [nvarchar] (100)  CONSTRAINT PKVERSION PRIMARY KEY(VERSION_ID,TABLE_NAME))"
                 Generics.MasterDal.ExecuteNonQuery(sql)
+            Else
+                Throw
             End If
         End Try
         Return ExistVersion
