@@ -239,10 +239,10 @@ Partial Public Class frmMain
 
         If Generics.SCardReinitializeOnBoot Then
             If SignatureHelper.CardType = KeyOrSmartCardSignManager.KeyCardType.AKIS Then
+                Dim SmartCardSVC As ServiceController = Nothing
                 Try
                     Generics.Logger.Debug("AKIS is selected Calling SmartCard service.")
                     Dim errClass As Boolean = False
-                    Dim SmartCardSVC As ServiceController = Nothing
                     SmartCardSVC = New ServiceController("Smart Card")
                     ' A ServiceController constructor does not check that the service exists.
                     ' Reading DisplayName forces the lookup, which throws if the service is
@@ -260,6 +260,7 @@ Partial Public Class frmMain
                     If errClass Then
                         errClass = False
                         Generics.Logger.Warn("Service named 'Smart Card' could not be found, calling for service 'SCardSvr'.")
+                        SmartCardSVC.Dispose()
                         SmartCardSVC = New ServiceController("SCardSvr")
                     End If
 
@@ -282,16 +283,19 @@ Partial Public Class frmMain
 
                     Generics.Logger.Debug("SmartCard service is restarting...")
                     ' Stop does not wait for the service to reach the stopped state. The
-                    ' two-second sleep gives it time, and a Start issued too early throws and is
-                    ' logged by the outer Catch.
+                    ' two-second sleep gives it time, and Start is issued only once the service
+                    ' reports that it has stopped.
                     SmartCardSVC.Stop()
 
                     Thread.Sleep(2000)
+                    SmartCardSVC.WaitForStatus(ServiceControllerStatus.Stopped)
 
                     SmartCardSVC.Start()
                     Generics.Logger.Debug("SmartCard service has started successfully.")
                 Catch exInitEsyaApi As Exception
                     Generics.Logger.Error("Error occured when restarting SmartCard service. Err:" & vbCrLf & exInitEsyaApi.ToString)
+                Finally
+                    If SmartCardSVC IsNot Nothing Then SmartCardSVC.Dispose()
                 End Try
             Else
                 Generics.Logger.Debug("AKIS is not selected.")
