@@ -169,15 +169,15 @@ Partial Public Class frmMain
                         ' missing source, so the zip, GIB and unsigned companions are copied
                         ' only where they exist.
                         SecureCopy(documentSourcePath, currentNewFileFolder)
-                        SecureCopy(documentNamezip, Replace(currentNewFileFolder, "xml", "zip"))
+                        SecureCopy(documentNamezip, Path.Combine(documentTargetPath, Path.GetFileNameWithoutExtension(currentNewFileFolder) & ".zip"))
 
                         SecureCopy(beratPath, beratTargetPath)
-                        SecureCopy(beratNamezip, Replace(beratTargetPath, "xml", "zip"))
+                        SecureCopy(beratNamezip, Path.Combine(documentTargetPath, Path.GetFileNameWithoutExtension(beratTargetPath) & ".zip"))
 
                         SecureCopy(beratNamecommonInGib, Path.Combine(documentTargetPath, "GIB-" & Path.GetFileName(beratTargetPath)))
                         SecureCopy(beratNamezipInGib, Path.Combine(documentTargetPath, "GIB-" & Path.GetFileNameWithoutExtension((beratTargetPath)) & ".zip"))
 
-                        SecureCopy(documentNameunsigned, Replace(currentNewFileFolder, "xml", "xml.unsigned"))
+                        SecureCopy(documentNameunsigned, Path.Combine(documentTargetPath, Path.GetFileNameWithoutExtension(currentNewFileFolder) & ".xml.unsigned"))
                         ' drJournal_Max is taken once, from the first document whose lookup
                         ' succeeds. Later documents, including those of other ledger types, do
                         ' not replace it, and lookup failures are ignored.
@@ -200,8 +200,8 @@ Partial Public Class frmMain
                         ' Cloud copies are moved only for packaged documents; other statuses
                         ' are relocated on disk only.
                         If currentDefter.Status = Defter.DefterStatus.Packaged Then
-                            currentDefter.MoveEBookFilesOnCloud(documentNamezip, Replace(currentNewFileFolder, "xml", "zip"), False)
-                            currentDefter.MoveEBookFilesOnCloud(beratNamezip, Replace(beratTargetPath, "xml", "zip"), False)
+                            currentDefter.MoveEBookFilesOnCloud(documentNamezip, Path.Combine(documentTargetPath, Path.GetFileNameWithoutExtension(currentNewFileFolder) & ".zip"), False)
+                            currentDefter.MoveEBookFilesOnCloud(beratNamezip, Path.Combine(documentTargetPath, Path.GetFileNameWithoutExtension(beratTargetPath) & ".zip"), False)
                             currentDefter.MoveEBookFilesOnCloud(beratNamezipInGib, Path.Combine(documentTargetPath, "GIB-" & Path.GetFileNameWithoutExtension((beratTargetPath)) & ".zip"), False)
                         End If
 
@@ -246,7 +246,7 @@ Partial Public Class frmMain
                                 For Each currentSubFileName In currentSubFiles
 
                                     Dim currentSubFile As New System.IO.FileInfo(currentSubFileName)
-                                    System.IO.File.Copy(Path.Combine(currentFolder.FullName, currentSubFile.Name), Path.Combine(subFolder.FullName, currentSubFile.Name), True)
+                                    System.IO.File.Copy(currentSubFile.FullName, Path.Combine(subFolder.FullName, currentSubFile.Name), True)
 
                                 Next
 
@@ -450,11 +450,11 @@ Partial Public Class frmMain
                 newJournalReportBeratPath = Path.Combine(newJournalPath, Path.GetFileName(TB.BeratName))
 
                 SecureCopy(currentJournalBeratPath, newJournalReportBeratPath)
-                SecureCopy(currentJournalBeratZipPath, Replace(newJournalReportBeratPath, "xml", "zip"))
+                SecureCopy(currentJournalBeratZipPath, Path.Combine(newJournalPath, Path.GetFileNameWithoutExtension(newJournalReportBeratPath) & ".zip"))
 
                 ' Unlike the per-document cloud moves, this one does not check the document
                 ' status.
-                defterObj.MoveDefterRaporBeratiOnCloud(currentJournalBeratZipPath, Replace(newJournalReportBeratPath, "xml", "zip"), True)
+                defterObj.MoveDefterRaporBeratiOnCloud(currentJournalBeratZipPath, Path.Combine(newJournalPath, Path.GetFileNameWithoutExtension(newJournalReportBeratPath) & ".zip"), True)
 
             Catch ex As Exception
                 Try
