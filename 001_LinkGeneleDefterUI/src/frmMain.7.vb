@@ -378,6 +378,13 @@ Partial Public Class frmMain
 
             AcitivateSignatureLogging()
 
+            If cmdLineArgs.Length < 5 Then
+                Logger.Error("Uygulama başlatılamadı... Eksik komut satırı parametresi!")
+                Environment.Exit(101)
+                isFormClosingAfterSilentProcess = True
+                Return
+            End If
+
             Dim userAuthentication As Boolean
 
             userAuthentication = True
@@ -464,14 +471,14 @@ Partial Public Class frmMain
                     '------LDAP devre disi ise------
                     If Not Generics.UseActiveDirectoryAuthentication Then
                         ' The password is rebuilt from the argument for
-                        ' CreateUser_AfterAuthentication and cleared right after it.
+                        ' CreateUser_AfterAuthentication and cleared when that fails.
                         If (cmdLineArgs.Length > 5) Then
                             securePassword = GeneralSecurity.GetSecureString(cmdLineArgs(5))
                         Else
                             securePassword = New System.Security.SecureString()
                         End If
-                        userAuthentication = CreateUser_AfterAuthentication(sUser, securePassword, "", True)
-                        GeneralSecurity.UnSetSecureString(securePassword)
+                        userAuthentication = CreateUser_AfterAuthentication(sUser, securePassword.Copy(), "", True)
+                        If Not userAuthentication Then GeneralSecurity.UnSetSecureString(securePassword)
                         If Not userAuthentication Then
                             Logger.Error("Kullanıcı yetkilendirmesi tamamlanamadığından uygulama başlatılamadı... Hatalı kullanıcı adı ya da şifre!")
                             Return
