@@ -84,6 +84,7 @@ Partial Public Class frmMain
                 ' After the definitions dialog closes, the loop probes the service again with the
                 ' possibly changed settings.
                 frm.ShowDialog(Me)
+                frm.Dispose()
             Else
                 Application.Exit()
                 isFormClosingOnStart = True
@@ -138,9 +139,15 @@ Partial Public Class frmMain
                 Tools.GrantWeakUser(Link.Common.Utils.Generics.MasterDbName, Link.Common.Utils.Generics.MasterDbUser, Link.Common.Utils.Generics.MasterDbPassword)
                 user = Membership.GetUser(Link.Common.Utils.Generics.MasterDbUser)
             Else
-                ' On the SqlException paths, nothing is rethrown and bShowMessageBox is ignored. A
-                ' null user is returned unless the 4060 retry finds one.
-                System.Windows.Forms.MessageBox.Show(ex.Message)
+                ' Other SQL errors follow the two flags as in the general handler. A null user is
+                ' returned unless the error is rethrown.
+                Generics.Logger.Debug(ex.Message)
+                If bThrowException Then
+                    Throw New Exception(ex.Message)
+                End If
+                If bShowMessageBox Then
+                    System.Windows.Forms.MessageBox.Show(ex.Message)
+                End If
             End If
         Catch ex As Exception
             Generics.Logger.Debug(ex.Message)
