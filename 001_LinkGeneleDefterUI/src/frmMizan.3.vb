@@ -277,9 +277,11 @@ Partial Public Class frmMizan
                 ' grid, refilled and formatted. Otherwise the list itself is exported.
                 If Me.grdListe.DisplayLayout.Bands.Count > 1 Then
                     _grd = Me.grdPrint
-                    Call FillGrid2(Me.grdPrint, False)
-                    'Excel exportta kolon düzeni biçimlendirmesinden dolayı grid printi formatlamak gerekli
-                    Call FormatGrid(Me.grdPrint, False)
+                    Me.Invoke(New MethodInvoker(Sub()
+                                                    Call FillGrid2(Me.grdPrint, False)
+                                                    'Excel exportta kolon düzeni biçimlendirmesinden dolayı grid printi formatlamak gerekli
+                                                    Call FormatGrid(Me.grdPrint, False)
+                                                End Sub))
                 Else
                     _grd = Me.grdListe
                 End If
@@ -290,9 +292,11 @@ Partial Public Class frmMizan
 
             Case 2
                 'Print işlemi için datasetin doldurulması
-                FillGrid2(Me.grdPrint, False)
-                'Excel exportta kolon düzeni biçimlendirmesinden dolayı grid printi formatlamak gerekli
-                FormatGrid(Me.grdPrint, False)
+                Me.Invoke(New MethodInvoker(Sub()
+                                                FillGrid2(Me.grdPrint, False)
+                                                'Excel exportta kolon düzeni biçimlendirmesinden dolayı grid printi formatlamak gerekli
+                                                FormatGrid(Me.grdPrint, False)
+                                            End Sub))
             Case 3
                 OpenSelectedHesap()
         End Select
@@ -344,6 +348,7 @@ Partial Public Class frmMizan
         ' Expects a waiting form to be open; it is called from the completion handler after every
         ' background run.
         _waitingForm.Close()
+        _waitingForm.Dispose()
         _waitingForm = Nothing
     End Sub
 
@@ -535,6 +540,7 @@ Partial Public Class frmMizan
             Dim waitingMsg As String = "Mizan excele aktarılıyor. Lütfen bekleyiniz!"
             ShowWaitingForm(waitingMsg)
         End If
+        _sfd.Dispose()
 
     End Sub
 
