@@ -219,26 +219,34 @@ Partial Public Class frmMizan
 
         ' Only rows whose AccountID is at most MainAccountLength characters are summed, so
         ' sub-accounts are not counted twice. For example, with length 3, "100" is counted and
-        ' "100.01" is not. If no row matches, Compute returns DBNull and the field keeps its
-        ' earlier value instead of becoming zero.
+        ' "100.01" is not. If no row matches, Compute returns DBNull and the field is set
+        ' to zero.
         Dim val As Object = dt.Compute("Sum(Debit)", "len(AccountID) <= " & MainAccountLength)
         If IsNumeric(val) Then
             _debitTotal = CDec(val)
+        Else
+            _debitTotal = 0
         End If
 
         val = dt.Compute("Sum(Credit)", "len(AccountID) <= " & MainAccountLength)
         If IsNumeric(val) Then
             _creditTotal = CDec(val)
+        Else
+            _creditTotal = 0
         End If
 
         val = dt.Compute("Sum(DebitBalance)", "len(AccountID) <= " & MainAccountLength)
         If IsNumeric(val) Then
             _debitBalanceTotal = CDec(val)
+        Else
+            _debitBalanceTotal = 0
         End If
 
         val = dt.Compute("Sum(CreditBalance)", "len(AccountID) <= " & MainAccountLength)
         If IsNumeric(val) Then
             _creditBalanceTotal = CDec(val)
+        Else
+            _creditBalanceTotal = 0
         End If
     End Sub
 

@@ -136,10 +136,10 @@ Public Class MizanTests
         Assert.NotEqual(JournalTotals(New Date(2024, 1, 1), New Date(2024, 1, 31)), days)
         Assert.Equal(days, Refreshed(f))
 
-        ' A range with no balance rows gives an empty list.
+        ' A range with no balance rows gives an empty list and zero totals.
         first.DateTime = New Date(2030, 1, 1)
         last.DateTime = New Date(2030, 1, 31)
-        Refreshed(f)
+        Assert.Equal({0D, 0D}, Refreshed(f))
         Assert.Equal(0, CType(Ui.Member(f, "grdListe"), Link.Common.Controls.LinkGrid).Rows.Count)
         f.Close()
     End Sub
