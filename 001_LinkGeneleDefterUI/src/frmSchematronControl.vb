@@ -166,6 +166,7 @@ Public Class frmSchematronControl
                 dlgSchematronResult.SchemeResult = xsdResult
                 dlgSchematronResult.SchematronResult = schematronResult
                 dlgSchematronResult.ShowDialog()
+                dlgSchematronResult.Dispose()
             Else
                 ' The signature is checked only after both schema and schematron checks come back
                 ' empty.
@@ -179,8 +180,10 @@ Public Class frmSchematronControl
                         ' Leaves before the success message when signature validation throws.
                         Exit Sub
                     End Try
+                    LinkMessageBox.Show("Şema - Şematron ve elektronik imza doğrulaması başarıyla tamamlandı!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Else
+                    LinkMessageBox.Show("Şema - Şematron kontrolü başarıyla tamamlandı!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
-                LinkMessageBox.Show("Şema - Şematron ve elektronik imza doğrulaması başarıyla tamamlandı!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
         Catch ex As Exception
