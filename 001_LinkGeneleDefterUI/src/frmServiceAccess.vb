@@ -53,6 +53,7 @@ Public Class frmServiceAccess
     Private _formShown As Boolean = False
     Private _isFormClosingOnRuntime As Boolean = False
     Private _waitingForm As frmWaitingWithButton
+    Private _testShowIPAddresses As Boolean = False
 
     Private Sub frmServiceAccess_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         ' This message is shown during Load, before the form is visible.
@@ -83,7 +84,12 @@ Public Class frmServiceAccess
         ' The modal wait form still pumps messages, so this timer keeps ticking and can see the
         ' user's cancel request.
         tmrCancellation.Start()
-        bgTest.RunWorkerAsync()
+        Dim rowIds As New List(Of Object)
+        For Each row As Infragistics.Win.UltraWinGrid.UltraGridRow In grdServiceAddresses.Rows
+            rowIds.Add(row.Cells("ID").Value)
+        Next
+        _testShowIPAddresses = chkShowIPAddresses.Checked
+        bgTest.RunWorkerAsync(rowIds)
         ' ShowDialog blocks here until RunWorkerCompleted calls CloseWaitingForm, so it must come
         ' after the timer and the worker have started.
         ShowWaitingForm("Servis erişim testleri yapılıyor, lütfen bekleyiniz...")
@@ -184,13 +190,15 @@ Public Class frmServiceAccess
     End Sub
 
     Private Sub bgTest_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgTest.DoWork
-        For i As Integer = 0 To grdServiceAddresses.Rows.Count - 1
-            If IsNothing(grdServiceAddresses.Rows(i).Cells("ID").Value) Then Continue For
-            If IsDBNull(grdServiceAddresses.Rows(i).Cells("ID").Value) Then Continue For
+        Dim rowIds As List(Of Object) = CType(e.Argument, List(Of Object))
+        Dim showIPAddresses As Boolean = _testShowIPAddresses
+        For i As Integer = 0 To rowIds.Count - 1
+            If IsNothing(rowIds(i)) Then Continue For
+            If IsDBNull(rowIds(i)) Then Continue For
 
             Dim serviceAddressId As Integer = 0
             ' A non-numeric ID fails TryParse and is skipped, and ID 0 is skipped too.
-            If Not Integer.TryParse(grdServiceAddresses.Rows(i).Cells("ID").Value.ToString, serviceAddressId) Then Continue For
+            If Not Integer.TryParse(rowIds(i).ToString, serviceAddressId) Then Continue For
             If serviceAddressId = 0 Then Continue For
 
             ' This looks the status up by position, so it expects the entry with ID n at index n -
@@ -199,7 +207,7 @@ Public Class frmServiceAccess
             If IsNothing(serviceStatus) Then Continue For
 
             ' This repeats FillGrid's filter, so hidden IP entries are never reported.
-            If Not chkShowIPAddresses.Checked Then
+            If Not showIPAddresses Then
                 If serviceStatus.Address_Type = ServiceStatus.AddressType.IPAddress Then Continue For
             End If
 
@@ -230,6 +238,8 @@ Public Class frmServiceAccess
 
         If e.Cancelled Then
             LinkMessageBox.Show(Me, "Servis Erişim testi durduruldu!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        ElseIf Not IsNothing(e.Error) Then
+            LinkMessageBox.Show(Me, e.Error.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
             LinkMessageBox.Show(Me, "Servis Erişim testi tamamlandı.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -431,9 +441,10 @@ Public Class frmServiceAccess
                         If String.IsNullOrEmpty(address) Then address = csa
 
                         Dim stringPort As String = sAddress(1)
-                        ' A port that does not parse leaves port at 0, because TryParse writes 0
-                        ' on failure. For example, "host:abc" gives port 0.
-                        If Not String.IsNullOrEmpty(stringPort) Then Integer.TryParse(stringPort, port)
+                        ' A port that does not parse keeps the default port 80. For example,
+                        ' "host:abc" gives port 80.
+                        Dim parsedPort As Integer
+                        If Not String.IsNullOrEmpty(stringPort) AndAlso Integer.TryParse(stringPort, parsedPort) Then port = parsedPort
                     End If
 
                     ServiceAccess.AppendServiceItem(address, port, ServiceStatus.AddressSection.EDefterServerAddress)
