@@ -26,7 +26,7 @@ Public Class frmSirketSec
 
     Public ReadOnly Property SelectedServer() As String
         Get
-            Return _selectedCompanyName
+            Return _selectedServer
         End Get
     End Property
 
@@ -212,9 +212,11 @@ Public Class frmSirketSec
             If item Is Nothing Then
                 _selectedCompanyName = grp.Text
                 _selectedCompanyKey = grp.Key
+                _selectedServer = serverName
             Else
                 _selectedCompanyName = item.Group.Text
                 _selectedCompanyKey = item.Key.Replace("YNS", "")
+                If item.Group.Tag IsNot Nothing Then _selectedServer = item.Group.Tag.ToString()
             End If
 
             Link.Common.Utils.Generics.ChangeConnectionStringSetting("userconn", Link.Common.Utils.Generics.ConnectionStringSectionType.DBName, companyDb, False)
@@ -287,13 +289,14 @@ Public Class frmSirketSec
     End Sub
 
     Private Sub toolFavorites_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolFavorites.Click
-        Dim favoritesForm As New frmFavoriteCompanies()
-        Cursor.Current = Cursors.WaitCursor
-        Application.DoEvents()
-        If favoritesForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            uebSirketSec.Groups.Clear()
-            SirketleriYukle(True)
-        End If
+        Using favoritesForm As New frmFavoriteCompanies()
+            Cursor.Current = Cursors.WaitCursor
+            Application.DoEvents()
+            If favoritesForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                uebSirketSec.Groups.Clear()
+                SirketleriYukle(True)
+            End If
+        End Using
         Cursor.Current = Cursors.Default
 
     End Sub
