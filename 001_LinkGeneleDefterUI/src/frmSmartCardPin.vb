@@ -65,12 +65,14 @@ Public Class frmSmartCardPin
                             JournalObject.Entity_Information.XbrlIdentifier = vergiNo
                         End If
 
-                        SavePIN2Services(txtPIN.Text, chkRemember.Checked)
-                        Me.PIN = txtPIN.Text
-
-                        If changeXbrl Then
-                            JournalObject.Entity_Information.XbrlIdentifier = oldVergiNo
-                        End If
+                        Try
+                            SavePIN2Services(txtPIN.Text, chkRemember.Checked)
+                            Me.PIN = txtPIN.Text
+                        Finally
+                            If changeXbrl Then
+                                JournalObject.Entity_Information.XbrlIdentifier = oldVergiNo
+                            End If
+                        End Try
                     End If
                 Else
                     SavePIN2Services(txtPIN.Text, chkRemember.Checked)
@@ -218,6 +220,8 @@ Public Class frmSmartCardPin
 
             If Not String.IsNullOrEmpty(pinval) Then
                 Me.PIN = DencryptText(pinval).ToString
+            Else
+                Me.PIN = String.Empty
             End If
 
             If String.IsNullOrEmpty(Me.PIN) Then Continue For
@@ -307,7 +311,7 @@ Public Class frmSmartCardPin
 
             ' With exactly one tax ID it is selected automatically, the combo stays hidden and the
             ' form shrinks. Otherwise the combo is shown so the user can pick one.
-            If vertiNo.Length = 1 Then
+            If Not IsNothing(vertiNo) AndAlso vertiNo.Length = 1 Then
                 cboVKN.SelectedIndex = 0
                 grpPIN.Top = 13
                 chkReadOnly.Top = 112
@@ -335,11 +339,16 @@ Public Class frmSmartCardPin
     ''' The PIN source follows the same sign server setting as the tax ID list.
     ''' </summary>
     Private Sub cboVKN_SelectionChanged(sender As Object, e As EventArgs) Handles cboVKN.SelectionChanged
-        If JournalObject.UseSignServer Then
-            LoadPINFromServices()
-        Else
-            LoadPIN()
-        End If
+        Try
+            If JournalObject.UseSignServer Then
+                LoadPINFromServices()
+            Else
+                LoadPIN()
+            End If
+        Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text,
+                               System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning)
+        End Try
     End Sub
 
     Private Sub txtPin_KeyDown(sender As Object, e As KeyEventArgs) Handles txtPIN.KeyDown
