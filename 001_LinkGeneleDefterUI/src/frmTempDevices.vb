@@ -84,7 +84,7 @@ Public Class frmTempDevices
         ' A refresh is ignored while the device thread is still running, so only one load is in
         ' progress at a time.
         If Not IsNothing(_trdDevices) Then
-            If _trdDevices.ThreadState = System.Threading.ThreadState.Running Then Exit Sub
+            If _trdDevices.IsAlive Then Exit Sub
         End If
         InitializeDevices()
 
