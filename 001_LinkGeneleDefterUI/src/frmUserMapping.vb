@@ -166,7 +166,8 @@ Public Class frmUserMapping
         End If
 
         ' SetERPUserMapping is passed this shared value, so it is assigned before the call, and it
-        ' keeps the selected key even when the save then fails.
+        ' gets its earlier value back when the save then fails.
+        Dim _previousPaired As String = Link.Genel.eDefter.Utils.Generics.ERPUserID_Paired
         Link.Genel.eDefter.Utils.Generics.ERPUserID_Paired = _item.Key
 
         Dim _res As Boolean = False
@@ -175,6 +176,7 @@ Public Class frmUserMapping
             _res = Link.Genel.eDefter.Utils.Generics.SetERPUserMapping(Me.UserName_ActiveDirectory, Link.Genel.eDefter.Utils.Generics.ERPUserID_Paired, _msg)
 
             If (_res = False) Then
+                Link.Genel.eDefter.Utils.Generics.ERPUserID_Paired = _previousPaired
                 LinkMessageBox.Show(String.Concat("Kullanıcı eşleştirme işlemi yapılamadı! " & vbCrLf & _msg), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             Else
@@ -288,6 +290,7 @@ Public Class frmUserMapping
         Catch ex As Exception
             Generics.MasterDal_Helper.Parameters.Clear()
             _dt = Nothing
+            LinkMessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Return _dt
