@@ -59,11 +59,12 @@ Module modMain
             ' The resource is read from the entry assembly under a name prefixed with this
             ' assembly's name. The two agree only when this code lives in the executable itself.
             Dim ressid As String = Reflection.Assembly.GetExecutingAssembly.GetName().Name & ".DefaultGridLayout.xml"
-            Dim sr As New IO.StreamReader(Reflection.Assembly.GetEntryAssembly.GetManifestResourceStream(ressid))
-            grd.DisplayLayout.LoadFromXml(sr.BaseStream)
-            sr.Close()
+            Using sr As New IO.StreamReader(Reflection.Assembly.GetEntryAssembly.GetManifestResourceStream(ressid))
+                grd.DisplayLayout.LoadFromXml(sr.BaseStream)
+                sr.Close()
+            End Using
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
 
         ' A missing or unreadable layout leaves the grid unchanged, and layout is still resumed.
@@ -317,7 +318,9 @@ Module modMain
                 Dim bArr() As Byte = Convert.FromBase64String(destrings(1).Trim)
                 xmStream = New System.IO.MemoryStream(bArr, 0, bArr.Length)
                 xmStream.Write(bArr, 0, bArr.Length)
+                xmStream.Position = 0
                 Dim img As System.Drawing.Image = System.Drawing.Image.FromStream(xmStream, True)
+                xmStream = New System.IO.MemoryStream
                 img.Save(xmStream, System.Drawing.Imaging.ImageFormat.Png)
             End If
         Catch ex As Exception
@@ -470,7 +473,12 @@ Module modMain
         tmpPath = IO.Path.GetDirectoryName(tmpFileName)
         ' The server is asked for the zip form of the name. Replace changes every ".xml" in the
         ' string, not only the extension.
-        binaryContent = eBookServiceClient.GetFileFromServer(fileNameFromServer.Replace(".xml", ".zip"))
+        Try
+            binaryContent = eBookServiceClient.GetFileFromServer(fileNameFromServer.Replace(".xml", ".zip"))
+        Finally
+            eBookServiceClient.Close()
+            eBookServiceClient = Nothing
+        End Try
 
         If IsNothing(binaryContent) = False Then
             Using ms As New MemoryStream(binaryContent)
@@ -743,14 +751,17 @@ Module modMain
             For Each z As String In zipFiles
                 Dim zipfile As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(z)
                 Dim ziplastdir As String = IO.Path.GetDirectoryName(z)
-                For Each entry As Ionic.Zip.ZipEntry In zipfile
-                    ' Each entry is written to TumDosyalar, overwriting, and also beside its zip,
-                    ' where an existing file of the same name is kept. An already extracted xml is
-                    ' never replaced from the zip.
-                    Generics.ExtractWithEntryOverwritePrevention(tmppath, entry, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently)
-                    Generics.ExtractWithEntryOverwritePrevention(ziplastdir, entry, Ionic.Zip.ExtractExistingFileAction.DoNotOverwrite)
-                Next
-                zipfile.Dispose()
+                Try
+                    For Each entry As Ionic.Zip.ZipEntry In zipfile
+                        ' Each entry is written to TumDosyalar, overwriting, and also beside its zip,
+                        ' where an existing file of the same name is kept. An already extracted xml is
+                        ' never replaced from the zip.
+                        Generics.ExtractWithEntryOverwritePrevention(tmppath, entry, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently)
+                        Generics.ExtractWithEntryOverwritePrevention(ziplastdir, entry, Ionic.Zip.ExtractExistingFileAction.DoNotOverwrite)
+                    Next
+                Finally
+                    zipfile.Dispose()
+                End Try
                 zipfile = Nothing
             Next
 
@@ -1743,10 +1754,11 @@ Module modMain
         Dim fileExType As String = FileExtensionOnly.ToLower
         ' The MIME type comes from the "Content Type" value of the extension's key under
         ' HKEY_CLASSES_ROOT. It falls back to "application/unknown" when that value is absent.
-        Dim reg As RegistryKey = Registry.ClassesRoot.OpenSubKey(fileExType)
-        If reg IsNot Nothing AndAlso reg.GetValue("Content Type") IsNot Nothing Then
-            r = reg.GetValue("Content Type").ToString
-        End If
+        Using reg As RegistryKey = Registry.ClassesRoot.OpenSubKey(fileExType)
+            If reg IsNot Nothing AndAlso reg.GetValue("Content Type") IsNot Nothing Then
+                r = reg.GetValue("Content Type").ToString
+            End If
+        End Using
 
         Return r
 
