@@ -301,6 +301,8 @@ Public Class YNSExtension : Inherits IExtension
         Dim dbName As String
         ' tarih is an OLE Automation date, and only its year is compared.
         Dim year As Integer = Date.FromOADate(tarih).Year
+        Dim oldDal As DAL = Dal
+        Dim oldPwd As String = Generics.MuhasebePwd
         Try
             Dim strCommand As String = "SELECT C.SQLDBName,P.SQLServerName FROM LINKSQLCompanies AS C,LINKSQLParams P WHERE C.SQLDBName=P.SQLDBName AND C.CompanyName <>'' AND Prod='MHS' ORDER BY C.SQLDBName"
             Dim tmpDT As DataTable = tmpDal.ExecuteDataTable(strCommand)
@@ -312,8 +314,7 @@ Public Class YNSExtension : Inherits IExtension
                 conStr.Password = "PSW" & dbName.Substring(3)
                 Generics.MuhasebePwd = conStr.Password
 
-                ' Dal is replaced on every pass and is not restored, so after a miss it still
-                ' points at the last database tried.
+                ' Dal is replaced on every pass; after a miss it is restored before returning.
                 Dal = New DAL(conStr.ConnectionString, False)
                 ' MaliYil reads through Dal, so Dal has to point at the candidate database
                 ' before this test. The first database whose fiscal year equals the year of
@@ -324,9 +325,13 @@ Public Class YNSExtension : Inherits IExtension
             Next
 
             'tarih kapsamına giren şirket yoksa, default DAL'ı dön
+            Dal = oldDal
+            Generics.MuhasebePwd = oldPwd
             Return defaultDal
         Catch ex As Exception
             ' Any error falls back to defaultDal, the same as finding no matching period.
+            Dal = oldDal
+            Generics.MuhasebePwd = oldPwd
             Return defaultDal
         End Try
     End Function
@@ -371,12 +376,12 @@ Public Class YNSExtension : Inherits IExtension
         Dim startYear As Long
         Dim dtList As New List(Of DataRow)
         startYear = 0
+        ' The connection is saved so it can be restored after each period database has
+        ' been visited.
+        Dim oldConStr As String = ExtensionObject.Dal.ConnectionString
 
         Try
             Dim vkn As String = Me.VergiKimlikNumarasi
-            ' The connection is saved so it can be restored after each period database has
-            ' been visited.
-            Dim oldConStr As String = ExtensionObject.Dal.ConnectionString
 
             ''#Muhasebe program databace tabloları listesi alınıyor
             Dim sqlCom As String = "SELECT C.CompanyName,C.SQLDBName,P.SQLServerName FROM LINKSQLCompanies AS C,LINKSQLParams P WHERE C.SQLDBName=P.SQLDBName AND C.SQLDBName<>'" & Link.Common.Utils.Generics.DetailDbName & "' AND C.CompanyName <>'' AND Prod='MHS'"
@@ -420,12 +425,11 @@ Public Class YNSExtension : Inherits IExtension
                 End If
             Next
 
-            ' Restores the caller's connection. This is reached only when the loop completes
-            ' without an exception.
-            ExtensionObject.Dal = New DAL(oldConStr, False)
-
         Catch
 
+        Finally
+            ' Restores the caller's connection, on success and on error.
+            ExtensionObject.Dal = New DAL(oldConStr, False)
         End Try
 
         Return prevDR
