@@ -241,7 +241,7 @@ Public Class YnsJournal
             ' Only true when at least one row was numbered in this call. Otherwise the previous
             ' MaddeNo stays as the lock point.
             If lineNumberCounterHelper > Entity_Information.LastJournalLineNumber Then
-                qry = "SELECT MHS004_FisTipi,MHS004_MaddeNo,MHS004_FisNo,MHS004_IslemTarihi FROM MHS004 WHERE " & condition & " AND MHS004_YevmiyeSiraNo=" & (lineNumberCounterHelper - 1)
+                qry = "SELECT MHS004_FisTipi,MHS004_MaddeNo,MHS004_FisNo,MHS004_IslemTarihi FROM MHS004 WHERE " & condition & " AND MHS004_YevmiyeSiraNo=" & lineNumberCounterHelper
                 tempJournalTable = Dal.GetDataTable(qry, "MHS004", OpenTableOptions.AllData)
                 Dim row As DataRow = tempJournalTable.Rows(0)
                 ' Pads on the left and keeps the rightmost 6 digits, so 1234 becomes "001234". A
@@ -970,16 +970,16 @@ Public Class YnsJournal
         ' when the name is missing or blank.
         qry = "SELECT CONVERT(DATETIME,MHS004_IslemTarihi-2) AS EnteredDate,ISNULL(MHS004_MaddeNo,0) AS EntryNumberCounter,MHS004_FisNo AS EntryNumber,'' AS EntryComment,MAX(CASE WHEN ISNULL(MHSUSER.UserName,MHS004_GirenKodu)='' THEN MHS004_GirenKodu ELSE ISNULL(MHSUSER.UserName,MHS004_GirenKodu) END) AS EnteredBy,MHS004_IslemTarihi AS Tarih,MHS004_FisTipi AS FisTip,SUM(CASE WHEN MHS004_BorcAlacak=0 THEN MHS004_Tutar ELSE 0 END) AS TotalDebit,SUM(CASE WHEN MHS004_BorcAlacak=1 THEN MHS004_Tutar ELSE 0 END) AS TotalCredit FROM MHS004 LEFT JOIN (SELECT MHS006_ReferansKodu AS UserCode, MAX(MHS006_ReferansAciklamasi) AS UserName FROM MHS006 WHERE MHS006_ReferansTuru=98 GROUP BY MHS006_ReferansKodu) MHSUSER ON MHS004_GirenKodu=MHSUSER.UserCode WHERE " + qry + " GROUP BY MHS004_IslemTarihi,MHS004_MaddeNo,MHS004_FisTipi,MHS004_FisNo ORDER BY MHS004_IslemTarihi,MHS004_MaddeNo,MHS004_FisTipi,MHS004_FisNo"
 
-        ' The header and detail tables are read through Me.Dal even when FindRelatedPeriod chose
-        ' another DAL for dd.
-        tempHeaderTable = Me.Dal.GetDataTable(qry, "Header", OpenTableOptions.AllData)
+        ' The header and detail tables are read through dd, the DAL chosen for the period when
+        ' FindRelatedPeriod is set.
+        tempHeaderTable = dd.GetDataTable(qry, "Header", OpenTableOptions.AllData)
 
         ' The detail rows use the same filter and leading sort as the header. The main account is
         ' joined on the first 3 chars of the sub-account code, and EvrakTarihi 0 becomes a NULL
         ' DocumentDate.
         qry = "SELECT ISNULL(MHS004_YevmiyeSiraNo,0) AS LineNumber,ISNULL(MHS004_MaddeNo,0) AS LineNumberCounter,MHS002_AnaHesapKodu AS AccountMainID,MHS003_AltHesapKodu AS AccountSubID,MHS002_AnaHesapAdi AS AccountMainDescription,MHS003_AltHesapAdi AS AccountSubDescription,MHS004_Tutar AS amount,(CASE WHEN MHS004_BorcAlacak=0 THEN 'D' ELSE 'C' END) AS DebitCreditCode,MHS004_IslemTarihi AS Tarih,CONVERT(DATETIME,MHS004_IslemTarihi-2) AS PostingDate,MHS004_EvrakTipi AS EvrakTip,ISNULL(CONVERT(INT,MHS004_YevmiyeEvrakTip),-1) AS DocumentType,ISNULL(MHS004_EvrakTipAciklama,'') AS DocumentTypeDescription, ISNULL(MHS004_EvrakNo,'') AS DocumentNumber,MHS004_FisTipi AS FisTip,ISNULL(MHS004_EvrakTarihi,0) AS EvrakTarih,(CASE MHS004_EvrakTarihi WHEN 0 THEN NULL ELSE CONVERT(DATETIME,MHS004_EvrakTarihi-2) END) AS DocumentDate,MHS004_FisNo AS DocumentReference,MHS004_Aciklama AS DetailComment,ISNULL(MHS004_OdemeTipi,'') AS PaymentMethod FROM MHS004 LEFT JOIN MHS003 ON MHS004_AltHesapKodu=MHS003_AltHesapKodu LEFT JOIN MHS002 ON LEFT(MHS004_AltHesapKodu,3)=MHS002_AnaHesapKodu WHERE " + whereQry + " ORDER BY MHS004_IslemTarihi,MHS004_MaddeNo,MHS004_FisTipi,MHS004_FisNo,MHS004_BorcAlacak,MHS004_SiraNo,MHS004_YevmiyeSiraNo"
 
-        tempDetailTable = Me.Dal.GetDataTable(qry, "Detail", OpenTableOptions.AllData)
+        tempDetailTable = dd.GetDataTable(qry, "Detail", OpenTableOptions.AllData)
 
         tempDS.Tables.Add(tempHeaderTable)
         tempDS.Tables.Add(tempDetailTable)
