@@ -1,6 +1,6 @@
 Imports Link.Genel.Signature
 
-' The smart card's certificate validity, as the book screens check it before making books (issue 10).
+' The smart card's certificate validity, as the book screens check it before making books.
 Partial Public MustInherit Class Defter
 
     ' The company's (VKN's) certificate on the card: "" when valid for more than three months, else

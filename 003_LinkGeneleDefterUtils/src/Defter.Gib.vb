@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.IO.Compression
 
-' The exchange of a book's berats with GİB (issue 13): each berat goes as a zip of the same name
+' The exchange of a book's berats with GİB: each berat goes as a zip of the same name
 ' beside it; GİB's approved berat comes back as GIB-<berat>.zip and GIB-<berat>.xml.
 Partial Public MustInherit Class Defter
 

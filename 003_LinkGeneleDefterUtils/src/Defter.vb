@@ -247,7 +247,7 @@ Partial Public MustInherit Class Defter
 
 #End Region
 
-#Region "Files, signature, berat (issues 11-14)"
+#Region "Files, signature, berat"
     ' The first sign server address of SignServerAddressesRows (column SValue), "" when none.
     Public ReadOnly Property SignServerAddress As String
         Get

@@ -1,5 +1,5 @@
 ' The workflow's approval of a period (ApproveAndAutoSplit): its numbered lines recorded as journal
-' parts of at most MaxDefterKayitSayisi lines, each part ending on a whole entry (issue 10).
+' parts of at most MaxDefterKayitSayisi lines, each part ending on a whole entry.
 Partial Public MustInherit Class Journal
 
     ' The period ApproveAndAutoSplit set; the adapter's approval of it is recorded in parts.

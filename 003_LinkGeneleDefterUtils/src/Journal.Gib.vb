@@ -1,4 +1,4 @@
-' The journal's checks with GİB and the trial balance around the berats' upload (issue 13).
+' The journal's checks with GİB and the trial balance around the berats' upload.
 Partial Public MustInherit Class Journal
 
     ' Asks GİB for the berat packages of the taxpayer (every branch) of the month and logs them;

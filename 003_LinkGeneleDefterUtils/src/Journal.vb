@@ -404,7 +404,7 @@ Public MustInherit Class Journal
     End Sub
 #End Region
 
-#Region "Later issues (11-14)"
+#Region "Report berat, tax detail and document status"
     Public Function YevmiyeDonemi_201901_Ve_Sonrasi_DefterRaporuBerati() As Boolean
         Return Generics.YevmiyeDonemi_201901_Ve_Sonrasi_Mi(Document_Info.PeriodCoveredStart.Year, Document_Info.PeriodCoveredStart.Month)
     End Function

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Net
 Imports Link.Genel.Signature
 
-' The GİB e-Defter service client for one taxpayer (VKN), signing with the smart card PIN (issue 13).
+' The GİB e-Defter service client for one taxpayer (VKN), signing with the smart card PIN.
 ' The service's address is appSettings GIBServiceAddress, its test service's GIBTestServiceAddress
 ' (used for the test taxpayers and e-signature cards). Packages are named by their zip file:
 '   POST berat?vkn=&name=  sends a zip of berats; durum?vkn=&name= its status; indir?vkn=&name= the
