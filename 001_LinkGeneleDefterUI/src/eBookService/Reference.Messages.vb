@@ -2,7 +2,8 @@ Option Strict Off
 Option Explicit On
 
 ' Message contracts of the e-Defter service that DefterSoap and DefterSoapClient name, written
-' like their neighbours in Reference.vb, Reference.2.vb and Reference.3.vb.
+' like their neighbours in Reference.vb, Reference.BookAndBeratMessages.vb and
+' Reference.DownloadAndArchiveMessages.vb.
 Namespace eBookService
     
     <System.Diagnostics.DebuggerStepThroughAttribute(),  _
