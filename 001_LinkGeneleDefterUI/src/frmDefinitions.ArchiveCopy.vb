@@ -174,7 +174,7 @@ Partial Public Class frmDefinitions
         Try
 
             'Yevmiye
-            Generics.MuhasebeDal_Helper.Parameters("batchID") = CType(Generics.JournalObject, Utils.Defter).Entity_Information.BatchID
+            Generics.MuhasebeDal_Helper.Parameters("batchID") = Generics.JournalObject.Entity_Information.BatchID
             Generics.MuhasebeDal_Helper.Parameters("entriesType") = Defter.DefterType.Yevmiye.ToString
             query = "SELECT * FROM documentInformation WHERE batchID=@batchID AND LEN(documentPath)>1 AND entriesType=@entriesType"
             dt = Generics.MuhasebeDal_Helper.ExecuteDataTable(query, documentInfoTableName)
@@ -305,7 +305,7 @@ Partial Public Class frmDefinitions
             Next
 
             'kebir
-            Generics.MuhasebeDal_Helper.Parameters("batchID") = CType(Generics.LedgerObject, Utils.Defter).Entity_Information.BatchID
+            Generics.MuhasebeDal_Helper.Parameters("batchID") = Generics.LedgerObject.Entity_Information.BatchID
             Generics.MuhasebeDal_Helper.Parameters("entriesType") = Defter.DefterType.Kebir.ToString
             query = "SELECT * FROM documentInformation WHERE batchID=@batchID AND LEN(documentPath)>1 AND entriesType=@entriesType"
             dt = Generics.MuhasebeDal_Helper.ExecuteDataTable(query, documentInfoTableName)
@@ -458,15 +458,15 @@ Partial Public Class frmDefinitions
         End If
 
 
-        eBookArchiefPath = Path.Combine(eBookArchiefPath, CType(Generics.JournalObject, Utils.Defter).Entity_Information.XbrlIdentifier)
+        eBookArchiefPath = Path.Combine(eBookArchiefPath, Generics.JournalObject.Entity_Information.XbrlIdentifier)
 
         If Not Directory.Exists(eBookArchiefPath) Then
             Directory.CreateDirectory(eBookArchiefPath)
 
         End If
 
-        If Not Directory.Exists(Path.Combine(eBookArchiefPath, CType(Generics.JournalObject, Utils.Defter).Entity_Information.FiscalYear)) Then
-            Directory.CreateDirectory(Path.Combine(eBookArchiefPath, CType(Generics.JournalObject, Utils.Defter).Entity_Information.FiscalYear))
+        If Not Directory.Exists(Path.Combine(eBookArchiefPath, Generics.JournalObject.Entity_Information.FiscalYear)) Then
+            Directory.CreateDirectory(Path.Combine(eBookArchiefPath, Generics.JournalObject.Entity_Information.FiscalYear))
         End If
 
         Dim monthFolders() As String = Directory.GetDirectories(eBookArchiefPath)
@@ -479,7 +479,7 @@ Partial Public Class frmDefinitions
 
             ' Case-sensitive match on the last path segment; of all entity subfolders only the
             ' current fiscal year folder is processed.
-            If Not subFolders(subFolders.Length - 1).Equals(CType(Generics.JournalObject, Utils.Defter).Entity_Information.FiscalYear) Then
+            If Not subFolders(subFolders.Length - 1).Equals(Generics.JournalObject.Entity_Information.FiscalYear) Then
                 Continue For
             End If
 

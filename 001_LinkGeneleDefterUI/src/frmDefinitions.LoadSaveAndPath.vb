@@ -477,7 +477,7 @@ Partial Public Class frmDefinitions
             ' defaults and a ledger exists; the prompt names the fiscal year of the current
             ' journal object.
             If _kirilimChanged AndAlso DefterExist() Then
-                If LinkMessageBox.Show(Me, "e-Defter arşiv dizini değişti. " & CType(Generics.JournalObject, Defter).Entity_Information.FiscalYear & " mali yılına ait önceki arşiv dizininde bulunan dosyaları yeni dizine kopyalamak istiyor musunuz?", _
+                If LinkMessageBox.Show(Me, "e-Defter arşiv dizini değişti. " & Generics.JournalObject.Entity_Information.FiscalYear & " mali yılına ait önceki arşiv dizininde bulunan dosyaları yeni dizine kopyalamak istiyor musunuz?", _
                                        Me.Text, System.Windows.Forms.MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
 
                     CopyArchieve()

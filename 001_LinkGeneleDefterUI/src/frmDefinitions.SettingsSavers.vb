@@ -136,7 +136,7 @@ Partial Public Class frmDefinitions
         If SavePIN2Services AndAlso Not String.IsNullOrEmpty(pin) Then
             ' The PIN is checked against the card for the ledger's XBRL identifier before it is
             ' stored. The server detail is kept under the summary line.
-            SavePIN2Services = SignService.VerifyPIN(DirectCast(Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier, pin, strError)
+            SavePIN2Services = SignService.VerifyPIN(Generics.JournalObject.Entity_Information.XbrlIdentifier, pin, strError)
             If Not SavePIN2Services Then
                 strError = "'" & signServerAddress & "' için PIN doğrulanamadı!" & vbCrLf & strError
             End If
@@ -145,7 +145,7 @@ Partial Public Class frmDefinitions
         'PIN Kaydetme boş değilse işleme devam ediliyor
         If SavePIN2Services AndAlso Not String.IsNullOrEmpty(pin) Then
             ' Only the encrypted form of the PIN is sent to the server for storage.
-            SavePIN2Services = SignService.SavePIN2Service(DirectCast(Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier, Link.Common.Security.Cryptography.Tools.EncryptText(pin).ToString(), strError)
+            SavePIN2Services = SignService.SavePIN2Service(Generics.JournalObject.Entity_Information.XbrlIdentifier, Link.Common.Security.Cryptography.Tools.EncryptText(pin).ToString(), strError)
             If Not SavePIN2Services Then
                 strError = "'" & signServerAddress & "' için PIN kaydedilemedi!" & vbCrLf & strError
             End If

@@ -187,7 +187,7 @@ Partial Public Class frmDefterWorkFlow
 
         ' JournalObject must be a Utils.Defter. Any other type makes CType throw and stops the
         ' load.
-        lblTitle.Text = CType(Utils.Generics.JournalObject, Utils.Defter).Entity_Information.OrganizationIdentifier.OrganizationDescription
+        lblTitle.Text = Utils.Generics.JournalObject.Entity_Information.OrganizationIdentifier.OrganizationDescription
 
         LoadJournalPeriod(0)
 

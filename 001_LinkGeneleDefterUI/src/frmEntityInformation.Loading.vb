@@ -62,7 +62,7 @@ Partial Public Class frmEntityInformation
 
         ' Entity_Information must be loaded from this row first, because the upload preference and
         ' CloseOutStatus checks below read it rather than the row.
-        CType(JournalObject, Defter).Entity_Information.Load(entDT)
+        JournalObject.Entity_Information.Load(entDT)
 
         Try
             ' _trd is assigned and started before the watchdog thread starts, because the watchdog
@@ -112,7 +112,7 @@ Partial Public Class frmEntityInformation
             If entDT.Table.Columns.Contains("defterYuklemeTercihi") AndAlso
                         Not entDT("defterYuklemeTercihi") Is DBNull.Value AndAlso
                         Not String.IsNullOrWhiteSpace(entDT("defterYuklemeTercihi").ToString) Then
-                If CType(JournalObject, Defter).Entity_Information.GeciciVergiDonemleriBazindaYuklensin Then
+                If JournalObject.Entity_Information.GeciciVergiDonemleriBazindaYuklensin Then
                     optGeciciVergiDonemleriBazindaYukleme.Checked = True
                     optAylikYukleme.Checked = False
                 Else
@@ -201,7 +201,7 @@ Partial Public Class frmEntityInformation
         If ExtensionObject.UserProfile = Link.Common.Admin.MembershipProfile.ProfileLevels.YMM Then
             toolUpdateLastApproveInfo.Visible = True
             chkTasfiye.Visible = True
-            If CType(JournalObject, Defter).Entity_Information.CloseOutStatus = Defter.EntityInformation.TasfiyeDurumu.Tasfiye_Degil Then
+            If JournalObject.Entity_Information.CloseOutStatus = Defter.EntityInformation.TasfiyeDurumu.Tasfiye_Degil Then
                 chkTasfiye.Checked = False
                 ' Unless the status is pre-liquidation, the liquidation date mirrors the fiscal
                 ' year end. This must therefore run after dteFiscalYearEnd is set. Only the
@@ -209,7 +209,7 @@ Partial Public Class frmEntityInformation
                 dteTasfiyeTarihi.DateTime = dteFiscalYearEnd.DateTime
             Else
                 chkTasfiye.Checked = True
-                If CType(JournalObject, Defter).Entity_Information.CloseOutStatus = Defter.EntityInformation.TasfiyeDurumu.Tasfiye_Yapilan_Donemi_Kapsiyor Then
+                If JournalObject.Entity_Information.CloseOutStatus = Defter.EntityInformation.TasfiyeDurumu.Tasfiye_Yapilan_Donemi_Kapsiyor Then
                     optTasfiye.Checked = True
                     dteTasfiyeTarihi.DateTime = dteFiscalYearEnd.DateTime
                 Else
@@ -258,7 +258,7 @@ Partial Public Class frmEntityInformation
                         & " AND entriesType=@entriesType "
 
 
-                Dal_Helper.Parameters("batchID") = CType(JournalObject, Defter).Entity_Information.BatchID
+                Dal_Helper.Parameters("batchID") = JournalObject.Entity_Information.BatchID
                 ' CInt on the stored text throws OverflowException above Int32.MaxValue, and
                 ' InvalidCastException on non-numeric text.
                 Dal_Helper.Parameters("periodCoveredStart") = CInt(entDT("lastJournalPeriodStart").ToString)

@@ -53,14 +53,14 @@ Partial Public Class frmEntityInformation
                 End If
             End If
             If pnlDefterYuklemeTercihi.Enabled Then
-                If (CType(JournalObject, Defter).Entity_Information.GeciciVergiDonemleriBazindaYuklensin) Then
+                If (JournalObject.Entity_Information.GeciciVergiDonemleriBazindaYuklensin) Then
                     If optGeciciVergiDonemleriBazindaYukleme.Checked = False Then
-                        CType(JournalObject, Defter).Entity_Information.DefterYuklemeSekli = EntityInformation.DefterYuklemeTercihi.Tamami
+                        JournalObject.Entity_Information.DefterYuklemeSekli = EntityInformation.DefterYuklemeTercihi.Tamami
                         defterYuklemeTercihiChanged = True
                     End If
                 Else
                     If optGeciciVergiDonemleriBazindaYukleme.Checked Then
-                        CType(JournalObject, Defter).Entity_Information.DefterYuklemeSekli = EntityInformation.DefterYuklemeTercihi.GeciciVergiBazinda
+                        JournalObject.Entity_Information.DefterYuklemeSekli = EntityInformation.DefterYuklemeTercihi.GeciciVergiBazinda
                         defterYuklemeTercihiChanged = True
                     End If
                 End If
@@ -188,7 +188,7 @@ Partial Public Class frmEntityInformation
                 End If
             End If
 
-            d("defterYuklemeTercihi") = CInt(CType(JournalObject, Defter).Entity_Information.DefterYuklemeSekli)
+            d("defterYuklemeTercihi") = CInt(JournalObject.Entity_Information.DefterYuklemeSekli)
 
             entry += "INSERT INTO entityInformation ("
             For Each c As DataColumn In _entityInfo.Columns
@@ -252,8 +252,8 @@ Partial Public Class frmEntityInformation
                 Dal_Helper.ExecuteNonQuery(entry)
             End If
 
-            CType(JournalObject, Defter).Entity_Information.Load(d)
-            CType(LedgerObject, Defter).Entity_Information.Load(d)
+            JournalObject.Entity_Information.Load(d)
+            LedgerObject.Entity_Information.Load(d)
             LinkMessageBox.Show("İşletme bilgileri başarıyla kaydedildi.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             If entityDiffersFromUniqueId OrElse defterYuklemeTercihiChanged Then

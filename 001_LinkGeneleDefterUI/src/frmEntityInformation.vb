@@ -188,8 +188,8 @@ Partial Public Class frmEntityInformation
 
         ' The in-memory journal period and the period lock are changed before the UPDATE. If the
         ' UPDATE then fails, they no longer match the stored entity record.
-        CType(Generics.JournalObject, Defter).Document_Info.PeriodCoveredStart = New Defter.glDate(p1)
-        CType(Generics.JournalObject, Defter).Document_Info.PeriodCoveredEnd = New Defter.glDate(p2)
+        Generics.JournalObject.Document_Info.PeriodCoveredStart = New Defter.glDate(p1)
+        Generics.JournalObject.Document_Info.PeriodCoveredEnd = New Defter.glDate(p2)
 
         ' This runs outside the Try, so an exception here stops the handler before
         ' entityInformation is written.

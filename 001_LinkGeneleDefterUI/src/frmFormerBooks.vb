@@ -186,13 +186,13 @@ Public Class frmFormerBooks
                 Dim drs() As DataRow
                 dt = d.ExecuteDataTable(tsqlStr)
 
-                entryEntityIdentifierStr = CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier
+                entryEntityIdentifierStr = Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.XbrlIdentifier
                 _entityIdentifierStr = entryEntityIdentifierStr
-                _lastJournalLineNumber = CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Defter).Entity_Information.LastJournalLineNumber
-                _lastJournalLineNumberCounter = CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Defter).Entity_Information.LastJournalLineNumberCounter
+                _lastJournalLineNumber = Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.LastJournalLineNumber
+                _lastJournalLineNumberCounter = Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.LastJournalLineNumberCounter
 
                 If String.IsNullOrEmpty(_SelectedBatchIDStr) Then
-                    batchIDStr = CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Defter).Entity_Information.BatchID
+                    batchIDStr = Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.BatchID
                 Else
                     batchIDStr = _SelectedBatchIDStr
                 End If
@@ -319,8 +319,8 @@ Public Class frmFormerBooks
         ' Seed for the continuity check, taken from the last line number stored for the entity.
         Dim lastJournalLineNumberLocal As Decimal = _lastJournalLineNumber ' Önceden oluşturulmuş defterlerden sonra gelecek defterlerde kontrol için
 
-        _fiscalYearStart = CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Defter).Entity_Information.FiscalYearStart.ToDate
-        _fiscalYearEnd = CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Defter).Entity_Information.FiscalYearEnd.ToDate
+        _fiscalYearStart = Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.FiscalYearStart.ToDate
+        _fiscalYearEnd = Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.FiscalYearEnd.ToDate
 
         ' Both years are kept because file names may carry either one. Example: 2023-07-01 to
         ' 2024-06-30 gives _fiscalYear 2024, _fiscalYear_FromPreviousYear 2023 and first month 7.
@@ -332,7 +332,7 @@ Public Class frmFormerBooks
         BalanceTableFilling = False
 
         ' Check the _balanceYear Directory **************************************
-        Dim yearFolder As String = archivePath & "\" & CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Defter).Entity_Information.FiscalYear.ToString
+        Dim yearFolder As String = archivePath & "\" & Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.FiscalYear.ToString
         If Not System.IO.Directory.Exists(yearFolder) Then
             Throw New Exception("Mali döneme ait arşiv klasörüne erişilemiyor!" & vbNewLine & "Klasör: " & yearFolder)
         End If

@@ -151,7 +151,7 @@ Partial Public Class frmMain
             LoadCardType()
             ' The PIN comes from the services when a sign server is used, and from the local card
             ' otherwise.
-            If CType(Utils.Generics.JournalObject, Link.Genel.eDefter.Utils.Defter).UseSignServer Then
+            If Utils.Generics.JournalObject.UseSignServer Then
                 frmSNC.LoadPINFromServices()
             Else
                 frmSNC.LoadPIN()

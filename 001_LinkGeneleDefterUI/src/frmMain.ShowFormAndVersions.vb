@@ -325,9 +325,9 @@ Partial Public Class frmMain
                 frmd.FormBorderStyle = FormBorderStyle.Sizable
                 ' The fiscal-year range is passed only when a journal with entity information is
                 ' loaded. Otherwise the search form keeps its own period.
-                If Not IsNothing(Generics.JournalObject) AndAlso Not IsNothing(DirectCast(Generics.JournalObject, Defter).Entity_Information) Then
-                    frmd.PeriodCoveredStart = DirectCast(Generics.JournalObject, Defter).Entity_Information.FiscalYearStart.ToDate
-                    frmd.PeriodCoveredEnd = DirectCast(Generics.JournalObject, Defter).Entity_Information.FiscalYearEnd.ToDate
+                If Not IsNothing(Generics.JournalObject) AndAlso Not IsNothing(Generics.JournalObject.Entity_Information) Then
+                    frmd.PeriodCoveredStart = Generics.JournalObject.Entity_Information.FiscalYearStart.ToDate
+                    frmd.PeriodCoveredEnd = Generics.JournalObject.Entity_Information.FiscalYearEnd.ToDate
                     Try
                         ' The path comes from the first node under ARSIVDEKI_DEFTERLER. A missing
                         ' node or Tag leaves ExternalArchivePath unset instead of failing.

@@ -421,7 +421,7 @@ Partial Public Class frmMizan
         If _nType = 0 Then
             ' Range mode goes back to the fiscal year start through today; period modes go
             ' back to the first period row.
-            dteBasTar.DateTime = CType(Generics.JournalObject, Defter).Entity_Information.FiscalYearStart.ToDate
+            dteBasTar.DateTime = Generics.JournalObject.Entity_Information.FiscalYearStart.ToDate
             dteBitTar.DateTime = DateTime.Today
         ElseIf _nType = 1 Or _nType = 2 Then
             cboDefterDonem.SelectedRow = cboDefterDonem.Rows(0)

@@ -103,8 +103,8 @@ Partial Public Class frmMizan
 
         ' The branch code is filled only when the entity uses a batch ID. Otherwise it stays
         ' Nothing.
-        If CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Link.Genel.eDefter.Utils.Defter).Entity_Information.UsingBatchID Then
-            _subeKodu = CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Link.Genel.eDefter.Utils.Defter).Entity_Information.BatchID
+        If Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.UsingBatchID Then
+            _subeKodu = Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.BatchID
         End If
 
         _bCont = False
@@ -115,7 +115,7 @@ Partial Public Class frmMizan
         ' The daily report defaults to the range from fiscal-year start to today. The other types
         ' leave the date editors unset.
         If _nType = 0 Then
-            Me.dteBasTar.DateTime = CType(Link.Genel.eDefter.Utils.Generics.JournalObject, Link.Genel.eDefter.Utils.Defter).Entity_Information.FiscalYearStart.ToDate
+            Me.dteBasTar.DateTime = Link.Genel.eDefter.Utils.Generics.JournalObject.Entity_Information.FiscalYearStart.ToDate
             Me.dteBitTar.DateTime = Date.Today
         End If
 

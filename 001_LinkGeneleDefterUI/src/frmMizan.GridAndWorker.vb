@@ -191,7 +191,7 @@ Partial Public Class frmMizan
     ''' period list is then rebuilt.
     ''' </summary>
     Private Sub cboSubeKodu_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
-        _subeKodu = CType(Generics.JournalObject, Defter).Entity_Information.BatchID
+        _subeKodu = Generics.JournalObject.Entity_Information.BatchID
         LoadDonemCombo()
     End Sub
 
@@ -202,8 +202,8 @@ Partial Public Class frmMizan
         If _nType = 0 Then Exit Sub
 
 
-        _firstMonth = CType(Generics.JournalObject, Defter).Entity_Information.FiscalYearStart.Month
-        Dim _firstYear As Integer = CType(Generics.JournalObject, Defter).Entity_Information.FiscalYearStart.Year
+        _firstMonth = Generics.JournalObject.Entity_Information.FiscalYearStart.Month
+        Dim _firstYear As Integer = Generics.JournalObject.Entity_Information.FiscalYearStart.Year
         Dim dt As New DataTable()
         dt.Columns.Add("AyYıl", Type.GetType("System.String"))
         dt.Columns.Add("Ay", Type.GetType("System.Int32"))
@@ -466,52 +466,52 @@ Partial Public Class frmMizan
         ' "EntityIdentifier" would then match no case. Unknown names return Nothing.
         Select Case propertyName.ToLower(Globalization.CultureInfo.GetCultureInfo("en-US"))
             Case "entityidentifier"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier
+                GetEntityProperty = Generics.JournalObject.Entity_Information.XbrlIdentifier
             Case "organizationidentifier"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.OrganizationIdentifier.OrganizationIdentifier
+                GetEntityProperty = Generics.JournalObject.Entity_Information.OrganizationIdentifier.OrganizationIdentifier
             Case "organizationdescription"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.OrganizationIdentifier.OrganizationDescription
+                GetEntityProperty = Generics.JournalObject.Entity_Information.OrganizationIdentifier.OrganizationDescription
             Case "organizationbuildingnumber"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.OrganizationAddr.BuildingNumber
+                GetEntityProperty = Generics.JournalObject.Entity_Information.OrganizationAddr.BuildingNumber
             Case "organizationaddressstreet"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.OrganizationAddr.AddressStreet
+                GetEntityProperty = Generics.JournalObject.Entity_Information.OrganizationAddr.AddressStreet
             Case "organizationaddressstreet2"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.OrganizationAddr.AddressStreet2
+                GetEntityProperty = Generics.JournalObject.Entity_Information.OrganizationAddr.AddressStreet2
             Case "organizationaddresscity"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.OrganizationAddr.AddressCity
+                GetEntityProperty = Generics.JournalObject.Entity_Information.OrganizationAddr.AddressCity
             Case "organizationaddressziporpostalcode"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.OrganizationAddr.AddressZipOrPostalCode
+                GetEntityProperty = Generics.JournalObject.Entity_Information.OrganizationAddr.AddressZipOrPostalCode
             Case "organizationaddresscountry"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.OrganizationAddr.AddressCountry
+                GetEntityProperty = Generics.JournalObject.Entity_Information.OrganizationAddr.AddressCountry
             Case "entityphonenumberdescription"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.PhoneNumber.PhoneNumberDescription
+                GetEntityProperty = Generics.JournalObject.Entity_Information.PhoneNumber.PhoneNumberDescription
             Case "entityphonenumber"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.PhoneNumber.PhoneNumber
+                GetEntityProperty = Generics.JournalObject.Entity_Information.PhoneNumber.PhoneNumber
             Case "entityfaxnumber"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.FaxNumber.FaxNumber
+                GetEntityProperty = Generics.JournalObject.Entity_Information.FaxNumber.FaxNumber
             Case "entityemailaddress"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.EmailAddress.EmailAddress
+                GetEntityProperty = Generics.JournalObject.Entity_Information.EmailAddress.EmailAddress
             Case "entitywebsite"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.WebSite.URL
+                GetEntityProperty = Generics.JournalObject.Entity_Information.WebSite.URL
             Case "businessdescription"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.BusinessDescription
+                GetEntityProperty = Generics.JournalObject.Entity_Information.BusinessDescription
             Case "fiscalyearstart"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.FiscalYearStart.Value
+                GetEntityProperty = Generics.JournalObject.Entity_Information.FiscalYearStart.Value
             Case "fiscalyearend"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.FiscalYearEnd.Value
+                GetEntityProperty = Generics.JournalObject.Entity_Information.FiscalYearEnd.Value
             Case "fiscalyear"
                 ' Numeric values such as the year and the month are converted to text on return.
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.FiscalYearStart.Year
+                GetEntityProperty = Generics.JournalObject.Entity_Information.FiscalYearStart.Year
             Case "journalperiodmonth"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Document_Info.PeriodCoveredEnd.Month
+                GetEntityProperty = Generics.JournalObject.Document_Info.PeriodCoveredEnd.Month
             Case "accountantname"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.AccountantInfo.Name
+                GetEntityProperty = Generics.JournalObject.Entity_Information.AccountantInfo.Name
             Case "accountantengagementtypedescription"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.AccountantInfo.EngagementTypeDescription
+                GetEntityProperty = Generics.JournalObject.Entity_Information.AccountantInfo.EngagementTypeDescription
             Case "batchid"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.BatchID
+                GetEntityProperty = Generics.JournalObject.Entity_Information.BatchID
             Case "batchdescription"
-                GetEntityProperty = CType(Generics.JournalObject, Defter).Entity_Information.BatchDescription
+                GetEntityProperty = Generics.JournalObject.Entity_Information.BatchDescription
             Case Else
                 GetEntityProperty = Nothing
         End Select

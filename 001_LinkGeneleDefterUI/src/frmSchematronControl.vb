@@ -173,7 +173,7 @@ Public Class frmSchematronControl
                 If CheckValidateSignature Then
                     ' xsd şematron kontrolü geçerli olursa şimdi imza kontrolü yaptıralım!
                     Try
-                        CType(JournalObject, Defter).XadesSigner.validateSignature(txtSchematron.Text)
+                        JournalObject.XadesSigner.validateSignature(txtSchematron.Text)
                     Catch ex As Exception
                         LinkMessageBox.Show("Başarılı Şema - Şematron kontrolü sonrası elektronik imza doğrulaması yapılamadı!" & vbNewLine & _
                                         "Hata Detayı:" & vbTab & ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -42,51 +42,51 @@ Public Class frmTinyGetBatchStatus
         ' The designer defaults for year and month are replaced by the journal's period start when
         ' one is set.
         If Not IsNothing(Generics.JournalObject) AndAlso
-            Not IsNothing(CType(Generics.JournalObject, Defter).Document_Info) AndAlso
-            Not IsNothing(CType(Generics.JournalObject, Defter).Document_Info.PeriodCoveredStart) Then
+            Not IsNothing(Generics.JournalObject.Document_Info) AndAlso
+            Not IsNothing(Generics.JournalObject.Document_Info.PeriodCoveredStart) Then
 
-            txtYears.Text = CType(Generics.JournalObject, Defter).Document_Info.PeriodCoveredStart.Year.ToString()
-            txtMonths.Text = CType(Generics.JournalObject, Defter).Document_Info.PeriodCoveredStart.Month.ToString()
+            txtYears.Text = Generics.JournalObject.Document_Info.PeriodCoveredStart.Year.ToString()
+            txtMonths.Text = Generics.JournalObject.Document_Info.PeriodCoveredStart.Month.ToString()
         End If
 
     End Sub
 
     Private Sub toolOk_Click(sender As Object, e As EventArgs) Handles toolOk.Click
-        If String.IsNullOrEmpty(CType(Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier) Then
+        If String.IsNullOrEmpty(Generics.JournalObject.Entity_Information.XbrlIdentifier) Then
             LinkMessageBox.Show(Me, "VKN boş olamaz!", "Uyarı!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
 
         ' The PIN is looked for in this order: the signer's stored PIN, then the prompt delegate,
         ' then the sign server.
-        If String.IsNullOrWhiteSpace(CType(Generics.JournalObject, Defter).XadesSigner.smartCardPin) Then
-            _smartCardPin = CType(Generics.JournalObject, Defter).SmartCardPinProc.Invoke()
+        If String.IsNullOrWhiteSpace(Generics.JournalObject.XadesSigner.smartCardPin) Then
+            _smartCardPin = Generics.JournalObject.SmartCardPinProc.Invoke()
         Else
-            _smartCardPin = CType(Generics.JournalObject, Defter).XadesSigner.smartCardPin
+            _smartCardPin = Generics.JournalObject.XadesSigner.smartCardPin
         End If
 
         ' The sign server is asked only when an address is configured and no PIN was obtained
         ' above.
-        If Not String.IsNullOrEmpty(CType(Generics.JournalObject, Defter).SignServerAddress) AndAlso
+        If Not String.IsNullOrEmpty(Generics.JournalObject.SignServerAddress) AndAlso
            String.IsNullOrEmpty(_smartCardPin) Then
             Dim bSignServerStarted As Boolean = False
             Dim sMessage As String = String.Empty
             Dim sSmartCardPin As String = String.Empty
 
-            bSignServerStarted = SignService.Initialize(CType(Generics.JournalObject, Defter).SignServerAddress)
+            bSignServerStarted = SignService.Initialize(Generics.JournalObject.SignServerAddress)
             ' If the sign server cannot be reached, the click ends with an exception instead of a
             ' message.
-            If Not bSignServerStarted Then Throw New DefterException(eErrorCode.SignServiceNotFound, """" & CType(Generics.JournalObject, Defter).SignServerAddress & """ için imza sunucusuna bağlanılamadı!")
+            If Not bSignServerStarted Then Throw New DefterException(eErrorCode.SignServiceNotFound, """" & Generics.JournalObject.SignServerAddress & """ için imza sunucusuna bağlanılamadı!")
 
-            sSmartCardPin = SignService.ReadPINFromService(CType(Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier, sMessage)
+            sSmartCardPin = SignService.ReadPINFromService(Generics.JournalObject.Entity_Information.XbrlIdentifier, sMessage)
 
             If Not String.IsNullOrEmpty(sSmartCardPin) Then
                 _smartCardPin = Tools.DencryptText(sSmartCardPin).ToString() 'pin sifreli geliyor cozulmesi gerekli
 
-                If Not IsNothing(CType(Generics.JournalObject, Defter).XadesSigner) Then
+                If Not IsNothing(Generics.JournalObject.XadesSigner) Then
                     ' The decrypted PIN is stored back on the signer, so a later click uses it
                     ' without asking again.
-                    CType(Generics.JournalObject, Defter).XadesSigner.smartCardPin = _smartCardPin
+                    Generics.JournalObject.XadesSigner.smartCardPin = _smartCardPin
                 End If
             End If
         End If
@@ -116,7 +116,7 @@ Public Class frmTinyGetBatchStatus
     End Sub
     Private Sub tmpGetBatchStatus()
         Dim dtListe As DataTable
-        Dim ws As Link.Genel.eDefter.Utils.WebService = New Link.Genel.eDefter.Utils.WebService(CType(Generics.JournalObject, Defter).Entity_Information.XbrlIdentifier, _smartCardPin, AddressOf GIBServiceFinishedProcess)
+        Dim ws As Link.Genel.eDefter.Utils.WebService = New Link.Genel.eDefter.Utils.WebService(Generics.JournalObject.Entity_Information.XbrlIdentifier, _smartCardPin, AddressOf GIBServiceFinishedProcess)
         ' The bar's maximum is the number of combinations queried: types × years × months ×
         ' certificate range × ID lengths. With the designer defaults "YB,KB", "2014", "9", 1 to 3
         ' and "6" it is 2 × 1 × 1 × 3 × 1 = 6. CInt throws if the start or end box is not a
