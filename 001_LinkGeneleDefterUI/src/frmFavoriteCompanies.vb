@@ -30,7 +30,7 @@ Public Class frmFavoriteCompanies
                 End If
             Next
         Catch ex As Exception
-            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Link.Common.Controls.LinkMessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End Try
         Me.DialogResult = DialogResult.OK
