@@ -45,12 +45,18 @@ Public Class DefinitionsTests
     <Fact>
     Public Sub Definitions_are_found_again_after_reopening_and_the_archive_follows_a_new_root()
         Dim book = MakeJournal()
+        ' the book kept with its zip beside it, as the archive keeps books
+        Dim bookFile = Path.Combine(book("documentPath").ToString, book("documentName").ToString)
+        Using zip As New Ionic.Zip.ZipFile()
+            zip.AddFile(bookFile, "")
+            zip.Save(Path.ChangeExtension(bookFile, ".zip"))
+        End Using
         Dim config = Path.Combine(Generics.ConfigPath, Link.Genel.Signature.SignatureHelper.CONFIG_FILE)
         Dim keep = If(File.Exists(config), File.ReadAllText(config), Nothing)
         ' the settings file as it ships beside the program (another test class may have replaced it)
         File.WriteAllText(config, "<xml-signature-config xmlns=""http://uekae.tubitak.gov.tr/xml/signature#""><timestamp-server><host>http://127.0.0.1:18702/</host><userid/><password/></timestamp-server>" &
                           "<http><proxy-host/><proxy-port/><proxy-username/><proxy-password/></http></xml-signature-config>")
-        Dim newRoot = Path.Combine(_s.Work, "yeniarsiv")
+        Dim newRoot = Path.Combine(_s.Work, "yeni-xml-arsiv")
         Dim master As New DALHelper(New DAL(ConnectionTypes.masterconn, False, False, False))
         Try
             Dim f As New frmDefinitions()
@@ -72,6 +78,7 @@ Public Class DefinitionsTests
             Dim moved = h.ExecuteDataTable("SELECT * FROM documentInformation WHERE uniqueID=@u").Rows(0)
             Assert.StartsWith(newRoot, moved("documentPath").ToString)
             Assert.True(File.Exists(Path.Combine(moved("documentPath").ToString, moved("documentName").ToString)))
+            Assert.True(File.Exists(Path.Combine(moved("documentPath").ToString, Path.ChangeExtension(moved("documentName").ToString, ".zip"))))
 
             Dim again As New frmDefinitions()
             Ui.WithDialogs(Sub() again.Show())

@@ -81,6 +81,8 @@ Public Class MainWindowTests
             Link.Genel.Signature.SignService.Initialize(up)
             Link.Genel.Signature.SignService.SavePIN2Service(StandIns.Vkn, Link.Common.Security.Cryptography.Tools.EncryptText(StandIns.Pin), "")
 
+            ' an R without the user ends with the start's failure code
+            Assert.Equal(101, Batch("R", "YNS00001", "YNS00001"))
             Assert.Equal(106, Batch("R", "YNS00001", "YNS00001", "ADMIN", "sifre1"))
             ' the month's journal and ledger: signed, each with its berat beside it
             Const Month = "SELECT * FROM documentInformation WHERE periodCoveredStart=(SELECT MAX(periodCoveredStart) FROM documentInformation)"
