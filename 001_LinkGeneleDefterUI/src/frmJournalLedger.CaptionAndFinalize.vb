@@ -301,7 +301,9 @@ Partial Public Class frmJournalLedger
         If _waitingForm Is Nothing Then
             _waitingForm = New Link.Common.Metabase.frmWaiting(waitingMsg)
         End If
-        _waitingForm.ShowDialog()
+        Dim shownForm As Link.Common.Metabase.frmWaiting = _waitingForm
+        shownForm.ShowDialog()
+        shownForm.Dispose()
     End Sub
 
     ''' <summary>

@@ -521,7 +521,9 @@ Public Class frmServiceAccess
         ' CloseWaitingForm clears the field, so each run normally gets a new wait form.
         If _waitingForm Is Nothing Then _waitingForm = New frmWaitingWithButton(waitingMsg)
 
-        _waitingForm.ShowDialog()                       'modeless(Show()) olmaması için
+        Dim shownForm As frmWaitingWithButton = _waitingForm
+        shownForm.ShowDialog()                          'modeless(Show()) olmaması için
+        shownForm.Dispose()
     End Sub
 
     Private Sub CloseWaitingForm()
