@@ -602,9 +602,7 @@ Public Class SignController
             End If
         Loop
 
-        For i As Integer = 0 To (_services.Count - 1)
-            _services(i).CloseConnection()
-        Next
+        CloseServices()
 
         ' Any file that failed in the retry round fails the whole run.
         If lstDeftersUnSigned.Count > 0 Then
