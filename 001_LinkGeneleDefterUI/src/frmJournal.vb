@@ -367,20 +367,11 @@ Public Class frmJournal
 			Exit Sub
 		End If
 
-		Me.ParentForm.Cursor = Cursors.WaitCursor
-
         JournalObject.Document_Info.PeriodCoveredStart = New Defter.glDate(dteBasTar.DateTime)
         JournalObject.Document_Info.PeriodCoveredEnd = New Defter.glDate(dteBitTar.DateTime)
 
-        ' Loads the period just taken from the pickers. The grid is then rebound and reformatted
-        ' because FormatGrid addresses the columns of both bands by key.
-        JournalObject.Load(False)
-
-		grdListe.DataSource = CType(JournalObject.DataSource, DataSet)
-
-        FormatGrid()
-
-        Me.ParentForm.Cursor = Cursors.Default
+        ' Loads the period just taken from the pickers, as the period combo does.
+        LoadJournal()
 	End Sub
 
 #Region "Save"
@@ -645,7 +636,8 @@ Public Class frmJournal
         End If
 
         If JournalObject.Document_Info.CreatedVia = Defter.DefterCreatedVia.ePanel Then
-            Throw New Exception("""" & JournalObject.Document_Info.UniqueIDXbrlStr & """ numaralı defter, daha önce e-Defter Oluşturma Paneli ekranından oluşturulduğundan bu işleme ""Yevmiye Defteri"" üzerinden devam edilemez. ""E-Defter işlemlerini Geri Al"" ekranını kullanmalısınız.")
+            LinkMessageBox.Show("""" & JournalObject.Document_Info.UniqueIDXbrlStr & """ numaralı defter, daha önce e-Defter Oluşturma Paneli ekranından oluşturulduğundan bu işleme ""Yevmiye Defteri"" üzerinden devam edilemez. ""E-Defter işlemlerini Geri Al"" ekranını kullanmalısınız.", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
         End If
 
         Me.ParentForm.Cursor = Cursors.WaitCursor

@@ -442,7 +442,8 @@ Public Class frmLedger
         End If
 
         If Generics.LedgerObject.Document_Info.CreatedVia = eDefter.Utils.Defter.DefterCreatedVia.WizardV2 Then
-            Throw New Exception("""" & Generics.LedgerObject.Document_Info.UniqueIDXbrlStr & """ numaralı defter, daha önce e-Defter Oluşturma Paneli ekranından oluşturulduğundan bu işleme ""Kebir Defteri"" üzerinden devam edilemez. ""E-Defter işlemlerini Geri Al"" ekranını kullanmalısınız.")
+            LinkMessageBox.Show("""" & Generics.LedgerObject.Document_Info.UniqueIDXbrlStr & """ numaralı defter, daha önce e-Defter Oluşturma Paneli ekranından oluşturulduğundan bu işleme ""Kebir Defteri"" üzerinden devam edilemez. ""E-Defter işlemlerini Geri Al"" ekranını kullanmalısınız.", WINDOW_TEXT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
         End If
 
         Me.ParentForm.Cursor = Cursors.WaitCursor
@@ -810,13 +811,14 @@ Public Class frmLedger
         End Sub
         Sub AggregateCustomSummary(summarySettings As SummarySettings, row As UltraGridRow) Implements ICustomSummaryCalculator.AggregateCustomSummary
             ' The total is computed once per summary pass. After the first row yields a non-zero
-            ' sum, later rows return at once. If the sum is zero, because no line has this code,
-            ' Compute runs again for every row and gets zero each time.
+            ' sum, later rows return at once. If no line has this code, Compute gives DBNull, the
+            ' total stays zero and Compute runs again for every row.
             If _totalValue > 0 Then Exit Sub
             Dim _ledgerTable As DataTable = _ledgerData.Tables("Detail")
             ' The filter compares DebitCreditCode as a string literal, so the code passed in must
             ' match the stored value exactly ("D" or "C" from FormatGrid).
-            _totalValue = _ledgerTable.Compute("SUM(Amount)", "DebitCreditCode='" & _debitCredit & "'")
+            Dim total As Object = _ledgerTable.Compute("SUM(Amount)", "DebitCreditCode='" & _debitCredit & "'")
+            If Not IsDBNull(total) Then _totalValue = total
         End Sub
         ''' <summary>
         ''' The total is reset at the start of every summary pass. Without this, a pass after a

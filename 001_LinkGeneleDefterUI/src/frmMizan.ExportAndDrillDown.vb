@@ -266,10 +266,9 @@ Partial Public Class frmMizan
         If IsNumeric(txtLineNumberCounterStart.Text) Then _beginTick = CType(txtLineNumberCounterStart.Text, Long)
         If IsNumeric(txtLineNumberCounterEnd.Text) Then _endTick = CType(txtLineNumberCounterEnd.Text, Long)
 
-        ' Converting to Long rounds away the time of day. A time after noon rounds up to the
-        ' next day number.
-        Dim _iBegin As Long = dteBasTar.DateTime.ToOADate
-        Dim _iEnd As Long = dteBitTar.DateTime.ToOADate
+        ' The day numbers of the dates alone, as the date filter above takes them.
+        Dim _iBegin As Long = dteBasTar.DateTime.Date.ToOADate
+        Dim _iEnd As Long = dteBitTar.DateTime.Date.ToOADate
         ' Only the date-range report passes day bounds; the others pass 0 for both.
         If _nType <> 0 Then
             _iBegin = 0

@@ -70,6 +70,16 @@ Public Class LedgerScreenTests
         Assert.Equal(Sum(lo, "D"), CDec(Grid(f).Rows.SummaryValues("TotalDebit").Value))
         Assert.Equal(Sum(lo, "C"), CDec(Grid(f).Rows.SummaryValues("TotalCredit").Value))
 
+        ' The footer's calculator on a ledger without credit lines totals that side 0.
+        Dim debitsOnly = lo.DataSource.Copy()
+        For Each r In debitsOnly.Tables("Detail").Select("DebitCreditCode='C'")
+            r.Delete()
+        Next
+        Dim credit As New frmLedger.SummaryCalculator(debitsOnly, "C")
+        credit.BeginCustomSummary(Nothing, Nothing)
+        credit.AggregateCustomSummary(Nothing, Nothing)
+        Assert.Equal(0D, CDec(credit.EndCustomSummary(Nothing, Nothing)))
+
         ' Refresh: an end before the start is refused; the month's first half loads fewer lines.
         Dim bit = Ui.Member(f, "dteBitTar")
         bit.DateTime = month.AddMonths(-1)
@@ -112,6 +122,11 @@ Public Class LedgerScreenTests
         lo.BeratDurumSorgulaGIB(False, False)
         Assert.Contains("GİB onaylı Kebir Defter Beratı indirildi, arşivleme yapabilirsiniz.", Click(f, "mnuToolBeratIndir_Click"))
         Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(book), "GIB-" & IO.Path.GetFileName(lo.BeratName))))
+        ' A book the panel made is turned to the rollback screen with a warning.
+        Dim via = lo.Document_Info.CreatedVia
+        lo.Document_Info.CreatedVia = Defter.DefterCreatedVia.WizardV2
+        Assert.EndsWith("""E-Defter işlemlerini Geri Al"" ekranını kullanmalısınız.", CStr(Click(f, "mnuToolBeratIndir_Click").Single()))
+        lo.Document_Info.CreatedVia = via
 
         ' A berat GİB approved is deleted after three more confirmations.
         Dim deleted = Click(f, "mnuToolBeratSil_Click")
@@ -123,6 +138,38 @@ Public Class LedgerScreenTests
         Assert.Contains("Kebir Defteri silindi!", Click(f, "mnuToolDefterSil_Click"))
         Assert.False(IO.File.Exists(book))
         Assert.Equal(Defter.DefterStatus.Empty, lo.Status)
+    End Sub
+
+    ' The journal screen: a month the panel made is turned to the rollback screen by the berat download,
+    ' and a refresh to a range with no book takes the period as this screen's own.
+    <Fact>
+    Public Sub The_journal_screens_download_refuses_a_panel_made_month_and_its_refresh_owns_an_empty_range()
+        OnAFreshMonth(AddressOf JournalDownloadAndRefresh)
+    End Sub
+
+    Private Sub JournalDownloadAndRefresh(j As frmJournal)
+        Dim jo = Generics.JournalObject
+        Dim via = jo.Document_Info.CreatedVia
+        Click(j, "mnuToolDefterKaydet_Click")
+        Click(j, "mnuToolBeratKaydet_Click", "mnuToolBeratKaydet")
+        Assert.Contains("Yevmiye Defter Beratı başarıyla GİB'e gönderildi!", Click(j, "mnuToolBeratGonder_Click"))
+        jo.Document_Info.CreatedVia = Defter.DefterCreatedVia.ePanel
+        Assert.EndsWith("""E-Defter işlemlerini Geri Al"" ekranını kullanmalısınız.", CStr(Click(j, "mnuToolBeratIndir_Click").Single()))
+        jo.Document_Info.CreatedVia = via
+        Assert.Equal("Yevmiye Defteri beratı silindi!", Click(j, "mnuToolBeratSil_Click").Last())
+
+        Dim month = {jo.Document_Info.PeriodCoveredStart.ToDate, jo.Document_Info.PeriodCoveredEnd.ToDate}
+        Dim bas = Ui.Member(j, "dteBasTar")
+        Dim bit = Ui.Member(j, "dteBitTar")
+        jo.Document_Info.CreatedVia = Defter.DefterCreatedVia.ePanel
+        bas.DateTime = month(1).AddDays(1)
+        bit.DateTime = month(1).AddMonths(1)
+        Click(j, "toolRefresh_Click")
+        Assert.Equal(Defter.DefterStatus.Empty, jo.Status)
+        Assert.Equal(Defter.DefterCreatedVia.eJournalForm, jo.Document_Info.CreatedVia)
+        bas.DateTime = month(0)
+        bit.DateTime = month(1)
+        Click(j, "toolRefresh_Click")
     End Sub
 
     <Fact>
