@@ -151,13 +151,8 @@ Public Class frmSolarPwd
             Try
                 Generics.MasterDal_Helper.ExecuteNonQuery(sQuery)
             Catch ex As Exception
-                ' Errors stop here and are not rethrown, so toolOk_Click receives no exception
-                ' from this path.
-                If _RunSilent Then
-                    Generics.Logger.Error("Şifre kaydetme işlemi başarısız! Hata Detayı: " & ex.Message)
-                    Return
-                End If
-                MessageBox.Show("Şifre kaydetme işlemi başarısız! Hata Detayı: " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                ' Rethrown with this text, so toolOk_Click reports it once and sets no OK result.
+                Throw New Exception("Şifre kaydetme işlemi başarısız! Hata Detayı: " & ex.Message, ex)
             End Try
         End Try
     End Sub
@@ -201,11 +196,7 @@ Public Class frmSolarPwd
             Try
                 Generics.MasterDal_Helper.ExecuteNonQuery(sQuery)
             Catch ex As Exception
-                If _RunSilent Then
-                    Generics.Logger.Error("Şirket veritabanı şifre kaydetme işlemi başarısız! Hata Detayı: " & ex.Message)
-                    Return
-                End If
-                MessageBox.Show("Şirket veritabanı şifre kaydetme işlemi başarısız! Hata Detayı: " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Throw New Exception("Şirket veritabanı şifre kaydetme işlemi başarısız! Hata Detayı: " & ex.Message, ex)
             End Try
         End Try
     End Sub

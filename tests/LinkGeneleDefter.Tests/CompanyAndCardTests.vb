@@ -9,7 +9,7 @@ Imports Xunit
 Imports CG = Link.Common.Utils.Generics
 
 ' The company choice and its favourites, the smart-card PIN, the devices list, the service access
-' test and the user mapping, each through its screen's own handlers.
+' test, the user mapping and the company database password, each through its screen's own handlers.
 <Collection("StandIns")>
 Public Class CompanyAndCardTests
 
@@ -165,5 +165,21 @@ Public Class CompanyAndCardTests
         again.Show()
         Ui.WithDialogs(Sub() Ui.Invoke(again, "toolDeleteMapping_Click", Nothing, EventArgs.Empty), Function(text) DialogResult.Yes)
         Assert.Equal("", Generics.GetERPUserMapping(ad, msg))
+    End Sub
+
+    <Fact>
+    Public Sub ACompanyDatabasePasswordThatCannotBeStoredIsReportedOnceAndNotTakenAsSaved()
+        ' No such company database: the insert into its SIN table and the update after it both fail.
+        For Each silent In {False, True}
+            Dim f As New frmSolarPwd(1, "YOKBOYLEVT") With {._RunSilent = silent}
+            CType(Ui.Member(f, "txtPIN"), Control).Text = "yeni"
+            Dim shown = Ui.WithDialogs(Sub() Ui.Invoke(f, "toolOk_Click", Nothing, EventArgs.Empty))
+            Assert.NotEqual(DialogResult.OK, f.DialogResult)
+            If silent Then
+                Assert.Empty(shown)
+            Else
+                Assert.StartsWith("Şirket veritabanı şifre kaydetme işlemi başarısız! Hata Detayı: ", CStr(Assert.Single(shown)))
+            End If
+        Next
     End Sub
 End Class
