@@ -144,6 +144,9 @@ Public Class frmDefterArsiv
     End Sub
 
     Private Function ValidateBerat(berat As String) As Boolean
+        ' Emptied first, as the loads below replace what an earlier berat left; the caller fills it
+        ' only when this berat validates.
+        Me.txtBerat.Text = String.Empty
         Try
             ' Every extension other than .xml, in any letter case, is treated as a ZIP.
             If String.Compare(Path.GetExtension(berat), ".xml", StringComparison.InvariantCultureIgnoreCase) = 0 Then

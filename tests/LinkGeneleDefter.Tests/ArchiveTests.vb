@@ -190,15 +190,22 @@ Public Class ArchiveTests
     End Sub
 
     <Fact>
-    Public Sub frmDefterArsiv_refuses_a_file_that_is_no_berat_with_its_message()
+    Public Sub frmDefterArsiv_refuses_a_file_that_is_no_berat_with_its_message_and_then_archives_nothing()
         Dim notBerat = Path.Combine(ScreenSetup.Archive, "not-a-berat.xml")
         File.WriteAllText(notBerat, "<fatura><no>1</no></fatura>")
+        Dim good = Book("Y", 3)
         Dim form As New frmDefterArsiv
         form.Show()
+        ' a good berat is chosen first, the file that is none after it
+        Dim drop As New DataObject(DataFormats.FileDrop, {Path.Combine(_folder, "GIB-" & good.Replace("-Y-", "-YB-") & ".xml")})
+        Ui.Invoke(form, "txtBerat_DragDrop", form, New DragEventArgs(drop, 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
         Dim ok As Boolean
         Dim said = Ui.WithDialogs(Sub() ok = CBool(Ui.Invoke(form, "ValidateBerat", notBerat)))
         Assert.False(ok)
         Assert.Contains(said, Function(m) CStr(m).Contains("Berat dosyası doğrulanamadı!") AndAlso CStr(m).Contains("Geçersiz berat dosyası!"))
+        said = Ui.WithDialogs(Sub() Ui.Invoke(form, "toolOk_Click", form, EventArgs.Empty))
+        Assert.Equal("Lütfen arşivlenecek e-Defter beratını seçiniz!", CStr(Assert.Single(said)))
+        Assert.Equal(CInt(Defter.DefterStatus.Imzalandi), CInt(Row(good)("documentStatus")))
         form.Close()
     End Sub
 
