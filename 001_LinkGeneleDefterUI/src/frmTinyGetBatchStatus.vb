@@ -16,8 +16,8 @@ Public Class frmTinyGetBatchStatus
 
     Public Sub New()
         InitializeComponent()
-        ' The worker thread and the service callback set control properties directly. This turns
-        ' off the cross-thread check that would otherwise throw on those calls.
+        ' The worker thread reads the input boxes directly; its writes to the controls and the
+        ' grid are made on the UI thread. This turns off the cross-thread check on those reads.
         CheckForIllegalCrossThreadCalls = False
     End Sub
 
@@ -99,15 +99,15 @@ Public Class frmTinyGetBatchStatus
         End If
 
         ' The Ok button is disabled and the previous results are cleared before the worker starts.
-        ' tmpGetBatchStatus enables the button again when the service call returns.
+        ' tmpGetBatchStatus enables the button again when the service call returns or fails.
         StartProcess()
         _th = New Thread(AddressOf tmpGetBatchStatus)
         _th.Start()
     End Sub
     Private Sub toolCancel_Click(sender As Object, e As EventArgs) Handles toolCancel.Click
-        ' Abort is attempted only while the thread is Running. The form closes with Cancel in
-        ' every case.
-        If Not IsNothing(_th) AndAlso _th.ThreadState = ThreadState.Running Then
+        ' Abort is attempted while the thread is alive, also while it waits for the UI thread. The
+        ' form closes with Cancel in every case.
+        If Not IsNothing(_th) AndAlso _th.IsAlive Then
             _th.Abort()
             _th = Nothing
         End If
@@ -116,31 +116,55 @@ Public Class frmTinyGetBatchStatus
     End Sub
     Private Sub tmpGetBatchStatus()
         Dim dtListe As DataTable
-        Dim ws As Link.Genel.eDefter.Utils.WebService = New Link.Genel.eDefter.Utils.WebService(Generics.JournalObject.Entity_Information.XbrlIdentifier, _smartCardPin, AddressOf GIBServiceFinishedProcess)
-        ' The bar's maximum is the number of combinations queried: types × years × months ×
-        ' certificate range × ID lengths. With the designer defaults "YB,KB", "2014", "9", 1 to 3
-        ' and "6" it is 2 × 1 × 1 × 3 × 1 = 6. CInt throws if the start or end box is not a
-        ' number.
-        ProgressBar1.Maximum = _
-            txtEntrieTypes.Text.Split(","c).Length * _
-            txtYears.Text.Split(","c).Length * _
-            txtMonths.Text.Split(","c).Length * _
-            (CInt(txtBeratEnd.Text) - CInt(txtBeratStart.Text) + 1) * _
-            txtUniqueIDNumericLengths.Text.Split(","c).Length
+        Dim failure As Exception = Nothing
+        Try
+            Dim ws As Link.Genel.eDefter.Utils.WebService = New Link.Genel.eDefter.Utils.WebService(Generics.JournalObject.Entity_Information.XbrlIdentifier, _smartCardPin, AddressOf GIBServiceFinishedProcess)
+            ' The bar's maximum is the number of combinations queried: types × years × months ×
+            ' certificate range × ID lengths. With the designer defaults "YB,KB", "2014", "9", 1 to 3
+            ' and "6" it is 2 × 1 × 1 × 3 × 1 = 6. CInt throws if the start or end box is not a
+            ' number, and the error is shown below.
+            Dim maximum As Integer = _
+                txtEntrieTypes.Text.Split(","c).Length * _
+                txtYears.Text.Split(","c).Length * _
+                txtMonths.Text.Split(","c).Length * _
+                (CInt(txtBeratEnd.Text) - CInt(txtBeratStart.Text) + 1) * _
+                txtUniqueIDNumericLengths.Text.Split(","c).Length
+            OnUiThread(Sub() ProgressBar1.Maximum = maximum)
 
-        dtListe = ws.getBatchStatus_WithinGivenPeriod(txtEntrieTypes.Text.Split(","c),
-                                                                  txtYears.Text.Split(","c),
-                                                                  txtMonths.Text.Split(","c),
-                                                                  CInt(txtBeratStart.Text),
-                                                                  CInt(txtBeratEnd.Text),
-                                                                  txtUniqueIDNumericLengths.Text.Split(","c))
+            dtListe = ws.getBatchStatus_WithinGivenPeriod(txtEntrieTypes.Text.Split(","c),
+                                                                      txtYears.Text.Split(","c),
+                                                                      txtMonths.Text.Split(","c),
+                                                                      CInt(txtBeratStart.Text),
+                                                                      CInt(txtBeratEnd.Text),
+                                                                      txtUniqueIDNumericLengths.Text.Split(","c))
+        Catch ex As ThreadAbortException
+            ' Cancel aborted the thread and closes the form: nothing is shown, and the abort ends
+            ' the thread at the end of this block.
+        Catch ex As Exception
+            ' Shown below, outside the Catch, where a Cancel's abort is not held back.
+            failure = ex
+        End Try
 
-        toolOk.Enabled = True
-        ProgressBar1.Cursor = Cursors.Default
+        OnUiThread(Sub()
+                       If failure IsNot Nothing Then LinkMessageBox.Show(Me, failure.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                       toolOk.Enabled = True
+                       ProgressBar1.Cursor = Cursors.Default
+                   End Sub)
+    End Sub
+
+    ' Runs the action on the UI thread when called from the worker, else directly.
+    Private Sub OnUiThread(action As MethodInvoker)
+        If Me.InvokeRequired Then Me.Invoke(action) Else action()
     End Sub
 
 
     Private Sub GIBServiceFinishedProcess(sender As DataRow, completed As Boolean)
+        ' The service calls back on the worker thread; the controls and the grid's table are
+        ' updated on the UI thread, while the worker waits.
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of DataRow, Boolean)(AddressOf GIBServiceFinishedProcess), sender, completed)
+            Return
+        End If
         txtPackageID.Text = sender.Item("paketKimligi").ToString()
         txtDurumKodu.Text = sender.Item("durumKodu").ToString()
         txtAciklama.Text = sender.Item("durumAciklama").ToString()

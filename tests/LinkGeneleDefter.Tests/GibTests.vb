@@ -120,6 +120,24 @@ Public Class GibTests
         Dim listed = CType(Ui.Member(tiny, "_dtListe"), DataTable)
         Assert.Equal(ids.Count, listed.Rows.Count)
         Assert.All(listed.Rows.Cast(Of DataRow), Sub(r) Assert.Equal("0", r("durumKodu")))
+        ' Ok runs the query on its worker thread; the rows reach the grid's table on the screen's thread.
+        Ui.Opened(tiny)
+        Dim threads As New HashSet(Of Integer)
+        AddHandler CType(Ui.Member(tiny, "_dtListe"), DataTable).RowChanged, Sub() threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+        Dim ok = CType(Ui.Member(tiny, "toolOk"), ToolStripButton)
+        Ui.Invoke(tiny, "toolOk_Click", Nothing, EventArgs.Empty)
+        Dim until = Now.AddSeconds(30)
+        Do While Not ok.Enabled AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, Assert.Single(threads))
+        ' An empty Berat start box stops the query with a message, and Ok is enabled again.
+        CType(Ui.Member(tiny, "txtBeratStart"), TextBox).Text = ""
+        ok.Enabled = False
+        Assert.Single(Ui.WithDialogs(Sub() Ui.Invoke(tiny, "tmpGetBatchStatus")))
+        Assert.True(ok.Enabled)
+        tiny.MdiParent.Close()
     End Sub
 
     <Fact>
