@@ -264,7 +264,9 @@ Public Class frmTempDevices
             ' Cleared at the start of each load so a previous error is not shown again after a
             ' successful refresh.
             _ex = Nothing
-            iDevices = Link.Genel.Signature.KeyOrSmartCardSignManager.GetAvailableDevices_ForWCFDeviceListing(sCardType, strLibraryName, Link.Common.Data.DBUtilities.Now)
+            ' For the PFX type the PFX file goes in the library argument, as the definitions screen
+            ' keeps it in the library-name field.
+            iDevices = Link.Genel.Signature.KeyOrSmartCardSignManager.GetAvailableDevices_ForWCFDeviceListing(sCardType, If(sCardType = Link.Genel.Signature.KeyOrSmartCardSignManager.KeyCardType.SoftPFX, strPFXPath, strLibraryName), Link.Common.Data.DBUtilities.Now)
         Catch ex As Exception
             _ex = New Exception("GetAvailableDevices_ForWCFDeviceListing Exception : ", ex)
             ' On failure an empty table with the full column set is published, so the layout code

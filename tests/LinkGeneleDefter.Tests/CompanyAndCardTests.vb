@@ -115,6 +115,17 @@ Public Class CompanyAndCardTests
             Assert.Equal({StandIns.Vkn & ",", "1111111111,"}, t.Rows.Cast(Of DataRow).Select(Function(r) r("Certificates").ToString))
             Assert.NotEqual(Drawing.Color.Red, grid.Rows(0).Appearance.BackColor)
             Assert.Equal(Drawing.Color.Red, grid.Rows(1).Appearance.BackColor)
+            ' The PFX type lists the file given in the PFX box alone.
+            Dim cbo = CType(Ui.Member(f, "cboCardType"), ToolStripComboBox)
+            cbo.SelectedItem = cbo.Items.Cast(Of Infragistics.Win.ValueListItem).First(Function(i) i.DataValue.ToString = Link.Genel.Signature.KeyOrSmartCardSignManager.KeyCardType.SoftPFX.ToString)
+            CType(Ui.Member(f, "txtPFXPath"), ToolStripTextBox).Text = expired
+            Ui.Invoke(f, "btnRefresh_Click", Nothing, EventArgs.Empty)
+            until = Now.AddSeconds(30)
+            Do While CType(Ui.Member(f, "tmrMain"), Timer).Enabled AndAlso Now < until
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.Equal({"1111111111,"}, CType(grid.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("Certificates").ToString))
             f.Close()
         Finally
             Environment.SetEnvironmentVariable("EDEFTER_CARD_PFX", card)
